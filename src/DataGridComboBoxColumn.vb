@@ -1,0 +1,1190 @@
+Imports System.IO
+Imports System.Text
+Imports Localization
+
+Partial Public Class DataGridComboBoxColumn
+    Inherits DataGridColumnStyle
+
+    Public Event Leave(ByVal sender As Object, ByVal e As System.EventArgs)
+    Public Event Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Public Event MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs)
+    Public Event MouseEnter(ByVal sender As Object, ByVal e As System.EventArgs)
+    Public Event MouseWheel(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Public Event MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Public Event MouseHover(ByVal sender As Object, ByVal e As System.EventArgs)
+    Public Event LostFocus(ByVal sender As Object, ByVal e As System.EventArgs)
+    Public Event GotFocus(ByVal sender As Object, ByVal e As System.EventArgs)
+    Public Event ComboEnter(ByVal sender As Object, ByVal e As System.EventArgs)
+    Public Event DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs)
+    Public Event MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Public Event ClickExtraButton(ByVal sender As Object, ByVal e As System.EventArgs)
+    Public Event MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Public Event ActivateDictionary(ByVal sender As DataGridComboBoxColumn)
+
+    ''' <summary>
+    ''' One control serves every row of this column, and it is hidden on commit, abort and loss of
+    ''' focus.
+    ''' </summary>
+    Public WithEvents combo As DataGridComboBox
+    Private WithEvents BTN As DataGridBtn
+
+    Private ScaleCell As DoubleCellStyle
+    Private PreferredComboHeight As Integer = 0
+    ''' <summary>
+    ''' Pixels added to the heights reported by GetMinimumHeight and GetPreferredSize.
+    ''' </summary>
+    Private RowHeightPadding As Integer = 4
+    Public ResultTable As DataTable
+    Private DisplayMemberCell As StringCellStyle
+    Private ValueMemberCell As StringCellStyle
+    Private RowEnterCell As StringCellStyle
+
+    ''' <summary>
+    ''' ShowDisplayMember paints the description and ShowValueMember the stored code. The third mode
+    ''' paints the code, a separator and the description.
+    ''' </summary>
+    Public Enum DisplayModes
+        ShowDisplayMember
+        ShowValueMember
+        ShowValueMember_and_DisplayMember
+    End Enum
+    Private DisplayMode As DisplayModes
+
+    ''' <summary>
+    ''' ResultsTable holds the master list and ResultsTable_Aux the child rows. ResultsTable2 holds
+    ''' both and is used when child fields are set.
+    ''' </summary>
+    Private ResultsTable As DataTable
+    Private ResultsTable2 As DataTable
+    Private ResultsTable_Aux As DataTable
+    ''' <summary>
+    ''' Shared by every column: text forms of the button images for hover, for normal display and
+    ''' for while the dictionary is open.
+    ''' </summary>
+    Private Shared HoverColors As StringCellStyle
+    Private Shared VisibleColors As StringCellStyle
+    Private Shared HiddenColors As StringCellStyle
+    ''' <summary>
+    ''' The cell value from before the edit, put back when Commit finds no match or fails.
+    ''' </summary>
+    Private OldDataGridCellValue As Object
+    Private ikeyTemp As StringCellStyle
+    ''' <summary>
+    ''' Set when the user changes the combo; Commit writes only while it is True.
+    ''' </summary>
+    Private bUserChanged As Boolean
+    Private bChanged As Boolean
+    ''' <summary>
+    ''' Row used for a second try when writing at the committed row number throws.
+    ''' </summary>
+    Private DataGridCursorRow As Integer
+    Private _BackColor As Color
+    Private _ForeColor As Color
+    Private _FontName As String
+    Private _FontSize As String
+    Private _FontStyle As String
+    Private _FontUnderline As String
+    Private _FontStrikethrough As String
+    Private ikeyHiddenHoverColors As StringCellStyle
+    Private dDaysInTheDisplayedMonth As Double
+    Private xDataGridCell As IntCellStyle
+    Private xDataGridCellStyle As MeasureCellStyle
+
+
+    Private Structure IntCellStyle
+        Public Value As Integer
+        Public BackColor2 As Color
+        Public ForeColor2 As Color
+        Public Enabled As Boolean
+        Public Width As Integer
+        Public Height As Integer
+        Public Visible As Boolean
+        Sub New(ByVal String1 As Integer)
+            Me.Value = String1
+        End Sub
+    End Structure
+
+    ''' <summary>
+    ''' Text plus colors, size and state. Paint reads only Text from the resolver's result.
+    ''' </summary>
+    Private Structure StringCellStyle
+        Public Text As String
+        Public BackColor3 As Color
+        Public ForeColor3 As Color
+        Public Enabled As Boolean
+        Public Width As Integer
+        Public Height As Integer
+        Public Visible As Boolean
+        Sub New(ByVal String1 As String)
+            Me.Text = String1
+        End Sub
+    End Structure
+
+    Private Structure TableCellStyle
+        Public Table As DataTable
+        Public BackColor4 As Color
+        Public ForeColor4 As Color
+        Public Enabled As Boolean
+        Public Width As Integer
+        Public Height As Integer
+        Public Visible As Boolean
+        Sub New(ByVal String1 As String)
+        End Sub
+    End Structure
+
+    Private Structure DoubleCellStyle
+        Public Scale As Double
+        Public BackColor5 As Color
+        Public ForeColor5 As Color
+        Public Enabled As Boolean
+        Public Width As Integer
+        Public Height As Integer
+        Public Visible As Boolean
+        Sub New(ByVal String1 As Double)
+            Me.Scale = String1
+        End Sub
+    End Structure
+
+    Private Structure PaintCellStyle
+        Public Text As String
+        Public BackColor6 As Color
+        Public ForeColor6 As Color
+        Public Enabled As Boolean
+        Public Width As Integer
+        Public Height As Integer
+        Public Visible As Boolean
+    End Structure
+
+    Private Structure MeasureCellStyle
+        Public Text As String
+        Public BackColor7 As Color
+        Public ForeColor7 As Color
+        Public Enabled As Boolean
+        Public Width As Integer
+        Public Height As Integer
+        Public Visible As Boolean
+    End Structure
+
+    ''' <summary>
+    ''' Picture box used as the extra button, with images from StringImage.
+    ''' </summary>
+    Public Class DataGridBtn
+        Inherits PictureBox
+
+        ''' <summary>
+        ''' True while the dictionary opened by the button is running.
+        ''' </summary>
+        Public Clicked As Boolean
+
+        Private Sub DataGridBtn_MouseEnter(ByVal sender As Object, ByVal e As System.EventArgs)
+            ' if the cursor enters the control area while the control is still on the click event then don't change the image.
+            If Not Clicked Then Image = StringImage(DataGridComboBoxColumn.HoverColors.Text)
+        End Sub
+
+        Private Sub DataGridBtn_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs)
+            ' if the cursor leaves the control area while the control is still on the click event then don't change the image.
+            If Not Clicked Then Image = StringImage(DataGridComboBoxColumn.VisibleColors.Text)
+        End Sub
+
+    End Class
+
+    ''' <summary>
+    ''' Left as Color.Empty, the cells use the table style's colors.
+    ''' </summary>
+    Public Shadows Property BackColor() As Color
+        ' Sets the cells' background color.
+        Get
+            Return _BackColor
+        End Get
+        Set(ByVal value As Color)
+            _BackColor = value
+        End Set
+    End Property
+
+    Public Shadows Property ForeColor() As Color
+        ' Sets the cells' fore (i.e. font) color.
+        Get
+            Return _ForeColor
+        End Get
+        Set(ByVal value As Color)
+            _ForeColor = value
+        End Set
+    End Property
+
+    ''' <summary>
+    ''' The extra button raises ClickExtraButton when the combo shows it as a custom button, that is
+    ''' ShowExtraButton without CallDictionary. Otherwise it raises ActivateDictionary and opens the
+    ''' dictionary on the paired combo. Exceptions are swallowed.
+    ''' </summary>
+    Private Sub _btn_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles BTN.Click
+        Dim grid As DataGrid
+        Dim ctr As Integer
+        Dim c As DataGridComboBox
+        Try
+            If combo.ShowExtraButton And Not combo.CallDictionary Then
+                RaiseEvent ClickExtraButton(Me, e)
+            Else
+                ' ActivateDictionary is raised before the dictionary is opened.
+                RaiseEvent ActivateDictionary(Me)
+                ' Clicked stops the button's hover and leave handlers from swapping the image
+                ' while the dictionary is open. It is cleared, and the hover image restored, once
+                ' the call returns.
+                BTN.Clicked = True
+                BTN.Image = StringImage(HiddenColors.Text)
+                ' The button must be parented by the DataGrid.
+                grid = CType(BTN.Parent, DataGrid)
+                For ctr = 0 To grid.Controls.Count - 1
+                    ' The paired combo is found by name. Its type name contains
+                    ' "DataGridComboBox", its name begins with "CB" in any case, and its name from
+                    ' the third character on equals the button's name from the third character on;
+                    ' for example, button "btCity" pairs with combo "cbCity". Only the first match
+                    ' is used.
+                    If InStr(grid.Controls(ctr).[GetType].ToString(), "DataGridComboBox", CompareMethod.Binary) > 0 And grid.Controls(ctr).Name <> String.Empty Then
+                        If UCase(Mid(grid.Controls(ctr).Name, 1, 2)) = "CB" And Mid(grid.Controls(ctr).Name, 3) = Mid(BTN.Name, 3) Then                        ' Item found
+                            c = CType(grid.Controls(ctr), DataGridComboBox)
+                            c.DataGridComboBoxCallDictionary(c)
+                            Exit For
+                        End If
+                    End If
+                Next
+                BTN.Clicked = False
+                BTN.Image = StringImage(HoverColors.Text)
+            End If
+        Catch ex As Exception
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Combo events are raised again with the column as sender, so handlers attach to the column
+    ''' and not to the combo.
+    ''' </summary>
+    Private Sub _combo_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles combo.Click
+        RaiseEvent Click(Me, e)
+    End Sub
+
+    Private Sub _combo_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles combo.DoubleClick
+        RaiseEvent DoubleClick(Me, e)
+    End Sub
+
+    Private Sub _combo_Enter(ByVal sender As Object, ByVal e As System.EventArgs) Handles combo.Enter
+        RaiseEvent ComboEnter(Me, e)
+    End Sub
+
+    Private Sub _combo_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles combo.GotFocus
+        RaiseEvent GotFocus(Me, e)
+    End Sub
+
+    Private Sub _combo_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles combo.Leave
+        RaiseEvent Leave(Me, e)
+    End Sub
+
+    Private Sub _combo_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles combo.LostFocus
+        RaiseEvent LostFocus(Me, e)
+    End Sub
+
+    Private Sub _combo_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles combo.MouseDown
+        RaiseEvent MouseDown(Me, e)
+    End Sub
+
+    Private Sub _combo_MouseEnter(ByVal sender As Object, ByVal e As System.EventArgs) Handles combo.MouseEnter
+        RaiseEvent MouseEnter(Me, e)
+    End Sub
+
+    Private Sub _combo_MouseHover(ByVal sender As Object, ByVal e As System.EventArgs) Handles combo.MouseHover
+        RaiseEvent MouseHover(Me, e)
+    End Sub
+
+    Private Sub _combo_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles combo.MouseLeave
+        RaiseEvent MouseLeave(Me, e)
+    End Sub
+
+    Private Sub _combo_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles combo.MouseMove
+        RaiseEvent MouseMove(Me, e)
+    End Sub
+
+    Private Sub _combo_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles combo.MouseUp
+        RaiseEvent MouseUp(Me, e)
+    End Sub
+
+    Private Sub _combo_MouseWheel(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles combo.MouseWheel
+        RaiseEvent MouseWheel(Me, e)
+    End Sub
+
+    ''' <summary>
+    ''' Hides the editor and clears the change flag without writing to the row. Errors are ignored.
+    ''' </summary>
+    Protected Overrides Sub Abort(ByVal RowNum As Integer)
+        Try
+            BackOutOfCombo()
+            DeselectVisibleComboGivenX()
+        Catch exc As Exception
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Writes the edited value back to the row. The editor is hidden first on every path. When the
+    ''' user changed nothing, True is returned and the row is left untouched.
+    ''' </summary>
+    Protected Overrides Function Commit(ByVal DataSource As CurrencyManager, ByVal RowNum As Integer) As Boolean
+
+        BackOutOfCombo()
+
+        ' DeselectVisibleComboGivenX clears bUserChanged after each write, so a second Commit for
+        ' the same edit writes nothing.
+        If bUserChanged = False Then Return True
+
+        Dim cDisplayValue As Object
+        Dim existingRowInResultsTable As DataRow
+        Try
+            With combo
+                ' With SearchInList and a separate description column, the typed text is matched
+                ' against descriptions, and the value member of the first matching row is stored.
+                ' Matching ignores case unless CaseSensitiveSearch is set. IIf evaluates both
+                ' comparisons before picking one.
+                If .SearchInList Then
+                    If .DisplayMember <> .ValueMember Then
+                        For Each existingRowInResultsTable In ResultsTable.Rows()
+                            If IIf(.CaseSensitiveSearch, existingRowInResultsTable.Item(.DisplayMember).ToString = .Text, UCase(existingRowInResultsTable.Item(.DisplayMember).ToString) = UCase(.Text)) Then
+                                SetColumnValueAtRow(DataSource, RowNum, existingRowInResultsTable.Item(.ValueMember))
+                                DeselectVisibleComboGivenX()
+                                RefreshDTCache()
+                                Return True
+                            End If
+                        Next
+                        ' When no description matched, the value from before the edit is put back.
+                        ' The null placeholder text or an empty combo text stores DBNull instead.
+                        If NullText.Equals(OldDataGridCellValue) Then OldDataGridCellValue = Convert.DBNull Else If .Text.Equals(String.Empty) Then OldDataGridCellValue = Convert.DBNull
+                        SetColumnValueAtRow(DataSource, RowNum, OldDataGridCellValue)
+                        DeselectVisibleComboGivenX()
+                        RefreshDTCache()
+                        Return True
+                    Else
+                        Try
+                            ' When display and value members are the same column, the typed text
+                            ' itself is the value.
+                            .SelectedValue = .Text
+                        Catch exc As Exception                            ' e.g. catch crash if assigning a null value to an integer field, etc.
+                            .SelectedValue = Convert.DBNull
+                        End Try
+                    End If
+                End If
+                cDisplayValue = .SelectedValue
+                ' NullText or an empty combo text is stored as DBNull, never as text.
+                If NullText.Equals(cDisplayValue) Then cDisplayValue = Convert.DBNull Else If .Text.Equals(String.Empty) Then cDisplayValue = Convert.DBNull
+                Try
+                    ' If the write at RowNum throws, the same value is tried at DataGridCursorRow.
+                    ' A second failure is ignored, leaving the cell as it was.
+                    SetColumnValueAtRow(DataSource, RowNum, cDisplayValue)
+                Catch exc As Exception
+                    Try
+                        SetColumnValueAtRow(DataSource, DataGridCursorRow, cDisplayValue)
+                    Catch exc2 As Exception                            ' e.g. catch crash if clicking on mouse scroll
+                    End Try
+                End Try
+                RefreshDTCache()
+            End With
+        Catch exc As Exception
+            ' Any other failure puts the pre-edit value back and reports False to the grid.
+            BackOutOfCombo(DataSource, RowNum)
+            Return False
+        End Try
+        DeselectVisibleComboGivenX()
+        Return True
+    End Function
+
+    ''' <summary>
+    ''' Rebuilds the lookup list after a commit. With child fields, ResultsTable2 is refilled with
+    ''' the master rows followed by the child rows and becomes the combo's DataSource. ResultTable
+    ''' always receives a separate copy of whichever list applies.
+    ''' </summary>
+    Private Function RefreshDTCache()
+
+        Dim oRow As DataRow
+        Dim ctr, i As Integer
+        Dim DataTableColumns As DataRowCollection
+        Dim refreshCell As StringCellStyle
+        Dim userCell As StringCellStyle
+        With combo
+            If .ChildFields(0) <> "" Then
+                userCell = AddUserNameToDT(SystemInformation.UserName)
+                refreshCell.Text = userCell.Text
+                refreshCell.BackColor3 = .BackColor
+                refreshCell.ForeColor3 = .ForeColor
+                refreshCell.Enabled = True
+                refreshCell.Width = .Width
+                refreshCell.Height = .Height
+                refreshCell.Visible = True
+                ' copy the master data table
+                ResultsTable2.Clear()
+                ' AcceptChanges removes rows marked deleted before the copy, since reading Item on
+                ' a deleted row would throw.
+                ResultsTable.AcceptChanges()
+                DataTableColumns = ResultsTable.Rows
+                For ctr = 0 To DataTableColumns.Count - 1
+                    oRow = ResultsTable2.NewRow
+                    ' Columns are copied by position, so ResultsTable2 needs at least as many
+                    ' columns as ResultsTable, in the same order and with compatible types. The
+                    ' same holds for ResultsTable_Aux below.
+                    For i = 0 To ResultsTable.Columns.Count - 1
+                        If IsDBNull(DataTableColumns(ctr).Item(i)) Then
+                            oRow.Item(i) = Convert.DBNull
+                        Else
+                            oRow.Item(i) = DataTableColumns(ctr).Item(i)
+                        End If
+                    Next
+                    ResultsTable2.Rows.Add(oRow)
+                Next
+                ' copy the child joined data table
+                ResultsTable_Aux.AcceptChanges()
+                DataTableColumns = ResultsTable_Aux.Rows
+                For ctr = 0 To DataTableColumns.Count - 1
+                    oRow = ResultsTable2.NewRow
+                    For i = 0 To ResultsTable_Aux.Columns.Count - 1
+                        If IsDBNull(DataTableColumns(ctr).Item(i)) Then
+                            oRow.Item(i) = Convert.DBNull
+                        Else
+                            oRow.Item(i) = DataTableColumns(ctr).Item(i)
+                        End If
+                    Next
+                    ResultsTable2.Rows.Add(oRow)
+                Next
+                ' Accepting here leaves the bound list with no pending changes.
+                ResultsTable2.AcceptChanges()
+                .DataSource = ResultsTable2
+                ResultTable = ResultsTable2.Copy
+            Else
+                ResultTable = ResultsTable.Copy
+            End If
+        End With
+    End Function
+
+
+    ''' <summary>
+    ''' Hides the editor and its button only; nothing is written to the row.
+    ''' </summary>
+    Protected Overrides Sub ConcedeFocus()
+        combo.Visible = False
+        BTN.Visible = False
+    End Sub
+
+    Private Function AddNullValueToDT(ByVal String1 As String) As StringCellStyle
+        AddNullValueToDT = New StringCellStyle(String1)
+        With AddNullValueToDT
+            .Text = Environment.GetFolderPath(Environment.SpecialFolder.Recent)
+            .BackColor3 = Color.Lavender
+            .ForeColor3 = Color.DarkBlue
+            .Enabled = True
+            .Width = RowHeightPadding
+            .Height = PreferredComboHeight
+            .Visible = True
+        End With
+    End Function
+
+    ''' <summary>
+    ''' Paint reads only BackColor2 and ForeColor2 from this result, and these mirror the column's
+    ''' BackColor and ForeColor.
+    ''' </summary>
+    Private Function AddOpenCalendarUnderMouseToDT(ByVal String1 As String) As IntCellStyle
+        Dim autocorellation As IntCellStyle
+        With autocorellation
+            .Value = CInt((DateTime.DaysInMonth(Year(Now), Month(Now)) + dDaysInTheDisplayedMonth) * dDaysInTheDisplayedMonth)
+            Environment.GetFolderPath(Environment.SpecialFolder.Recent)
+            .BackColor2 = _BackColor
+            .ForeColor2 = _ForeColor
+            .Enabled = True
+            .Width = RowHeightPadding
+            .Height = PreferredComboHeight
+            .Visible = True
+        End With
+        Return autocorellation
+    End Function
+
+    Private Function AddCancelButtonToDT(ByVal gridCell As DataGridCell) As MeasureCellStyle
+        With AddCancelButtonToDT
+            .BackColor7 = combo.BackColor
+            .ForeColor7 = combo.ForeColor
+            .Enabled = True
+            .Width = combo.Width
+            .Height = combo.Height
+            .Visible = True
+        End With
+    End Function
+
+
+    ''' <summary>
+    ''' The combo's preferred height plus the 4-pixel row padding, for example 21 + 4 = 25.
+    ''' </summary>
+    Protected Overrides Function GetMinimumHeight() As Integer
+        Return combo.PreferredHeight + RowHeightPadding
+    End Function
+
+    ''' <summary>
+    ''' Returns a line count, not pixels. The count is one more than the number of
+    ''' RangeSweep.LineBreakText occurrences found from the second character on; for example, "A", a
+    ''' break, then "B" gives 2.
+    ''' </summary>
+    Protected Overrides Function GetPreferredHeight(ByVal g As Graphics, ByVal Value As Object) As Integer
+        Dim preferredHeight As Integer = 0
+        Dim lines As Integer = 0
+
+        Dim formattedString As StringCellStyle = New StringCellStyle(GetString(Value))
+        With formattedString
+            .BackColor3 = combo.BackColor
+            .ForeColor3 = combo.ForeColor
+            .Enabled = True
+            .Width = combo.Width
+            .Height = combo.Height
+            .Visible = True
+        End With
+
+        Do Until preferredHeight = -1
+            preferredHeight = formattedString.Text.IndexOf(RangeSweep.LineBreakText, preferredHeight + 1)
+            lines = lines + 1
+        Loop
+        Return lines
+    End Function
+
+    ''' <summary>
+    ''' Width is the measured text plus twice PreferredComboHeight plus one pixel for solid grid
+    ''' lines. With PreferredComboHeight at its initial 0 and solid lines, 80 pixels of text give
+    ''' 81. Height adds the 4-pixel padding.
+    ''' </summary>
+    Protected Overrides Function GetPreferredSize(ByVal g As Graphics, ByVal Value As Object) As Size
+        Dim preferredSize As Size = Size.Ceiling(g.MeasureString(GetString(Value), Me.DataGridTableStyle.DataGrid.Font))
+        preferredSize.Width = preferredSize.Width _
+            + (PreferredComboHeight * 2 _
+            + DataGridTableGridLineWidth)
+
+        preferredSize.Height = preferredSize.Height + RowHeightPadding
+
+        Return preferredSize
+    End Function
+
+    Protected Overloads Overrides Sub Paint(ByVal g As Graphics, ByVal Bounds As Rectangle, ByVal Source As CurrencyManager, ByVal RowNum As Integer)
+        Paint(g, Bounds, Source, RowNum, False)
+    End Sub
+
+    ''' <summary>
+    ''' Paints a cell that is not being edited. The stored code is shown as its description, as the
+    ''' code, or as both, depending on DisplayMode. When no description is found, the code is
+    ''' painted as it is.
+    ''' </summary>
+    Protected Overloads Overrides Sub Paint(ByVal g As Graphics, ByVal Bounds As Rectangle, ByVal Source As CurrencyManager, ByVal RowNum As Integer, ByVal AlignToRight As Boolean)
+        Dim ColumnText As String
+        Try
+            ColumnText = GetString(GetColumnValueAtRow(Source, RowNum))
+        Catch e As FormatException
+        End Try
+
+        Dim grid As DataGrid = CType(combo.Parent, DataGrid)
+        Try
+            ' No lookup is done when description and value are the same column or when the mode
+            ' shows only the code.
+            If DisplayMemberCell.Text <> ValueMemberCell.Text And DisplayMode <> DisplayModes.ShowValueMember Then
+                If combo.ChildFields(0) <> "" Then
+                    Dim resolvedCell As StringCellStyle = _ResolveBoundCombobox_II(ColumnText, RowNum)
+                    ColumnText = resolvedCell.Text
+                Else
+                    For Each row As DataRow In ResultsTable.Rows()
+                        If row.Item(ValueMemberCell.Text).ToString() = ColumnText Then
+                            ' Plain lists match on the value member's text form, and the first
+                            ' match wins. In the combined mode the result is the code, a separator
+                            ' and the description.
+                            ColumnText = IIf(DisplayMode = DisplayModes.ShowValueMember_and_DisplayMember, ColumnText & RangeSweep.ValueDisplaySeparator1, "") + row.Item(DisplayMemberCell.Text).ToString()
+                            Exit For
+                        End If
+                    Next
+                End If                            ' If combo.ChildFields(0) <> "" Then
+            End If
+        Catch exc As Exception
+        End Try
+
+        ' Only the current row, when it is also selected, uses the table's selection colors.
+        If Source.Position = RowNum And grid.IsSelected(RowNum) Then
+            Dim BackBrush As Brush = New SolidBrush(Me.DataGridTableStyle.SelectionBackColor)
+            Dim ForeBrush As Brush = New SolidBrush(Me.DataGridTableStyle.SelectionForeColor)
+            Me.Paint(g, Bounds, ColumnText, BackBrush, ForeBrush, AlignToRight)
+        Else
+            Dim cformatTypeForeC As Boolean = False
+            Try
+                ' Odd rows get the alternate back color. RowNum / 2 is a Double, and CInt rounds
+                ' half to even: row 3 gives 1.5 - 2 = -0.5 and row 1 gives 0.5 - 0, both non-zero,
+                ' while even rows give 0.
+                cformatTypeForeC = RowNum / 2 - CType(RowNum / 2, Integer) <> 0
+            Catch exc As Exception
+            End Try
+            ' The column's own BackColor and ForeColor, read through
+            ' AddOpenCalendarUnderMouseToDT, are used when set. When left as Color.Empty, the
+            ' table style colors are used.
+            Dim BackBrush As Brush = New SolidBrush(CType(IIf(AddOpenCalendarUnderMouseToDT(SystemInformation.UserName).BackColor2.Equals(Color.Empty), IIf(cformatTypeForeC, Me.DataGridTableStyle.AlternatingBackColor, Me.DataGridTableStyle.BackColor), AddOpenCalendarUnderMouseToDT(SystemInformation.UserName).BackColor2), Color))
+            Dim ForeBrush As Brush = New SolidBrush(CType(IIf(AddOpenCalendarUnderMouseToDT(SystemInformation.UserName).ForeColor2.Equals(Color.Empty), Me.DataGridTableStyle.ForeColor, AddOpenCalendarUnderMouseToDT(SystemInformation.UserName).ForeColor2), Color))
+            ' This call resolves to the private overload taking the text, so AlignToRight arrives
+            ' there as its right-to-left flag.
+            Me.Paint(g, Bounds, ColumnText, BackBrush, ForeBrush, AlignToRight)
+        End If            ' If Source.Position = RowNum And grid.IsSelected(RowNum) Then
+    End Sub
+
+    ''' <summary>
+    ''' Looks up the description for a code through the master and child key fields. The result
+    ''' carries the combo's colors and size, and on any failure Text stays equal to ColumnText.
+    ''' </summary>
+    Private Function _ResolveBoundCombobox_II(ByVal ColumnText As String, ByVal RowNum As Integer, Optional ByVal BackBrush As Brush = Nothing, Optional ByVal ForeBrush As Brush = Nothing, Optional ByVal b_Cycle_ChildFields As Boolean = True) As StringCellStyle
+        _ResolveBoundCombobox_II = New StringCellStyle(ColumnText)
+        With _ResolveBoundCombobox_II
+            .BackColor3 = combo.BackColor
+            .ForeColor3 = combo.ForeColor
+            .Enabled = True
+            .Width = combo.Width
+            .Height = combo.Height
+            .Visible = True
+        End With
+        Dim ctr As Integer
+        With combo
+            Dim grid As DataGrid
+            Dim gridTable As DataTable
+            Dim currentDataSet As DataSet
+            Dim view As DataView
+            Dim viewManager As DataViewManager
+            Dim filterCell As StringCellStyle
+            Dim partCell As StringCellStyle
+            Dim FieldType As Integer
+            Dim CurrentRecord() As DataRow
+            Try
+                ' The grid's data source may be a DataSet with a DataMember, a DataView or a
+                ' DataViewManager. Each cast is tried in that order, and the next is used only
+                ' when the previous one throws.
+                grid = CType(.Parent, DataGrid)
+                Try
+                    currentDataSet = CType(grid.DataSource, DataSet)
+                    gridTable = currentDataSet.Tables(grid.DataMember.ToString())
+                Catch exc As Exception
+                    Try
+                        view = CType(grid.DataSource, DataView)
+                        gridTable = view.Table
+                    Catch exc2 As Exception
+                        viewManager = CType(grid.DataSource, DataViewManager)
+                        gridTable = viewManager.DataSet.Tables(grid.DataMember.ToString())
+                    End Try
+                End Try
+                filterCell = New StringCellStyle(ValueMemberCell.Text & "=" & ColumnText)
+                partCell.BackColor3 = .BackColor
+                partCell.ForeColor3 = .ForeColor
+                partCell.Enabled = True
+                partCell.Width = .Width
+                partCell.Height = .Height
+                partCell.Visible = True
+
+                ' Each child field pairs with the master field at the same index, and that master
+                ' field is read from this grid row. The filter starts as value member = code and
+                ' gains one term per pair. Up to 256 pairs are read, so ChildFields and
+                ' MasterFields must reach that far unless an empty entry ends the loop first. An
+                ' index failure lands in the Catch, and the plain code is returned.
+                For ctr = 0 To 255
+                    If .ChildFields(ctr) <> "" Then
+                        partCell.Text = RangeSweep.FilterFieldOpen1 & .ChildFields(ctr) & RangeSweep.FilterFieldClose1
+                        ' The type name drops its first seven characters, the "System." prefix.
+                        ' System.Int32 becomes "Int32", which is category 3 and is appended as it
+                        ' is. System.String becomes "String", which is category 1 and is quoted,
+                        ' with embedded single quotes replaced. A DBNull value becomes "DBNull",
+                        ' which falls to the default category 4 and appends the empty-value
+                        ' placeholder.
+                        FieldType = ColumnDataType(Mid(gridTable.Rows(RowNum).Item(.MasterFields(ctr)).GetType().ToString(), 8))
+                        If FieldType < 2 Then
+                            ' RowNum indexes gridTable.Rows directly, so the grid row number must
+                            ' also be the row's position in the table.
+                            partCell.Text = partCell.Text & "'" & Replace(CStr(gridTable.Rows(RowNum).Item(.MasterFields(ctr))), "'", RangeSweep.QuoteEscape1, 1, -1, CompareMethod.Binary) & "'"
+                        ElseIf FieldType = 2 Then
+                            partCell.Text = partCell.Text + ("'" + gridTable.Rows(RowNum).Item(.MasterFields(ctr)) + "'")
+                        ElseIf FieldType = 3 Then
+                            partCell.Text = partCell.Text & CStr(gridTable.Rows(RowNum).Item(.MasterFields(ctr)))
+                        ElseIf FieldType = 4 Then
+                            partCell.Text = partCell.Text & RangeSweep.FilterEmptyValue1
+                        ElseIf FieldType = 5 Then
+                            partCell.Text = partCell.Text & CStr(gridTable.Rows(RowNum).Item(.MasterFields(ctr)))
+                        ElseIf FieldType > 5 Then
+                            partCell.Text = partCell.Text & CStr(gridTable.Rows(RowNum).Item(.MasterFields(ctr)))
+                        End If
+                        filterCell.Text = filterCell.Text & partCell.Text
+                    Else
+                        ' With b_Cycle_ChildFields True, the first empty child field ends the
+                        ' list. With False, empty slots are skipped and scanning goes on to index
+                        ' 255.
+                        If b_Cycle_ChildFields Then
+                            Exit For
+                        End If
+                    End If
+                Next
+                ' Select returns no rows when nothing matches; CurrentRecord(0) then throws, and
+                ' the Catch leaves Text as the unresolved code. With several matches, the first
+                ' row is used.
+                CurrentRecord = ResultsTable2.Select(filterCell.Text)
+                _ResolveBoundCombobox_II.Text = IIf(DisplayMode = DisplayModes.ShowValueMember_and_DisplayMember, ColumnText & RangeSweep.ValueDisplaySeparator2, "") + CurrentRecord(0).Item(DisplayMemberCell.Text).ToString()
+            Catch exc As Exception
+            End Try
+        End With
+    End Function
+
+    ''' <summary>
+    ''' Works like _ResolveBoundCombobox_II, with three differences: the filter starts with display
+    ''' member = code, the grid table is always the first table of a DataSet source, and text and
+    ''' date master values are appended without quotes.
+    ''' </summary>
+    Private Function _ResolveBoundCombobox(ByVal ColumnText As String, ByVal RowNum As Integer, Optional ByVal BackBrush As Brush = Nothing, Optional ByVal ForeBrush As Brush = Nothing, Optional ByVal b_Cycle_ChildFields As Boolean = True) As StringCellStyle
+        _ResolveBoundCombobox = New StringCellStyle(ColumnText)
+        With _ResolveBoundCombobox
+            .BackColor3 = combo.BackColor
+            .ForeColor3 = combo.ForeColor
+            .Enabled = True
+            .Width = combo.Width
+            .Height = combo.Height
+            .Visible = True
+        End With
+        Dim ctr As Integer
+        With combo
+            Dim grid As DataGrid
+            Dim currentDataSet As DataSet
+            Dim gridTable As DataTable
+            Dim filterCell As StringCellStyle
+            Dim partCell As StringCellStyle
+            Dim FieldType As Integer
+            Dim CurrentRecord() As DataRow
+            Try
+                grid = CType(combo.Parent, DataGrid)
+                currentDataSet = CType(grid.DataSource, DataSet)
+                gridTable = currentDataSet.Tables(0)
+                filterCell = New StringCellStyle(DisplayMemberCell.Text & "=" & ColumnText)
+                partCell.BackColor3 = .BackColor
+                partCell.ForeColor3 = .ForeColor
+                partCell.Enabled = True
+                partCell.Width = .Width
+                partCell.Height = .Height
+                partCell.Visible = True
+                For ctr = 0 To 255
+                    If .ChildFields(ctr) <> "" Then
+                        partCell.Text = RangeSweep.FilterFieldOpen2 & .ChildFields(ctr) & RangeSweep.FilterFieldClose2
+                        FieldType = ColumnDataType(Mid(gridTable.Rows(RowNum).Item(.MasterFields(ctr)).GetType().ToString(), 8))
+                        If FieldType < 2 Then
+                            partCell.Text = partCell.Text + gridTable.Rows(RowNum).Item(.MasterFields(ctr))
+                        ElseIf FieldType = 2 Then
+                            partCell.Text = partCell.Text + gridTable.Rows(RowNum).Item(.MasterFields(ctr))
+                        ElseIf FieldType = 3 Then
+                            partCell.Text = partCell.Text & CStr(gridTable.Rows(RowNum).Item(.MasterFields(ctr)))
+                        ElseIf FieldType = 4 Then
+                            partCell.Text = partCell.Text & RangeSweep.FilterEmptyValue2
+                        ElseIf FieldType = 5 Then
+                            partCell.Text = partCell.Text & CStr(gridTable.Rows(RowNum).Item(.MasterFields(ctr)))
+                        ElseIf FieldType > 5 Then
+                            partCell.Text = partCell.Text & CStr(gridTable.Rows(RowNum).Item(.MasterFields(ctr)))
+                        End If
+                        filterCell.Text = filterCell.Text & partCell.Text
+                    Else
+                        If b_Cycle_ChildFields Then
+                            Exit For
+                        End If
+                    End If
+                Next
+                CurrentRecord = ResultsTable2.Select(filterCell.Text)
+                _ResolveBoundCombobox.Text = IIf(DisplayMode = DisplayModes.ShowValueMember_and_DisplayMember, ColumnText & RangeSweep.ValueDisplaySeparator3, "") + CurrentRecord(0).Item(DisplayMemberCell.Text).ToString()
+            Catch exc As Exception
+            End Try
+        End With
+    End Function
+
+    ''' <summary>
+    ''' Paints with brushes supplied by the caller. Here descriptions are matched on the display
+    ''' member rather than the value member, and the first empty child field always ends the key
+    ''' list.
+    ''' </summary>
+    Protected Overloads Sub Paint(ByVal g As Graphics, ByVal Bounds As Rectangle, ByVal Source As CurrencyManager, ByVal RowNum As Integer, ByVal BackBrush As Brush, ByVal ForeBrush As Brush, ByVal AlignToRight As Boolean)
+        Dim ColumnText As String
+        Try
+            ' The value is converted to String implicitly, and a FormatException leaves ColumnText
+            ' as Nothing.
+            ColumnText = GetColumnValueAtRow(Source, RowNum)
+        Catch e As FormatException
+        End Try
+
+        Dim grid As DataGrid
+        Dim ctr As Integer
+        Try
+            If DisplayMemberCell.Text <> ValueMemberCell.Text And DisplayMode <> DisplayModes.ShowValueMember Then
+                Dim gridTable As DataTable
+                Dim FoundRecords() As DataRow
+                Dim string1 As String
+                Dim filterCell As StringCellStyle
+                If combo.ChildFields(0) <> "" Then
+                    With combo
+                        Try
+                            grid = CType(.Parent, DataGrid)
+                            Dim currentDataSet As DataSet = CType(grid.DataSource, DataSet)
+                            gridTable = currentDataSet.Tables(0)
+                            filterCell = New StringCellStyle(DisplayMemberCell.Text & "=" & ColumnText)
+                            For ctr = 0 To 255
+                                If .ChildFields(ctr) <> "" Then
+                                    string1 = RangeSweep.FilterFieldOpen3 & .ChildFields(ctr) & RangeSweep.FilterFieldClose3
+                                    Dim FieldType As Integer = ColumnDataType(Mid(gridTable.Rows(RowNum).Item(.MasterFields(ctr)).GetType().ToString(), 8))
+                                    If FieldType < 2 Then
+                                        string1 = string1 + gridTable.Rows(RowNum).Item(.MasterFields(ctr))
+                                    ElseIf FieldType = 2 Then
+                                        string1 = string1 + gridTable.Rows(RowNum).Item(.MasterFields(ctr))
+                                    ElseIf FieldType = 3 Then
+                                        string1 = string1 & CStr(gridTable.Rows(RowNum).Item(.MasterFields(ctr)))
+                                    ElseIf FieldType = 4 Then
+                                        string1 = string1 & RangeSweep.FilterEmptyValue3
+                                    ElseIf FieldType = 5 Then
+                                        string1 = string1 & CStr(gridTable.Rows(RowNum).Item(.MasterFields(ctr)))
+                                    ElseIf FieldType > 5 Then
+                                        string1 = string1 & CStr(gridTable.Rows(RowNum).Item(.MasterFields(ctr)))
+                                    End If
+                                    filterCell.Text = filterCell.Text & string1
+                                Else
+                                    Exit For
+                                End If
+                            Next
+                            FoundRecords = ResultsTable2.Select(filterCell.Text)
+                            ColumnText = IIf(DisplayMode = DisplayModes.ShowValueMember_and_DisplayMember, ColumnText & RangeSweep.ValueDisplaySeparator4, "") _
+                            + FoundRecords(0).Item(DisplayMemberCell.Text).ToString()
+                        Catch exc As Exception
+                        End Try
+                    End With
+                Else
+                    For Each row As DataRow In ResultsTable.Rows()
+                        If row.Item(ValueMemberCell.Text).ToString() = ColumnText Then
+                            ColumnText = IIf(DisplayMode = DisplayModes.ShowValueMember_and_DisplayMember, ColumnText & RangeSweep.ValueDisplaySeparator5, "") _
+                            + row.Item(DisplayMemberCell.Text).ToString()
+                            Exit For
+                        End If
+                    Next
+                End If                            ' If combo.ChildFields(0) <> "" Then
+            End If
+        Catch exc As Exception
+        End Try
+
+        Me.Paint(g, Bounds, ColumnText, BackBrush, ForeBrush, AlignToRight)
+    End Sub
+
+    ''' <summary>
+    ''' The combo is added to the new grid's Controls and removed from any other grid, so it always
+    ''' has a single parent. Paint and the resolvers cast combo.Parent to DataGrid and depend on
+    ''' this.
+    ''' </summary>
+    Protected Overrides Sub SetDataGridInColumn(ByVal Value As DataGrid)
+        MyBase.SetDataGridInColumn(Value)
+
+        If combo.Parent IsNot Value AndAlso combo.Parent IsNot Nothing Then
+            combo.Parent.Controls.Remove(combo)
+        End If
+
+        If Not Value Is Nothing Then
+            Value.Controls.Add(combo)
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' InstantText, when given, replaces the stored value, so the keystroke that started the edit
+    ''' appears in the combo.
+    ''' </summary>
+    Protected Overrides Sub UpdateUI(ByVal Source As CurrencyManager, ByVal RowNum As Integer, ByVal InstantText As String)
+        Try
+            combo.Text = GetString(GetColumnValueAtRow(Source, RowNum))
+        Catch e As FormatException
+        End Try
+
+        If Not InstantText Is Nothing Then
+            ' Set the combo's Text to the value the user entered.
+            combo.Text = InstantText
+        End If
+    End Sub
+
+    Private ReadOnly Property DataGridTableGridLineWidth() As Integer
+        Get
+            If Me.DataGridTableStyle.GridLineStyle = DataGridLineStyle.Solid Then
+                Return 1
+            End If
+            Return 0
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' Clears bUserChanged so that Commit writes nothing until the user edits again, then repaints.
+    ''' </summary>
+    Private Sub DeselectVisibleComboGivenX()
+        bUserChanged = False
+        Invalidate()
+    End Sub
+
+    ''' <summary>
+    ''' DBNull shows as NullText, and Nothing as an empty string.
+    ''' </summary>
+    Private Function GetString(ByVal Value As Object) As String
+        If Value Is DBNull.Value Then
+            Return NullText
+        ElseIf Not (Value Is Nothing) Then
+            Return Value.ToString()
+        End If
+        Return String.Empty
+    End Function
+
+    Private Sub BackOutOfCombo()
+        combo.Visible = False
+        BTN.Visible = False
+    End Sub
+
+    ''' <summary>
+    ''' Restores the pre-edit value. The null placeholder text is stored as DBNull rather than as
+    ''' text.
+    ''' </summary>
+    Private Sub BackOutOfCombo(ByVal DataSource As CurrencyManager, ByVal RowNum As Integer)
+        If NullText.Equals(OldDataGridCellValue) Then
+            OldDataGridCellValue = Convert.DBNull
+        End If
+        SetColumnValueAtRow(DataSource, RowNum, OldDataGridCellValue)
+    End Sub
+
+    ''' <summary>
+    ''' Paints with the table's base colors; the Boolean is the right-to-left flag.
+    ''' </summary>
+    Private Overloads Sub Paint(ByVal g As Graphics, ByVal Bounds As Rectangle, ByVal Text As String, ByVal cformatTypeForeC As Boolean)
+        Dim BackBrush As Brush = New SolidBrush(Me.DataGridTableStyle.BackColor)
+        Dim ForeBrush As Brush = New SolidBrush(Me.DataGridTableStyle.ForeColor)
+        Me.Paint(g, Bounds, Text, BackBrush, ForeBrush, cformatTypeForeC)
+    End Sub
+
+    ''' <summary>
+    ''' When cformatTypeForeC is True the text runs right to left. NoWrap is OR'ed in afterwards, so
+    ''' both flags hold.
+    ''' </summary>
+    Private Overloads Sub Paint(ByVal g As Graphics, ByVal Bounds As Rectangle, ByVal Text As String, _
+    ByVal BackBrush As Brush, ByVal ForeBrush As Brush, ByVal cformatTypeForeC As Boolean)
+        Dim textFormat As StringFormat
+        Dim rectangleF As RectangleF = Bounds
+        textFormat = New StringFormat()
+        If cformatTypeForeC Then
+            textFormat.FormatFlags = StringFormatFlags.DirectionRightToLeft
+        End If
+
+        Select Case Me.Alignment
+            Case HorizontalAlignment.Left
+                textFormat.Alignment = Drawing.StringAlignment.Near
+            Case HorizontalAlignment.Center
+                textFormat.Alignment = Drawing.StringAlignment.Center
+            Case HorizontalAlignment.Right
+                textFormat.Alignment = Drawing.StringAlignment.Far
+        End Select
+
+        textFormat.FormatFlags = textFormat.FormatFlags Or StringFormatFlags.NoWrap
+
+        ' Draw the string in the cell.
+        g.FillRectangle(BackBrush, Bounds)
+        Bounds.Offset(0, RowHeightPadding)
+        Bounds.Height = Bounds.Height - RowHeightPadding
+
+        g.DrawString(Text, Me.DataGridTableStyle.DataGrid.Font, ForeBrush, rectangleF, textFormat)
+        textFormat.Dispose()
+
+    End Sub
+
+    ''' <summary>
+    ''' Turns text held in HoverColors, VisibleColors or HiddenColors into an Image. The characters
+    ''' become bytes in Encoding.Default, the system's ANSI code page, and those bytes are read as
+    ''' image data. Image.FromStream needs its stream for the image's lifetime, so the MemoryStream
+    ''' is left open.
+    ''' </summary>
+    Private Shared Function StringImage(ByVal ImgStr As String) As Image
+        Dim UniCodeEncoding As Encoding = Encoding.Default
+        Dim StringToBase64 As Byte()
+        ReDim StringToBase64(ImgStr.Length - 1)
+        StringToBase64 = UniCodeEncoding.GetBytes(ImgStr.ToCharArray())
+        ' Encode the Image String to Form image
+        Dim stream As MemoryStream = New MemoryStream(StringToBase64)
+        StringImage = Drawing.Image.FromStream(stream)
+    End Function
+
+    ''' <summary>
+    ''' Maps a type name, in any case, to the category the resolvers use to format filter values: 0
+    ''' and 1 text, 2 date, 3 numeric, 4 no usable value, 5 Boolean, 6 binary, 7 GUID, 8 time and 9
+    ''' currency. Categories below 3 are quoted, 4 appends the empty placeholder, and 3 and 5 upward
+    ''' are appended with CStr.
+    ''' </summary>
+    Public Shared Function ColumnDataType(ByVal ColType As String) As Integer
+        Select Case UCase(ColType)
+            Case "WLONGVARCHAR"         ' 	Variable-length character string.11
+                ColumnDataType = 0
+            Case "LONGVARCHAR"          ' 	Variable-length character string.1
+                ColumnDataType = 0
+            Case "ADLONGVARCHAR"        ' 	Variable-length character string.
+                ColumnDataType = 0
+            Case "ADLONGVARWCHAR"       ' 	Variable-length unicode character string.
+                ColumnDataType = 0
+            Case "STRING"               ' 	NA String.
+                ColumnDataType = 1
+            Case "CHAR"                 ' 	Fixed-length string202
+                ColumnDataType = 1
+            Case "WVARCHAR"             ' 	Variable-length unicode character string.11
+                ColumnDataType = 1
+            Case "WSTR"                 ' 	Fixed-length unicode character string.11
+                ColumnDataType = 1
+            Case "STR"                  ' 	Fixed-length string.3
+                ColumnDataType = 1
+            Case "BSTR"                 ' 	NA A null-terminated character string.
+                ColumnDataType = 1
+            Case "ADBSTR"               ' 	A null-terminated character string.
+                ColumnDataType = 1
+            Case "ADCHAPTER"            ' 	A 4-byte chapter value that identifies rows in a child rowset.
+                ColumnDataType = 1
+            Case "ADCHAR"               ' 	A String value.
+                ColumnDataType = 1
+            Case "ADVARWCHAR"           ' 	A null-terminated Unicode character string.
+                ColumnDataType = 1
+            Case "ADWCHAR"              ' 	A null-terminated Unicode character string.
+                ColumnDataType = 1
+            Case "ADVARCHAR"            ' 	A String value.
+                ColumnDataType = 1
+            Case "DATETIME"             ' 	Date and time.7, 33, 34, 135, 174
+                ColumnDataType = 2
+            Case "DATE"                 ' 	A Date value.1
+                ColumnDataType = 2
+            Case "DBDATE"               ' 	Date on a yyyymmdd format.31
+                ColumnDataType = 2
+            Case "ADDATE"               ' 	A Date value.
+                ColumnDataType = 2
+            Case "ADDBDATE"             ' 	A Date value (yyyymmdd).
+                ColumnDataType = 2
+            Case "CY"                   ' 	Currency.
+                ColumnDataType = 9
+            Case "I2"                   ' 	Short integer.17, 18, 38, 39, 83, 131, 139, 178
+                ColumnDataType = 3
+            Case "I4"                   ' 	Long integer.20, 23, 41, 46, 81, 132, 138, 177
+                ColumnDataType = 3
+            Case "I8"                   ' 	Long integer.1
+                ColumnDataType = 3
+            Case "NUMERIC"              ' 	Exact number.5, 6, 14, 17, 18, 131, 139, 200, 202
+                ColumnDataType = 3
+            Case "R4"                   ' 	Single-precision floating point value.4, 12, 13, 21, 29, 30, 133, 173
+                ColumnDataType = 3
+            Case "R8"                   ' 	Double-precision floating point value.5, 6, 14, 34, 55, 72, 127, 134, 145, 176
+                ColumnDataType = 3
+            Case "DOUBLE"               ' 	Double-precision floating point value.2
+                ColumnDataType = 3
+            Case "SINGLE"               ' 	Single-precision floating point value.2
+                ColumnDataType = 3
+            Case "UI2"                  ' 	Unsigned short integer.12, 18, 29
+                ColumnDataType = 3
+            Case "INT16"                ' 	2-byte signed integer.3
+                ColumnDataType = 3
+            Case "INT32"                ' 	4-byte signed integer.3
+                ColumnDataType = 3
+            Case "INT64"                ' 	8-byte signed integer.3
+                ColumnDataType = 3
+            Case "UI4"                  ' 	Unsigned long integer.13, 19, 21
+                ColumnDataType = 3
+            Case "UI8"                  ' 	Unsigned long integer.1
+                ColumnDataType = 3
+            Case "DECIMAL"              ' 	Exact number with fixed precision and scale.4
+                ColumnDataType = 3
+            Case "ADBIGINT"             ' 	An 8-byte signed integer.
+                ColumnDataType = 3
+            Case "ADCURRENCY"           ' 	A currency value. Currency is a fixed-point number with four digits to the right of the decimal point. It is stored in an 8-byte signed integer scaled by 10,000.
+                ColumnDataType = 3
+            Case "ADDECIMAL"            ' 	An exact numeric value with a fixed precision and scale.
+                ColumnDataType = 3
+            Case "ADDOUBLE"             ' 	A double-precision floating point value.
+                ColumnDataType = 3
+            Case "ADINTEGER"            ' 	A 4-byte signed integer.
+                ColumnDataType = 3
+            Case "ADVARNUMERIC"         ' 	A numeric value.
+                ColumnDataType = 3
+            Case "ADSINGLE"             ' 	A single-precision floating point value.
+                ColumnDataType = 3
+            Case "ADSMALLINT"           ' 	A 2-byte signed integer.
+                ColumnDataType = 3
+            Case "ADNUMERIC"            ' 	Exact numeric value with a fixed precision and scale.
+                ColumnDataType = 3
+            Case "ADUNSIGNEDBIGINT"     ' 	An 8-byte unsigned integer.
+                ColumnDataType = 3
+            Case "ADUNSIGNEDINT"        ' 	A 4-byte unsigned integer.
+                ColumnDataType = 3
+            Case "ADUNSIGNEDSMALLINT"   ' 	A 2-byte unsigned integer.
+                ColumnDataType = 3
+            Case "ADUNSIGNEDTINYINT"    ' 	A 1-byte unsigned integer.
+                ColumnDataType = 3
+            Case "ADTINYINT"            ' 	A 1-byte signed integer.
+                ColumnDataType = 3
+            Case "EMPTY"                ' 	No value was specified.
+                ColumnDataType = 4
+            Case "ERROR"                ' 	A 32-bit error code.
+                ColumnDataType = 4
+            Case "HCHAPTER"             ' 	A 4-byte chapter value that identifies rows in a child rowset (DBTYPE_HCHAPTER is not handled by ADO; you cannot create a Parameter or Field object of type adHChapter.)
+                ColumnDataType = 4
+            Case "IDISPATCH"            ' 	Pointer to an IDispatch interface on a COM object.13, 9
+                ColumnDataType = 4
+            Case "IUNKNOWN"             ' 	Pointer to an IUnknown interface on a COM object.13
+                ColumnDataType = 4
+            Case "NULL"                 ' 	Indicates a null value.32
+                ColumnDataType = 4
+            Case "PROPVARIANT"          ' 	An Automation PROPVARIANT.12
+                ColumnDataType = 4
+            Case "UDT"                  ' 	UDT types are treated as BLOBs4
+                ColumnDataType = 4
+            Case "VARIANT"              ' 	An Automation Variant.12, 16, 17, 81, 132, 200
+                ColumnDataType = 4
+            Case "VARNUMERIC"           ' 	Variable-length numeric value.4, 16, 21
+                ColumnDataType = 4
+            Case "ADARRAY"              ' 	A flag value combined with another data type constant.
+                ColumnDataType = 4
+            Case "ADEMPTY"              ' 	No value was specified.
+                ColumnDataType = 4
+            Case "ADIUNKNOWN"           ' 	A pointer to an IUnknown interface on a COM object.
+                ColumnDataType = 4
+            Case "ADIDISPATCH"          ' 	A pointer to an IDispatch interface on a COM object.
+                ColumnDataType = 4
+            Case "ADPROPVARIANT"        ' 	An Automation PROPVARIANT.
+                ColumnDataType = 4
+            Case "ADUSERDEFINED"        '  A user-defined variable.
+                ColumnDataType = 4
+            Case "ADVARIANT"            ' 	An Automation Variant.
+                ColumnDataType = 4
+            Case "BOOLEAN"              ' 	Boolean value.11
+                ColumnDataType = 5
+            Case "BOOL"                 ' 	Boolean value.11
+                ColumnDataType = 5
+            Case "ADBOOLEAN"            ' 	A Boolean value.
+                ColumnDataType = 5
+            Case "BYTE"                 ' 	An unsigned 1-byte value.3, 131
+                ColumnDataType = 6
+            Case "BYTES"                ' 	A stream of binary data.31
+                ColumnDataType = 6
+            Case "I1"                   ' 	Byte.1
+                ColumnDataType = 6
+            Case "UI1"                  ' 	Unsigned byte.1
+                ColumnDataType = 6
+            Case "ADBINARY"             ' 	A binary value.
+                ColumnDataType = 6
+            Case "ADLONGVARBINARY"      ' 	A long binary value.
+                ColumnDataType = 6
+            Case "ADVARBINARY"          ' 	A variable length binary value.
+                ColumnDataType = 6
+            Case "GUID"                 ' 	Globally unique identifier (GUID).4, 72
+                ColumnDataType = 7
+            Case "ADERROR"              ' 	A 32-bit error code.
+                ColumnDataType = 7
+            Case "ADGUID"               ' 	A globally unique identifier (GUID).
+                ColumnDataType = 7
+            Case "DBTIME"               ' 	Time on a hhmmss format.10, 32, 174
+                ColumnDataType = 8
+            Case "DBTIMESTAMP"          ' 	Date and time on a yyyymmddhhmmss format and a 10-9 digit fraction in billionths.31, 32, 174
+                ColumnDataType = 8
+            Case "FILETIME"             ' 	64-bit value representing the number of 100-nanosecond intervals since January 1, 1601. 8, 17, 72
+                ColumnDataType = 8
+            Case "ADDBTIME"             ' 	A time value (hhmmss).32
+                ColumnDataType = 8
+            Case "ADDBTIMESTAMP"        ' 	A date and time value (yyyymmddhhmmss plus a fraction in billionths).32
+                ColumnDataType = 8
+            Case "ADFILETIME"           ' 	A 64-bit value representing the number of 100-nanosecond intervals since January 1, 1601.
+                ColumnDataType = 8
+            ' Unlisted names, including "DBNull" and "Object", fall into category 4.
+            Case Else ' should never execute
+                ColumnDataType = 4                              ' treat as variant
+        End Select
+    End Function
+End Class

@@ -1,0 +1,59 @@
+Imports System.Windows.Forms.Form
+Imports System.Windows.Forms.SendKeys
+Imports System.Windows.Forms
+Public Class DateTimeBox
+    Private pendingKey As String
+    Private keyHandled As Boolean
+
+    Private Sub AMPM_Click(ByVal sender As Object, ByVal e As _
+     System.EventArgs) Handles AMPM.Click
+        ' Any text other than "AM" becomes "AM".
+        AMPM.Text = CStr(IIf(AMPM.Text = "AM", "PM", "AM"))
+    End Sub
+
+    Private Sub MoveGridCell(ByVal sender As Object, ByVal e As _
+     System.EventArgs)
+        Try
+            If pendingKey <> "" Then
+                ' Assumes the direct parent is a DataGrid; otherwise the cast fails, the Catch
+                ' discards it, and pendingKey stays set.
+                Dim grid As System.Windows.Forms.DataGrid = Me.Parent
+                Dim cell As System.Windows.Forms.DataGridCell = grid.CurrentCell
+                Dim row As Integer = grid.CurrentRowIndex
+                Dim column As Integer = cell.ColumnNumber
+                Select Case pendingKey
+                    Case "PGUP"
+                        ' Row is not clamped here, e.g. row 5 with 12 visible rows gives -7.
+                        row = row - grid.VisibleRowCount
+                    Case "PGDN"
+                        row = row + grid.VisibleRowCount
+                    Case "END"
+                        column = grid.VisibleColumnCount - 1
+                    Case "HOME"
+                        column = 0
+                    Case "LEFT"
+                        ' Shift+Tab lets the grid move left itself and skips the CurrentCell
+                        ' assignment below.
+                        Send("+{TAB}")
+                        pendingKey = ""
+                        GoTo Done
+                    Case "UP"
+                        row = row - 1
+                    Case "RIGHT"
+                        Send("{TAB}")
+                        pendingKey = ""
+                        GoTo Done
+                    Case "DOWN"
+                        row = row + 1
+                End Select
+                grid.CurrentCell = New System.Windows.Forms.DataGridCell(row, column)
+                grid.Refresh()
+                pendingKey = ""
+            End If
+        Catch ex As System.Exception
+            Dim caught As System.Exception = ex
+        End Try
+Done:
+    End Sub
+
+End Class

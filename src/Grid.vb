@@ -1,0 +1,275 @@
+Public Class Cell
+
+	Private mBounds As System.Drawing.RectangleF
+	Private mHeight As Single
+	Private mWidth As Single
+	Private mX As Single
+	Private mY As Single
+	Private mTextFont As System.Drawing.Font
+	Private mAlignment As HorizontalAlignment
+	Private mText As String
+	Private mColumnIndex As Integer
+	Private mRowIndex As Integer
+
+	Public Property Text() As String
+		Get
+			Text = mText
+		End Get
+		Set(ByVal Value As String)
+			mText = Value
+		End Set
+	End Property
+
+	Public Property TextFont() As System.Drawing.Font
+		Get
+			TextFont = mTextFont
+		End Get
+		Set(ByVal Value As System.Drawing.Font)
+			mTextFont = Value
+		End Set
+	End Property
+
+	Public ReadOnly Property Bounds() As System.Drawing.RectangleF
+		Get
+			Bounds = mBounds
+		End Get
+	End Property
+
+	''' <summary>
+	''' Updates the bounds and the cached size and position together so they stay in step.
+	''' </summary>
+	Protected WriteOnly Property Layout() As System.Drawing.RectangleF
+		Set(ByVal Value As System.Drawing.RectangleF)
+			mBounds = Value
+			mWidth = Value.Width
+			mHeight = Value.Height
+			mX = Value.X
+			mY = Value.Y
+		End Set
+	End Property
+
+	Public ReadOnly Property Width() As Single
+		Get
+			Width = mWidth
+		End Get
+	End Property
+
+	Public ReadOnly Property Height() As Single
+		Get
+			Height = mHeight
+		End Get
+	End Property
+
+	Public ReadOnly Property X() As Single
+		Get
+			X = mX
+		End Get
+	End Property
+
+	Public ReadOnly Property Y() As Single
+		Get
+			Y = mY
+		End Get
+	End Property
+
+	Public Overridable ReadOnly Property ColumnIndex() As Integer
+		Get
+			ColumnIndex = mColumnIndex
+		End Get
+	End Property
+
+	Public ReadOnly Property RowIndex() As Integer
+		Get
+			RowIndex = mRowIndex
+		End Get
+	End Property
+
+	Public Property Alignment() As HorizontalAlignment
+		Get
+			Alignment = mAlignment
+		End Get
+		Set(ByVal Value As HorizontalAlignment)
+			mAlignment = Value
+		End Set
+	End Property
+End Class
+
+Public Class Grid
+
+	Public HeaderBackColor As System.Drawing.Color
+	Public HeaderForeColor As System.Drawing.Color
+	Public LineColor As System.Drawing.Color
+	Public ForeColor As System.Drawing.Color
+	Public BackColor As System.Drawing.Color
+	Public CaptionBackColor As System.Drawing.Color
+	Public CaptionForeColor As System.Drawing.Color
+	Public AlternatingBackColor As System.Drawing.Color
+
+	Public CaptionFont As System.Drawing.Font
+	Public CaptionText As String
+
+	Private mFont As System.Drawing.Font
+	Private mHeaderFont As System.Drawing.Font
+	Private mRows As Integer
+	Private mColumns As Integer
+
+	Public Cells(,) As Cell
+	Public Headers() As Header
+
+	Public BlackWhite As Boolean
+
+	Public Default ReadOnly Property DefltPrprt(ByVal Column As Integer) As Header
+		Get
+			' There is no range check, so an invalid column raises the array's index error.
+			DefltPrprt = Headers(Column)
+		End Get
+	End Property
+
+	Public Property Font() As System.Drawing.Font
+		Get
+			Font = mFont
+		End Get
+		Set(ByVal Value As System.Drawing.Font)
+			mFont = Value
+		End Set
+	End Property
+
+	Public Property HeaderFont() As System.Drawing.Font
+		Get
+			HeaderFont = mHeaderFont
+		End Get
+		Set(ByVal Value As System.Drawing.Font)
+			mHeaderFont = Value
+		End Set
+	End Property
+
+	Public ReadOnly Property Rows() As Integer
+		Get
+			Rows = mRows
+		End Get
+	End Property
+
+	Public ReadOnly Property Columns() As Integer
+		Get
+			Columns = mColumns
+		End Get
+	End Property
+
+	Public Default Property DefltPrprt(ByVal RowNumber As Integer, _
+		ByVal ColumnNumber As Integer) As Cell
+		Get
+			' Out-of-range indices give Nothing instead of an error. Cells must already be
+			' allocated, since UBound fails on Nothing.
+			If RowNumber >= 0 AndAlso ColumnNumber >= 0 _
+			AndAlso RowNumber <= UBound(Cells, 1) _
+			AndAlso ColumnNumber <= UBound(Cells, 2) Then
+				DefltPrprt = Cells(RowNumber, ColumnNumber)
+			Else
+				DefltPrprt = Nothing
+			End If
+		End Get
+		Set(ByVal Value As Cell)
+			' Writes outside the array bounds are silently ignored.
+			If RowNumber >= 0 AndAlso ColumnNumber >= 0 _
+			AndAlso RowNumber <= UBound(Cells, 1) _
+			AndAlso ColumnNumber <= UBound(Cells, 2) Then
+				Cells(RowNumber, ColumnNumber) = Value
+			End If
+		End Set
+	End Property
+
+	Public Default WriteOnly Property DefltPrprt(ByVal cell As Cell) As Cell
+		Set(ByVal Value As Cell)
+			' There is no bounds check here. The cell passed as the key picks the slot by its own
+			' row and column indices.
+			Cells(cell.RowIndex, cell.ColumnIndex) = Value
+		End Set
+	End Property
+
+	''' <summary>
+	''' Builds one text column style per data-table column and replaces the grid's existing table
+	''' styles with it. Any exception is swallowed. If it happens after the styles are cleared, the
+	''' grid is left without the new style.
+	''' </summary>
+	Private Sub FormatGrid(ByVal grid As System.Windows.Forms.DataGrid, ByVal tbl As System.Data.DataTable)
+		Dim myGraph As Graphics
+		Dim tStyle As New DataGridTableStyle
+		myGraph = grid.CreateGraphics()
+		Try
+			Dim columnstyle As DataGridTextBoxColumn
+			Dim i As Integer
+			Dim columnName As System.Data.DataColumn
+			grid.TableStyles.Clear()
+			' The style applies only while this matches the bound table's name.
+			tStyle.MappingName = tbl.TableName
+
+			For i = 0 To tbl.Columns.Count - 1
+				columnName = tbl.Columns.Item(i)
+				columnstyle = New DataGridTextBoxColumn
+				columnstyle.HeaderText = columnName.ColumnName
+				' Must equal the data column name, or the column style is not bound to any data.
+				columnstyle.MappingName = columnName.ColumnName
+				' Width is copied from row 0 of the same column.
+				columnstyle.TextBox.Width = grid.GetCellBounds(0, i).Width
+				' Header text height plus 10 pixels of padding. CInt rounds to even, so a measured
+				' 15.5 gives 16 and a total of 26.
+				columnstyle.TextBox.Height = CInt((myGraph.MeasureString(columnstyle.HeaderText, grid.HeaderFont)).Height) + 10
+
+				tStyle.GridColumnStyles.Add(columnstyle)
+
+			Next i
+			grid.TableStyles.Add(tStyle)
+		Catch ex As Exception
+		Finally
+			myGraph.Dispose()
+		End Try
+	End Sub
+
+	''' <summary>
+	''' Reads TableStyles(0), so the grid needs at least one table style first. FormatGrid adds one.
+	''' </summary>
+	Private Sub GridColor(ByVal grid As System.Windows.Forms.DataGrid)
+		Dim tempColor As Color
+
+		If BlackWhite Then
+			HeaderBackColor = System.Drawing.Color.FloralWhite
+			HeaderForeColor = System.Drawing.Color.Black
+			LineColor = System.Drawing.Color.Gray
+			ForeColor = System.Drawing.Color.Black
+			BackColor = System.Drawing.Color.White
+			CaptionBackColor = System.Drawing.Color.GhostWhite
+			CaptionForeColor = System.Drawing.Color.Black
+			tempColor = grid.TableStyles(0).AlternatingBackColor
+			' Keeps the no-stripe look in monochrome. Rows are striped light gray only if the
+			' grid's own rows alternate colour.
+			If tempColor.Equals(grid.TableStyles(0).BackColor) Then
+				AlternatingBackColor = System.Drawing.Color.White
+			Else
+				AlternatingBackColor = System.Drawing.Color.LightGray
+			End If
+		Else
+			HeaderBackColor = grid.TableStyles(0).HeaderBackColor
+			HeaderForeColor = grid.TableStyles(0).HeaderForeColor
+			LineColor = grid.TableStyles(0).GridLineColor
+			ForeColor = grid.TableStyles(0).ForeColor
+			BackColor = grid.TableStyles(0).BackColor
+			CaptionBackColor = grid.CaptionBackColor
+			CaptionForeColor = grid.CaptionForeColor
+			AlternatingBackColor = grid.TableStyles(0).AlternatingBackColor
+		End If
+
+	End Sub
+
+End Class
+
+Public Class Header
+	Inherits Cell
+
+	Private mColumnNumber As Integer
+
+	Public Overridable ReadOnly Property ColumnNumber() As Integer
+		Get
+			ColumnNumber = mColumnNumber
+		End Get
+	End Property
+End Class

@@ -1,0 +1,13 @@
+Public Class RSPicture
+    Inherits System.Windows.Forms.PictureBox
+
+    Public PreProcessKey As Integer
+
+    ''' <summary>
+    ''' Stores the key message's WParam, the key code, in PreProcessKey.
+    ''' </summary>
+    Protected Overrides Function ProcessKeyMessage(ByRef m As System.Windows.Forms.Message) As Boolean
+        Dim WPARAM As IntPtr = m.WParam
+        PreProcessKey = WPARAM.ToInt32()
+    End Function
+End Class

@@ -1,0 +1,299 @@
+''' <summary>
+''' Every method returns a new GDI+ object that the caller owns and must dispose. Nothing is cached
+''' or shared between calls. With four-argument FromArgb, alpha comes first, so 64 is about a
+''' quarter opaque and 192 about three quarters.
+''' </summary>
+Public Class ColorPalette
+
+    ''' <summary>
+    ''' A gradient brush spans rect. At 90 degrees the first color sits on the top edge and the
+    ''' second on the bottom. This one uses 85 degrees, so it runs slightly off vertical.
+    ''' </summary>
+    Public Function CreateOliveGlassBrush(ByVal rect As System.Drawing.Rectangle) As System.Drawing.Drawing2D.LinearGradientBrush
+        ' A zero width or height makes the constructor throw. The empty Catch then leaves the
+        ' function returning Nothing, so callers must handle a Nothing brush.
+        Try
+            Return New System.Drawing.Drawing2D.LinearGradientBrush(rect, System.Drawing.Color.FromArgb(64, 171, 168, 137), System.Drawing.Color.FromArgb(92, 255, 255, 255), 85.0F)
+        Catch ex As Exception
+        End Try
+    End Function
+
+    Public Function CreateWhiteFadeBrush(ByVal rect As System.Drawing.Rectangle) As System.Drawing.Drawing2D.LinearGradientBrush
+        Try
+            Return New System.Drawing.Drawing2D.LinearGradientBrush(rect, System.Drawing.Color.FromArgb(255, 255, 255), System.Drawing.Color.FromArgb(240, 240, 234), 90.0F)
+        Catch ex As Exception
+        End Try
+    End Function
+
+    Public Function CreateBlueGradientBrush(ByVal rect As System.Drawing.Rectangle) As System.Drawing.Drawing2D.LinearGradientBrush
+        Try
+            Return New System.Drawing.Drawing2D.LinearGradientBrush(rect, System.Drawing.Color.FromArgb(186, 211, 245), System.Drawing.Color.FromArgb(137, 173, 228), 90.0F)
+        Catch ex As Exception
+        End Try
+    End Function
+
+    Public Function CreateOrangeGradientBrush(ByVal rect As System.Drawing.Rectangle) As System.Drawing.Drawing2D.LinearGradientBrush
+        Try
+            Return New System.Drawing.Drawing2D.LinearGradientBrush(rect, System.Drawing.Color.FromArgb(253, 216, 137), System.Drawing.Color.FromArgb(248, 178, 48), 90.0F)
+        Catch ex As Exception
+        End Try
+    End Function
+
+    Public Function CreateTransparentBlueBrush() As System.Drawing.SolidBrush
+        Try
+            Return New System.Drawing.SolidBrush(System.Drawing.Color.FromArgb(92, 85, 125, 162))
+        Catch ex As Exception
+        End Try
+    End Function
+
+    Public Function CreateGreyGradientBrush(ByVal rect As System.Drawing.Rectangle) As System.Drawing.Drawing2D.LinearGradientBrush
+        Try
+            Return New System.Drawing.Drawing2D.LinearGradientBrush(rect, System.Drawing.Color.FromArgb(229, 228, 221), System.Drawing.Color.FromArgb(226, 226, 218), 90.0F)
+        Catch ex As Exception
+        End Try
+    End Function
+
+    Public Function CreateWhiteBrush() As System.Drawing.SolidBrush
+        Try
+            Return New System.Drawing.SolidBrush(System.Drawing.Color.FromArgb(255, 255, 255))
+        Catch ex As Exception
+        End Try
+    End Function
+
+    ''' <summary>
+    ''' The constructor runs before Try. An empty rect here throws to the caller instead of
+    ''' returning Nothing.
+    ''' </summary>
+    Public Function CreateBlendedSilverBrush(ByVal rect As System.Drawing.Rectangle) As System.Drawing.Drawing2D.LinearGradientBrush
+        Dim bg As New System.Drawing.Drawing2D.LinearGradientBrush(rect, System.Drawing.Color.FromArgb(253, 253, 253), System.Drawing.Color.FromArgb(201, 200, 220), 90.0F)
+        Try
+            Dim factors() As Single
+            ' Factors and positions must have equal length and run from 0 to 1. At 32% of the
+            ' height the color has moved only 0.8% toward the end color. So the upper third stays
+            ' near white and the shift to the end color happens below it.
+            factors = New Single(2) {0.0F, 0.008F, 1.0F}
+            Dim positions() As Single
+            positions = New Single(2) {0.0F, 0.32F, 1.0F}
+            Dim bl As New System.Drawing.Drawing2D.Blend
+            With bl
+                .Factors = factors
+                .Positions = positions
+            End With
+            ' If the blend is rejected, the empty Catch still lets the brush be returned as a
+            ' plain two-color gradient.
+            bg.Blend = bl
+        Catch ex As Exception
+        End Try
+        Return bg
+    End Function
+
+    Public Function CreateSilverBrush() As System.Drawing.SolidBrush
+        Try
+            Return New System.Drawing.SolidBrush(System.Drawing.Color.FromArgb(198, 197, 215))
+        Catch ex As Exception
+        End Try
+    End Function
+
+    Public Function CreateBlendedMistBrush(ByVal rect As System.Drawing.Rectangle) As System.Drawing.Drawing2D.LinearGradientBrush
+        Dim bg As New System.Drawing.Drawing2D.LinearGradientBrush(rect, System.Drawing.Color.FromArgb(172, 171, 191), System.Drawing.Color.FromArgb(248, 252, 253), 90.0F)
+        Try
+            Dim factors() As Single
+            ' This mirrors the silver blend. By 68% of the height the color is already 99.2% of
+            ' the way to the end color, so the lower third is almost flat.
+            factors = New Single(2) {0.0F, 0.992F, 1.0F}
+            Dim positions() As Single
+            positions = New Single(2) {0.0F, 0.68F, 1.0F}
+            Dim bl As New System.Drawing.Drawing2D.Blend
+            With bl
+                .Factors = factors
+                .Positions = positions
+            End With
+            bg.Blend = bl
+        Catch ex As Exception
+        End Try
+        Return bg
+    End Function
+
+    Public Function CreateTranslucentSandBrush() As System.Drawing.SolidBrush
+        Return New System.Drawing.SolidBrush(System.Drawing.Color.FromArgb(64, 201, 199, 186))
+    End Function
+
+    Public Function CreateCreamBrush() As System.Drawing.SolidBrush
+        Return New System.Drawing.SolidBrush(System.Drawing.Color.FromArgb(245, 244, 234))
+    End Function
+
+    Public Function CreateFrostPen() As System.Drawing.Pen
+        Return New System.Drawing.Pen(System.Drawing.Color.FromArgb(236, 235, 230))
+    End Function
+
+    Public Function CreateSandPen() As System.Drawing.Pen
+        Return New System.Drawing.Pen(System.Drawing.Color.FromArgb(226, 223, 214))
+    End Function
+
+    Public Function CreateTaupePen() As System.Drawing.Pen
+        Return New System.Drawing.Pen(System.Drawing.Color.FromArgb(214, 208, 197))
+    End Function
+
+    ''' <summary>
+    ''' The pen keeps its own copy of the brush's fill, so the brush can be disposed right after the
+    ''' pen is made. There is no Try here, so an empty rect throws to the caller.
+    ''' </summary>
+    Public Function CreateGradientRulePen(ByVal rect As System.Drawing.Rectangle) As System.Drawing.Pen
+        Dim bg As New System.Drawing.Drawing2D.LinearGradientBrush(rect, System.Drawing.Color.FromArgb(245, 244, 242), System.Drawing.Color.FromArgb(64, 186, 174, 160), 90.0F)
+        Dim p As New System.Drawing.Pen(bg)
+        bg.Dispose()
+        Return p
+    End Function
+
+    Public Function CreateGradientOutlinePen(ByVal rect As System.Drawing.Rectangle) As System.Drawing.Pen
+        Dim bg As New System.Drawing.Drawing2D.LinearGradientBrush(rect, System.Drawing.Color.FromArgb(240, 238, 234), System.Drawing.Color.FromArgb(64, 175, 168, 142), 90.0F)
+        Dim p As New System.Drawing.Pen(bg)
+        bg.Dispose()
+        Return p
+    End Function
+
+    Public Function CreateSkyPen() As System.Drawing.Pen
+        Return New System.Drawing.Pen(System.Drawing.Color.FromArgb(206, 231, 255))
+    End Function
+
+    Public Function CreateCornflowerPen() As System.Drawing.Pen
+        Return New System.Drawing.Pen(System.Drawing.Color.FromArgb(188, 212, 246))
+    End Function
+
+    Public Function CreateSteelBluePen() As System.Drawing.Pen
+        Return New System.Drawing.Pen(System.Drawing.Color.FromArgb(137, 173, 228))
+    End Function
+
+    Public Function CreateRoyalBluePen() As System.Drawing.Pen
+        Return New System.Drawing.Pen(System.Drawing.Color.FromArgb(105, 130, 238))
+    End Function
+
+    Public Function CreateCreamAccentPen() As System.Drawing.Pen
+        Return New System.Drawing.Pen(System.Drawing.Color.FromArgb(255, 240, 207))
+    End Function
+
+    Public Function CreateGoldPen() As System.Drawing.Pen
+        Return New System.Drawing.Pen(System.Drawing.Color.FromArgb(253, 216, 137))
+    End Function
+
+    Public Function CreateAmberPen() As System.Drawing.Pen
+        Return New System.Drawing.Pen(System.Drawing.Color.FromArgb(248, 178, 48))
+    End Function
+
+    Public Function CreateDarkAmberPen() As System.Drawing.Pen
+        Return New System.Drawing.Pen(System.Drawing.Color.FromArgb(229, 151, 0))
+    End Function
+
+    Public Function CreateNavyPen() As System.Drawing.Pen
+        Return New System.Drawing.Pen(System.Drawing.Color.FromArgb(0, 60, 116))
+    End Function
+
+    Public Function CreateSlatePen() As System.Drawing.Pen
+        Return New System.Drawing.Pen(System.Drawing.Color.FromArgb(85, 125, 162))
+    End Function
+
+    Public Function CreateTranslucentSlatePen() As System.Drawing.Pen
+        Return New System.Drawing.Pen(System.Drawing.Color.FromArgb(192, 85, 125, 162))
+    End Function
+
+    Public Function CreateGradientGreyPen(ByVal rect As System.Drawing.Rectangle) As System.Drawing.Pen
+        Dim bg As New System.Drawing.Drawing2D.LinearGradientBrush(rect, System.Drawing.Color.FromArgb(216, 212, 203), System.Drawing.Color.FromArgb(218, 216, 207), 90.0F)
+        Dim p As New System.Drawing.Pen(bg)
+        bg.Dispose()
+        Return p
+    End Function
+
+    Public Function CreateGradientPaleGreyPen(ByVal rect As System.Drawing.Rectangle) As System.Drawing.Pen
+        Dim bg As New System.Drawing.Drawing2D.LinearGradientBrush(rect, System.Drawing.Color.FromArgb(221, 218, 209), System.Drawing.Color.FromArgb(223, 222, 214), 90.0F)
+        Dim p As New System.Drawing.Pen(bg)
+        bg.Dispose()
+        Return p
+    End Function
+
+    Public Function CreateStonePen() As System.Drawing.Pen
+        Return New System.Drawing.Pen(System.Drawing.Color.FromArgb(209, 204, 192))
+    End Function
+
+    Public Function CreateMistPen() As System.Drawing.Pen
+        Return New System.Drawing.Pen(System.Drawing.Color.FromArgb(220, 216, 207))
+    End Function
+
+    Public Function CreateIvoryPen() As System.Drawing.Pen
+        Return New System.Drawing.Pen(System.Drawing.Color.FromArgb(234, 233, 227))
+    End Function
+
+    Public Function CreateLinenPen() As System.Drawing.Pen
+        Return New System.Drawing.Pen(System.Drawing.Color.FromArgb(242, 241, 238))
+    End Function
+
+    Public Function CreateDovePen() As System.Drawing.Pen
+        Return New System.Drawing.Pen(System.Drawing.Color.FromArgb(201, 199, 186))
+    End Function
+
+    Public Function CreateTranslucentDovePen() As System.Drawing.Pen
+        Return New System.Drawing.Pen(System.Drawing.Color.FromArgb(170, 201, 199, 186))
+    End Function
+
+End Class
+
+Partial Public Class DataGridPrint
+    Dim dg As Grid
+    Dim pd As System.Drawing.Printing.PrintDocument
+    Dim FirstPage As Boolean
+    ''' <summary>
+    ''' The origin is set by both Print overloads before PreparePrinting and PrintPage run.
+    ''' </summary>
+    Dim x0 As Single, y0 As Single
+    Dim PrintedRows As Integer
+    Dim bPrintTitle As Boolean
+    Public PageCounter As Integer
+    Dim m_Title As String
+
+    Property PrintTitle() As Boolean
+        Get
+            Return bPrintTitle
+        End Get
+        Set(ByVal Value As Boolean)
+            bPrintTitle = Value
+        End Set
+    End Property
+
+    Property Title() As String
+        Get
+            Return m_Title
+        End Get
+        Set(ByVal Value As String)
+            m_Title = Value
+        End Set
+    End Property
+
+    ''' <summary>
+    ''' X and Y become the origin, and the return value is whatever PrintPage returns.
+    ''' </summary>
+    Public Function Print(ByVal g As System.Drawing.Graphics, ByRef X As Single, ByRef Y As Single) As Boolean
+
+        ' ここでマージンをセット
+        x0 = X : y0 = Y
+        ' プリントの準備
+        PreparePrinting(g)
+        ' 印刷
+        Print = PrintPage(g)
+        ' マージンを代入
+        x0 = X : y0 = Y
+
+    End Function
+
+    ''' <summary>
+    ''' The origin comes from pd's default page margins, so pd must already hold a PrintDocument
+    ''' when this overload is called.
+    ''' </summary>
+    Public Function Print(ByVal g As System.Drawing.Graphics) As Boolean
+        ' マージンのセット
+        x0 = pd.DefaultPageSettings.Margins.Left
+        y0 = pd.DefaultPageSettings.Margins.Top
+        ' プリントの準備
+        PreparePrinting(g)
+        ' 印刷
+        Print = PrintPage(g)
+    End Function
+End Class

@@ -1,0 +1,33 @@
+Public Class frmConnections
+    Inherits System.Windows.Forms.Form
+
+    Public UserName, Password, ConnStr As String
+
+    Private index As Integer
+    Dim id(,) As String
+
+    Private Sub frmConnections_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        Try
+            id = GetAllSettings("Dranelix", "Connections")
+            ' Hiding the list uncovers Label1's no-connections message behind it; a failed read
+            ' does the same.
+            If id.Length = 0 Then ListBox1.Visible = False : Exit Sub
+            For index = LBound(id, 1) To UBound(id, 1)
+                ListBox1.Items.Add(id(index, 0))
+            Next
+        Catch ex As Exception
+            ListBox1.Visible = False
+        End Try
+
+    End Sub
+
+    Private Sub ListBox1_DoubleClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ListBox1.DoubleClick
+        If ListBox1.SelectedIndex < 0 Then Exit Sub
+        ' Keys read "connection : user", so "abc : sa" gives ConnStr "abc" and UserName "sa"; list
+        ' positions must match id rows.
+        UserName = Mid$(id(ListBox1.SelectedIndex, 0), InStr(id(ListBox1.SelectedIndex, 0), " : ") + 3).Trim
+        Password = id(ListBox1.SelectedIndex, 1)
+        ConnStr = Mid$(id(ListBox1.SelectedIndex, 0), 1, InStr(id(ListBox1.SelectedIndex, 0), " : ")).Trim
+        Me.Close()
+    End Sub
+End Class

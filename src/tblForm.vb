@@ -1,0 +1,8 @@
+Option Strict On
+Option Explicit On
+''' <summary>
+''' All settings live in the designer part: manual placement and a sizable tool-window border.
+''' </summary>
+Public Class tblForm
+
+End Class
