@@ -1187,4 +1187,8 @@ Partial Public Class DataGridComboBoxColumn
                 ColumnDataType = 4                              ' treat as variant
         End Select
     End Function
+
+    Protected Overloads Overrides Sub Edit(ByVal Source As CurrencyManager, ByVal Rownum As Integer, ByVal Bounds As Rectangle, ByVal [ReadOnly] As Boolean, ByVal InstantText As String, ByVal CellIsVisible As Boolean)
+        ' issue 6
+    End Sub
 End Class

@@ -726,4 +726,8 @@ Public Class DataGridDateTimePicker
 #End Region
 
 
+
+    Protected Overloads Overrides Sub Edit(ByVal Source As CurrencyManager, ByVal Rownum As Integer, ByVal Bounds As Rectangle, ByVal [ReadOnly] As Boolean, ByVal InstantText As String, ByVal CellIsVisible As Boolean)
+        ' issue 11
+    End Sub
 End Class

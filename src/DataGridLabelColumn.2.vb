@@ -360,4 +360,8 @@ Partial Public Class DataGridLabelColumn
 
 #End Region
 
+
+    Protected Overrides Function GetPreferredHeight(ByVal g As Graphics, ByVal Value As Object) As Integer
+        ' issue 11
+    End Function
 End Class

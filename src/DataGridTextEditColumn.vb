@@ -681,6 +681,10 @@ Public Class DataGridTextEditColumn
 
 #End Region
 
+
+    Protected Overloads Overrides Sub Edit(ByVal Source As CurrencyManager, ByVal Rownum As Integer, ByVal Bounds As Rectangle, ByVal [ReadOnly] As Boolean, ByVal InstantText As String, ByVal CellIsVisible As Boolean)
+        ' issue 6
+    End Sub
 End Class
 
 #End Region

@@ -288,4 +288,10 @@ Namespace Global.Localization
         ''' </summary>
         Public Shared ActiveProfile As Profile
     End Class
+
+    ''' <summary>
+    ''' The type of RangeSweep.ActiveProfile.
+    ''' </summary>
+    Public Class Profile
+    End Class
 End Namespace

@@ -1,0 +1,4 @@
+Public Class DataGridXPButtonColumn
+    Inherits DataGridTextBoxColumn
+    ' issue 7
+End Class
