@@ -25,4 +25,8 @@ Partial Public Class AboutForm
     Friend WithEvents EmailLink As System.Windows.Forms.LinkLabel
     Friend WithEvents WebsiteLink As System.Windows.Forms.LinkLabel
 
+
+    Private Sub InitializeComponent()
+        ' issue 2
+    End Sub
 End Class

@@ -406,7 +406,7 @@ Partial Public Class DataGridComboBoxColumn
         Dim userCell As StringCellStyle
         With combo
             If .ChildFields(0) <> "" Then
-                userCell = AddUserNameToDT(SystemInformation.UserName)
+                userCell = AddNullValueToDT(SystemInformation.UserName)
                 refreshCell.Text = userCell.Text
                 refreshCell.BackColor3 = .BackColor
                 refreshCell.ForeColor3 = .ForeColor
@@ -1189,6 +1189,10 @@ Partial Public Class DataGridComboBoxColumn
     End Function
 
     Protected Overloads Overrides Sub Edit(ByVal Source As CurrencyManager, ByVal Rownum As Integer, ByVal Bounds As Rectangle, ByVal [ReadOnly] As Boolean, ByVal InstantText As String, ByVal CellIsVisible As Boolean)
+        ' issue 6
+    End Sub
+
+    Public Sub New(ByVal ParamArray args() As Object)
         ' issue 6
     End Sub
 End Class

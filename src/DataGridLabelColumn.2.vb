@@ -195,7 +195,7 @@ Partial Public Class DataGridLabelColumn
     Protected Overrides Function GetPreferredSize(ByVal g As Graphics, ByVal Value As Object) As Size
         Dim preferred As Size
         ' Size.Ceiling rounds the measured text up, so 40.2 x 13.6 becomes 41 x 14.
-        preferred = Size.Ceiling(g.MeasureString(GetText(Value), DataGridTableStyle.DataGrid.Font))
+        preferred = System.Drawing.Size.Ceiling(g.MeasureString(GetText(Value), DataGridTableStyle.DataGrid.Font))
 
         ' Both sides get PaddingX, plus one pixel when grid lines are solid. With PaddingX 2, a
         ' width of 41 becomes 46.

@@ -296,4 +296,16 @@ Partial Public Class DataGridPrint
         ' 印刷
         Print = PrintPage(g)
     End Function
+
+    Public Sub New(ByVal pdoc As System.Drawing.Printing.PrintDocument, ByVal dgrid As DataGrid, ByVal bBlackWhite As Boolean)
+        ' issue 8
+    End Sub
+
+    Private Sub PreparePrinting(ByVal g As System.Drawing.Graphics)
+        ' issue 8
+    End Sub
+
+    Private Function PrintPage(ByVal g As System.Drawing.Graphics) As Boolean
+        ' issue 8
+    End Function
 End Class

@@ -1,6 +1,6 @@
 Option Strict Off
 Option Explicit On
-Public Class frmConvert
+Partial Public Class frmConvert
 
     Public Sub New()
         MyBase.New()

@@ -6,6 +6,22 @@ Partial Public Class frmMain
     Inherits System.Windows.Forms.Form
 
     'Retorna el Tipo de datoi para un campo de excel. 
+    ''' <summary>
+    ''' The codes that XlsColDataType returns.
+    ''' </summary>
+    Public Enum XlsDataTypeEnum
+        xlMemo = 0
+        xlText = 1
+        xlDate = 2
+        xlNumber = 3
+        xlVariant = 4
+        xlBoolean = 5
+        xlBinary = 6
+        xlGuid = 7
+        xlTime = 8
+        xlCurrency = 9
+    End Enum
+
     Public Function XlsColDataType(ByVal ColType As String) As Integer
         Dim lngColDataType As Integer
         lngColDataType = 4

@@ -218,4 +218,30 @@ Public Class HelpSystem
         Catch Excep As Exception
         End Try
     End Sub
+
+    ''' <summary>
+    ''' The help topics that Activate opens; the numbers are the viewer's map ids.
+    ''' </summary>
+    Public Enum HelpLocations
+        Contents = 0
+        ConnectDB = 3
+        AddDBObj = 4
+        TableDesign = 5
+        FilterRecords = 7
+        Options = 8
+        ConvertTo = 11
+    End Enum
+
+    ''' <summary>
+    ''' Opens the help viewer (hh) on the program's help file at the topic's map id.
+    ''' </summary>
+    Public Sub Activate(ByVal topic As Integer)
+        Try
+            Dim info As New ProcessStartInfo("hh", "-mapid " & topic & " """ & IO.Path.Combine(Application.StartupPath, "DranelixHelp.chm") & """")
+            info.UseShellExecute = False
+            Process.Start(info)
+        Catch ex As Exception
+            MsgBox("The help viewer could not be started: " & ex.Message, MsgBoxStyle.Exclamation)
+        End Try
+    End Sub
 End Class

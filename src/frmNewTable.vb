@@ -31,4 +31,8 @@ Partial Public Class frmNewTable
         If e.KeyCode = Keys.F1 Then btnHelp.PerformClick()
     End Sub
 
+
+    Private Sub btnOk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        ' issue 5
+    End Sub
 End Class

@@ -166,4 +166,8 @@ Public Class frmOpenDB
         txbxConnStr.Text = x.ConnStr
     End Sub
 
+
+    Private Sub ListBox1_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        ' issue 3
+    End Sub
 End Class

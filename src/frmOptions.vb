@@ -101,4 +101,12 @@ Public Class frmOptions
         Label10.Enabled = chbAlter.Checked
     End Sub
 
+
+    Private Sub btnOk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        ' issue 2
+    End Sub
+
+    Private Sub btnFont_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        ' issue 2
+    End Sub
 End Class

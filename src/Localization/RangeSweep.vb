@@ -280,6 +280,13 @@ Namespace Global.Localization
         ''' </summary>
         Public Shared Text2471, Text2472, Text2473, Text2474 As String
         ''' <summary>
+        ''' Further hidden strings that the grid column styles and the tree read.
+        ''' </summary>
+        Public Shared PreviewTag, LineBreakText, LineBreak, DataCellSignifier, QuoteEscape1 As String
+        Public Shared ValueDisplaySeparator1, ValueDisplaySeparator2, ValueDisplaySeparator3, ValueDisplaySeparator4, ValueDisplaySeparator5 As String
+        Public Shared FilterFieldOpen1, FilterFieldOpen2, FilterFieldOpen3, FilterFieldClose1, FilterFieldClose2, FilterFieldClose3 As String
+        Public Shared FilterEmptyValue1, FilterEmptyValue2, FilterEmptyValue3 As String
+        ''' <summary>
         ''' ActiveProfile is a plain field, not a property, so assigning it runs no code. No
         ''' TextNNNN field changes when the profile changes, and nothing here connects the two.
         ''' Until something assigns it, it holds the default value of the Profile type. Like the

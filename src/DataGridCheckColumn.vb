@@ -1,0 +1,4 @@
+Public Class DataGridCheckColumn
+    Inherits DataGridBoolColumn
+    ' issue 6
+End Class
