@@ -108,6 +108,23 @@ Partial Public Class frmMain
     Private _dataGridPrinter As DataGridPrint
 #End Region
 
+    Public Sub New()
+        MyBase.New()
+        InitializeComponent()
+        imagingVariables = New Dranelix.ImagingVariables
+        ' The tree's context menu holds copies of the OracleViews items, in their order; a copy
+        ' keeps the Click handlers of its original.
+        mnutvwData = New System.Windows.Forms.ContextMenu
+        For Each item As System.Windows.Forms.MenuItem In MenuItemOracleView.MenuItems
+            mnutvwData.MenuItems.Add(item.CloneMenu())
+        Next
+        tvwData.ContextMenu = mnutvwData
+        AddHandler tvwData.AfterSelect, AddressOf HandleNodeChecked
+        AddHandler DataGrid1.CurrentCellChanged, AddressOf ExpandTree
+        AddHandler Splitter1.MouseUp, AddressOf OnTreeMouseUp
+        AddHandler DataGrid1.KeyUp, AddressOf OnTreeKeyUp
+    End Sub
+
 #Region "Declarations"
     ''' <summary>
     ''' The single As clause covers every name in the list, so all ten are Integer and start at
