@@ -14,7 +14,10 @@ fi
 [ -f stubs/env.sh ] && . stubs/env.sh
 runner=$(ls -d ~/.nuget/packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe)
 out=$(mktemp)
-timeout 1800 mono "$runner" tests/bin/Debug/net48/Dranelix.Tests.dll -noshadow -parallel none 2>&1 | tee "$out"
+# into a file, not a pipe: a host stand-in that a test started may outlive the runner
+timeout 1800 mono "$runner" tests/bin/Debug/net48/Dranelix.Tests.dll -noshadow -parallel none "$@" > "$out" 2>&1
+cat "$out"
+pkill -f "$PWD/stubs/bin/" 2>/dev/null
 summary=$(grep -E "Total: [0-9]+" "$out" | tail -1)
 total=$(sed -E 's/.*Total: ([0-9]+).*/\1/' <<<"$summary")
 failed=$(sed -E 's/.*Failed: ([0-9]+).*/\1/' <<<"$summary")

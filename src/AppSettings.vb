@@ -18,9 +18,45 @@ Public Class AppSettings
     Public Shared gintDBMSType As gintEnumDBMSType = gintEnumDBMSType.Oracle
 
     Public Shared AccessLevel As Integer
-    Public Shared BOOLValidateFormat As Boolean
+
+    ' The Options (frmOptions), kept across runs with SaveSetting under "Dranelix", "Options".
+    Public Shared BOOLAllowEdit As Boolean = CBool(GetSetting("Dranelix", "Options", "AllowEdit", "True"))
+    Public Shared BOOLFormatCheck As Boolean = CBool(GetSetting("Dranelix", "Options", "FormatCheck", "True"))
+    ' the error-message tick of the format validation
+    Public Shared BOOLValidateFormat As Boolean = CBool(GetSetting("Dranelix", "Options", "ValidateFormat", "True"))
+    Public Shared BOOLMemoWindow As Boolean = CBool(GetSetting("Dranelix", "Options", "MemoWindow", "True"))
+    Public Shared strDateTimeFormat As String = GetSetting("Dranelix", "Options", "DateTimeFormat", "DD MM YYYY")
+    Public Shared strDateTimeDelimiter As String = GetSetting("Dranelix", "Options", "DateTimeDelimiter", "/")
+    Public Shared BOOLShowRowID As Boolean = CBool(GetSetting("Dranelix", "Options", "ShowRowID", "True"))
+    Public Shared BOOLAlternateRows As Boolean = CBool(GetSetting("Dranelix", "Options", "AlternateRows", "True"))
+    ' the grid colours as the signed ARGB numbers of frmMain.ColorToString; the defaults are Reset's
+    Public Shared strBackColor As String = GetSetting("Dranelix", "Options", "BackColor", "-1")
+    Public Shared strAltBackColor As String = GetSetting("Dranelix", "Options", "AltBackColor", "-2894893")
+    Public Shared strTitleForeColor As String = GetSetting("Dranelix", "Options", "TitleForeColor", "-8689426")
+    Public Shared strForeColor As String = GetSetting("Dranelix", "Options", "ForeColor", "-12042869")
+    Public Shared strTitleBackColor As String = GetSetting("Dranelix", "Options", "TitleBackColor", "-1644806")
+    Public Shared BOOLConnNeverSave As Boolean = CBool(GetSetting("Dranelix", "Options", "ConnNeverSave", "False"))
+    Public Shared BOOLConnNoList As Boolean = CBool(GetSetting("Dranelix", "Options", "ConnNoList", "False"))
     ' The unregistered (demo) state: no licence can be had here, so nothing clears it.
     Public Shared gblnReadOnly As Boolean = True
+
+    Public Shared Sub SaveOptions()
+        SaveSetting("Dranelix", "Options", "AllowEdit", CStr(BOOLAllowEdit))
+        SaveSetting("Dranelix", "Options", "FormatCheck", CStr(BOOLFormatCheck))
+        SaveSetting("Dranelix", "Options", "ValidateFormat", CStr(BOOLValidateFormat))
+        SaveSetting("Dranelix", "Options", "MemoWindow", CStr(BOOLMemoWindow))
+        SaveSetting("Dranelix", "Options", "DateTimeFormat", strDateTimeFormat)
+        SaveSetting("Dranelix", "Options", "DateTimeDelimiter", strDateTimeDelimiter)
+        SaveSetting("Dranelix", "Options", "ShowRowID", CStr(BOOLShowRowID))
+        SaveSetting("Dranelix", "Options", "AlternateRows", CStr(BOOLAlternateRows))
+        SaveSetting("Dranelix", "Options", "BackColor", strBackColor)
+        SaveSetting("Dranelix", "Options", "AltBackColor", strAltBackColor)
+        SaveSetting("Dranelix", "Options", "TitleForeColor", strTitleForeColor)
+        SaveSetting("Dranelix", "Options", "ForeColor", strForeColor)
+        SaveSetting("Dranelix", "Options", "TitleBackColor", strTitleBackColor)
+        SaveSetting("Dranelix", "Options", "ConnNeverSave", CStr(BOOLConnNeverSave))
+        SaveSetting("Dranelix", "Options", "ConnNoList", CStr(BOOLConnNoList))
+    End Sub
 End Class
 
 Public Enum gintEnumDBMSType

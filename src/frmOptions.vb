@@ -102,11 +102,53 @@ Public Class frmOptions
     End Sub
 
 
+    Private Sub frmOptions_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        frmMain = New frmMain
+        chbEdit.Checked = AppSettings.BOOLAllowEdit
+        chbFormat.Checked = AppSettings.BOOLFormatCheck
+        chbErrMsg.Checked = AppSettings.BOOLValidateFormat
+        chbMemo.Checked = AppSettings.BOOLMemoWindow
+        chbEdit_CheckedChanged(chbEdit, EventArgs.Empty)
+        chbFormat_CheckedChanged(chbFormat, EventArgs.Empty)
+        lstbDateTime.SelectedItem = AppSettings.strDateTimeFormat
+        txbxDTDlmt.Text = AppSettings.strDateTimeDelimiter
+        chbRowID.Checked = AppSettings.BOOLShowRowID
+        chbAlter.Checked = AppSettings.BOOLAlternateRows
+        chbAlter_CheckedChanged(chbAlter, EventArgs.Empty)
+        btnBackColor.BackColor = frmMain.StringToColor(AppSettings.strBackColor)
+        btnAltBackColor.BackColor = frmMain.StringToColor(AppSettings.strAltBackColor)
+        btnAltForeColor.BackColor = frmMain.StringToColor(AppSettings.strTitleForeColor)
+        btnForeColor.BackColor = frmMain.StringToColor(AppSettings.strForeColor)
+        btnTtlBackColor.BackColor = frmMain.StringToColor(AppSettings.strTitleBackColor)
+        chbConnNever.Checked = AppSettings.BOOLConnNeverSave
+        chbConnList.Checked = AppSettings.BOOLConnNoList
+    End Sub
+
     Private Sub btnOk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
-        ' issue 2
+        AppSettings.BOOLAllowEdit = chbEdit.Checked
+        AppSettings.BOOLFormatCheck = chbFormat.Checked
+        AppSettings.BOOLValidateFormat = chbErrMsg.Checked
+        AppSettings.BOOLMemoWindow = chbMemo.Checked
+        If Not lstbDateTime.SelectedItem Is Nothing Then AppSettings.strDateTimeFormat = CStr(lstbDateTime.SelectedItem)
+        AppSettings.strDateTimeDelimiter = txbxDTDlmt.Text
+        AppSettings.BOOLShowRowID = chbRowID.Checked
+        AppSettings.BOOLAlternateRows = chbAlter.Checked
+        AppSettings.strBackColor = frmMain.ColorToString(btnBackColor.BackColor)
+        AppSettings.strAltBackColor = frmMain.ColorToString(btnAltBackColor.BackColor)
+        AppSettings.strTitleForeColor = frmMain.ColorToString(btnAltForeColor.BackColor)
+        AppSettings.strForeColor = frmMain.ColorToString(btnForeColor.BackColor)
+        AppSettings.strTitleBackColor = frmMain.ColorToString(btnTtlBackColor.BackColor)
+        AppSettings.BOOLConnNeverSave = chbConnNever.Checked
+        AppSettings.BOOLConnNoList = chbConnList.Checked
+        AppSettings.SaveOptions()
+        Me.DialogResult = Windows.Forms.DialogResult.OK
+        Me.Close()
     End Sub
 
     Private Sub btnFont_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
-        ' issue 2
+        If Not DataGridFont Is Nothing Then FontDialog1.Font = DataGridFont
+        If FontDialog1.ShowDialog() = Windows.Forms.DialogResult.OK Then
+            DataGridFont = FontDialog1.Font
+        End If
     End Sub
 End Class
