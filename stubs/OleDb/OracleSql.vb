@@ -25,7 +25,8 @@ Namespace Global.System.Data.OleDb
         ''' object types).
         ''' </summary>
         Friend Function Prepare(ByVal conn As OleDbConnection, ByVal sql As String) As String
-            Dim s As String = FoldNames(sql)
+            ' a script's closing line "/" (SQL*Plus runs the unit on it) is not part of the statement
+            Dim s As String = FoldNames(Regex.Replace(sql, "\n[ \t]*/\s*$", ""))
             Dim m As Match = Regex.Match(s, "^\s*CREATE\s+(?<r>OR\s+REPLACE\s+)?((NON)?EDITIONABLE\s+)?(?<src>TYPE)\s+(?<b>BODY\s+)?(" & Name & "\s*\.\s*)?(?<n>" & Name & ")")
             If m.Success Then
                 ' names fold without changing length, so the source is at the same place in sql
@@ -39,6 +40,8 @@ Namespace Global.System.Data.OleDb
             End If
             m = Regex.Match(s, "^\s*ALTER\s+TABLE\s+(\S+)\s+MODIFY\s+(?!COLUMN\s)(.*?)\s*;?\s*$", RegexOptions.Singleline)
             If m.Success Then Return Modify(conn, m.Groups(1).Value, m.Groups(2).Value)
+            m = Regex.Match(s, "^\s*CREATE\s+(GLOBAL\s+TEMPORARY\s+)?TABLE\s+\S+\s*\(", RegexOptions.Singleline)
+            If m.Success Then Return InlineConstraints(s, m.Length - 1)
             m = Regex.Match(s, "^\s*RENAME\s+(\S+)\s+TO\s+(\S+?)\s*;?\s*$")
             If m.Success Then Return "RENAME TABLE " & m.Groups(1).Value & " TO " & m.Groups(2).Value
             m = Regex.Match(s, "^(\s*DROP\s+TABLE\s+\S+\s+CASCADE)\s+CONSTRAINTS(\s+PURGE)?\s*;?\s*$")
@@ -228,6 +231,54 @@ Namespace Global.System.Data.OleDb
             Return "ALTER TABLE " & table & " " & String.Join(", ", pieces)
         End Function
 
+        ''' <summary>
+        ''' CREATE TABLE with a named constraint in a column (col type CONSTRAINT name ...), which MariaDB
+        ''' lacks: a named UNIQUE, CHECK or REFERENCES goes to the end of the table's list under its name,
+        ''' the name of a PRIMARY KEY or [NOT] NULL is left out (MariaDB calls every primary key PRIMARY).
+        ''' </summary>
+        Private Function InlineConstraints(ByVal s As String, ByVal open As Integer) As String
+            Dim t As List(Of String) = Tokens(s.Substring(open))
+            If t.Count = 0 OrElse Not t(0).StartsWith("(") Then Return s
+            Dim elements As New List(Of List(Of String))
+            elements.Add(New List(Of String))
+            For Each tok As String In Tokens(t(0).Substring(1, t(0).Length - 2))
+                If tok = "," Then elements.Add(New List(Of String)) Else elements(elements.Count - 1).Add(tok)
+            Next
+            Dim changed As Boolean = False
+            Dim added As New List(Of String)
+            For Each e As List(Of String) In elements
+                Dim k As Integer = 1
+                Do While k + 2 < e.Count
+                    If e(k).ToUpperInvariant() = "CONSTRAINT" AndAlso Array.IndexOf(New String() {"CONSTRAINT", "PRIMARY", "UNIQUE", "FOREIGN", "CHECK"}, e(0).ToUpperInvariant()) < 0 Then
+                        Dim kind As String = e(k + 2).ToUpperInvariant()
+                        Dim n As Integer = k + 3
+                        If kind = "UNIQUE" OrElse kind = "CHECK" OrElse kind = "REFERENCES" Then
+                            ' the constraint runs up to the next constraint of the column or the end
+                            Do While n < e.Count AndAlso (Array.IndexOf(New String() {"CONSTRAINT", "NOT", "NULL", "PRIMARY", "UNIQUE", "CHECK", "DEFAULT", "REFERENCES"}, e(n).ToUpperInvariant()) < 0 _
+                                OrElse e(n - 1).ToUpperInvariant() = "SET")
+                                n += 1
+                            Loop
+                            Dim body As String = String.Join(" ", e.GetRange(k + 3, n - k - 3))
+                            Select Case kind
+                                Case "UNIQUE" : added.Add("CONSTRAINT " & e(k + 1) & " UNIQUE (" & e(0) & ")")
+                                Case "CHECK" : added.Add("CONSTRAINT " & e(k + 1) & " CHECK " & body)
+                                Case Else : added.Add("CONSTRAINT " & e(k + 1) & " FOREIGN KEY (" & e(0) & ") REFERENCES " & body)
+                            End Select
+                            e.RemoveRange(k, n - k)
+                        Else
+                            e.RemoveRange(k, 2)
+                        End If
+                        changed = True
+                    Else
+                        k += 1
+                    End If
+                Loop
+            Next
+            If Not changed Then Return s
+            Dim list As IEnumerable(Of String) = elements.Select(Function(e) String.Join(" ", e)).Concat(added)
+            Return s.Substring(0, open) & "(" & String.Join(", ", list) & ")" & If(t.Count > 1, " " & String.Join(" ", t.Skip(1)), "")
+        End Function
+
         ''' <summary>COLUMN_TYPE, IS_NULLABLE and COLUMN_DEFAULT of a column of the user's schema, or Nothing.</summary>
         Private Function CurrentColumn(ByVal conn As OleDbConnection, ByVal table As String, ByVal col As String) As Object()
             Using c As DbCommand = conn.Inner.CreateCommand()
@@ -301,7 +352,7 @@ Namespace Global.System.Data.OleDb
                 Case 1451
                     Return "ORA-02292: integrity constraint violated - child record found"
                 Case 1305
-                    Return "ORA-04043: object " & Regex.Replace(quoted.Groups(1).Value, "^.*\.", "") & " does not exist"
+                    Return "ORA-04043: object " & Regex.Replace(Regex.Match(my.Message, "(\S+) does not exist").Groups(1).Value, "^.*\.", "") & " does not exist"
                 Case 1360
                     Return "ORA-04080: trigger '" & quoted.Groups(1).Value & "' does not exist"
                 Case 1064
