@@ -14,12 +14,12 @@ set -e
 DIR=${DRANELIX_ORACLE_DIR:-/tmp/dranelix-oracle}
 PORT=${DRANELIX_ORACLE_PORT:-3521}
 TNS=${DRANELIX_TNSNAMES:-$DIR/tnsnames.txt}
-SOCK=$DIR/mysqld.sock
 mkdir -p "$DIR"
 DIR=$(cd "$DIR" && pwd)
 SOCK=$DIR/mysqld.sock
 
 # the instance names: ORCL and XE are this machine's server; other lines of the file are kept
+mkdir -p "$(dirname "$TNS")"
 touch "$TNS"
 grep -v -E '^(ORCL|XE)=' "$TNS" > "$TNS.new" || true
 printf 'ORCL=localhost:%s\nXE=localhost:%s\n' "$PORT" "$PORT" >> "$TNS.new"
