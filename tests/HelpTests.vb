@@ -1,4 +1,4 @@
-Public Class StartJobTests
+Partial Public Class StartTests
     <Fact>
     Public Sub HelpOpensTheViewerAtTheTopic()
         Dim log As String = Path.GetTempFileName()
