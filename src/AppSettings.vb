@@ -20,11 +20,11 @@ Public Class AppSettings
     Public Shared AccessLevel As Integer
 
     ' The Options (frmOptions), kept across runs with SaveSetting under "Dranelix", "Options".
-    Public Shared BOOLAllowEdit As Boolean = CBool(GetSetting("Dranelix", "Options", "AllowEdit", "True"))
-    Public Shared BOOLFormatCheck As Boolean = CBool(GetSetting("Dranelix", "Options", "FormatCheck", "True"))
+    Public Shared BOOLAllowEdit As Boolean = CBool(GetSetting("Dranelix", "Options", "AllowEdit", "False"))
+    Public Shared BOOLFormatCheck As Boolean = CBool(GetSetting("Dranelix", "Options", "FormatCheck", "False"))
     ' the error-message tick of the format validation
-    Public Shared BOOLValidateFormat As Boolean = CBool(GetSetting("Dranelix", "Options", "ValidateFormat", "True"))
-    Public Shared BOOLMemoWindow As Boolean = CBool(GetSetting("Dranelix", "Options", "MemoWindow", "True"))
+    Public Shared BOOLValidateFormat As Boolean = CBool(GetSetting("Dranelix", "Options", "ValidateFormat", "False"))
+    Public Shared BOOLMemoWindow As Boolean = CBool(GetSetting("Dranelix", "Options", "MemoWindow", "False"))
     Public Shared strDateTimeFormat As String = GetSetting("Dranelix", "Options", "DateTimeFormat", "DD MM YYYY")
     Public Shared strDateTimeDelimiter As String = GetSetting("Dranelix", "Options", "DateTimeDelimiter", "/")
     Public Shared BOOLShowRowID As Boolean = CBool(GetSetting("Dranelix", "Options", "ShowRowID", "True"))
