@@ -11,6 +11,22 @@ Public Class Cell
 	Private mColumnIndex As Integer
 	Private mRowIndex As Integer
 
+	Public Sub New(ByVal RowIndex As Integer, ByVal ColumnIndex As Integer, ByVal Text As String, _
+		ByVal TextFont As System.Drawing.Font, ByVal Alignment As HorizontalAlignment)
+		mRowIndex = RowIndex
+		mColumnIndex = ColumnIndex
+		mText = Text
+		mTextFont = TextFont
+		mAlignment = Alignment
+	End Sub
+
+	''' <summary>
+	''' Places the cell on the page (DataGridPrint lays the grid out before printing).
+	''' </summary>
+	Public Sub SetBounds(ByVal X As Single, ByVal Y As Single, ByVal Width As Single, ByVal Height As Single)
+		Layout = New System.Drawing.RectangleF(X, Y, Width, Height)
+	End Sub
+
 	Public Property Text() As String
 		Get
 			Text = mText
@@ -117,6 +133,47 @@ Public Class Grid
 	Public Headers() As Header
 
 	Public BlackWhite As Boolean
+
+	''' <summary>
+	''' Copies the grid's rows (through its CurrencyManager, so a sort or filter of the view is kept),
+	''' the columns of its table style (FormatGrid makes one from the table when the grid has none),
+	''' caption, fonts and colours.
+	''' </summary>
+	Public Sub New(ByVal grid As System.Windows.Forms.DataGrid, ByVal bBlackWhite As Boolean)
+		Dim bc As BindingContext = grid.BindingContext
+		Dim cm As CurrencyManager
+		Dim view As System.Data.DataView
+		Dim tStyle As DataGridTableStyle
+		Dim r As Integer, c As Integer
+		Dim value As Object
+
+		BlackWhite = bBlackWhite
+		If bc Is Nothing Then bc = New BindingContext
+		cm = CType(bc(grid.DataSource, grid.DataMember), CurrencyManager)
+		view = CType(cm.List, System.Data.DataView)
+		If Not grid.TableStyles.Contains(view.Table.TableName) Then FormatGrid(grid, view.Table)
+		tStyle = grid.TableStyles(view.Table.TableName)
+		GridColor(grid)
+
+		CaptionText = grid.CaptionText
+		CaptionFont = grid.CaptionFont
+		mFont = grid.Font
+		mHeaderFont = grid.HeaderFont
+
+		mRows = view.Count
+		mColumns = tStyle.GridColumnStyles.Count
+		ReDim Headers(mColumns - 1)
+		ReDim Cells(mRows - 1, mColumns - 1)
+		For c = 0 To mColumns - 1
+			With tStyle.GridColumnStyles(c)
+				Headers(c) = New Header(c, .HeaderText, mHeaderFont, .Alignment)
+				For r = 0 To mRows - 1
+					value = view(r)(.MappingName)
+					Cells(r, c) = New Cell(r, c, IIf(IsDBNull(value), .NullText, Convert.ToString(value)), mFont, .Alignment)
+				Next r
+			End With
+		Next c
+	End Sub
 
 	Public Default ReadOnly Property DefltPrprt(ByVal Column As Integer) As Header
 		Get
@@ -266,6 +323,12 @@ Public Class Header
 	Inherits Cell
 
 	Private mColumnNumber As Integer
+
+	Public Sub New(ByVal ColumnNumber As Integer, ByVal Text As String, _
+		ByVal TextFont As System.Drawing.Font, ByVal Alignment As HorizontalAlignment)
+		MyBase.New(-1, ColumnNumber, Text, TextFont, Alignment)
+		mColumnNumber = ColumnNumber
+	End Sub
 
 	Public Overridable ReadOnly Property ColumnNumber() As Integer
 		Get

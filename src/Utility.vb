@@ -245,6 +245,7 @@ Partial Public Class DataGridPrint
     ''' </summary>
     Dim x0 As Single, y0 As Single
     Dim PrintedRows As Integer
+    Dim RowHeight As Single
     Dim bPrintTitle As Boolean
     Public PageCounter As Integer
     Dim m_Title As String
@@ -279,7 +280,7 @@ Partial Public Class DataGridPrint
         ' 印刷
         Print = PrintPage(g)
         ' マージンを代入
-        x0 = X : y0 = Y
+        X = x0 : Y = y0
 
     End Function
 
@@ -298,14 +299,105 @@ Partial Public Class DataGridPrint
     End Function
 
     Public Sub New(ByVal pdoc As System.Drawing.Printing.PrintDocument, ByVal dgrid As DataGrid, ByVal bBlackWhite As Boolean)
-        ' issue 8
+        pd = pdoc
+        dg = New Grid(dgrid, bBlackWhite)
+        m_Title = dg.CaptionText
+        FirstPage = True
     End Sub
 
+    ''' <summary>
+    ''' On the first page only: sizes each column to its widest text (all narrowed together when
+    ''' the page is too narrow) and places headers and cells from the left margin. Starts the row
+    ''' and page count over, so every print or preview begins at the first row.
+    ''' </summary>
     Private Sub PreparePrinting(ByVal g As System.Drawing.Graphics)
-        ' issue 8
+        Dim c As Integer, r As Integer
+        Dim widths(dg.Columns - 1) As Single
+        Dim total As Single, scale As Single = 1
+        Dim x As Single
+
+        If Not FirstPage Then Exit Sub
+        FirstPage = False
+        PrintedRows = 0
+        PageCounter = 0
+        For c = 0 To dg.Columns - 1
+            widths(c) = g.MeasureString(dg(c).Text, dg.HeaderFont).Width
+            For r = 0 To dg.Rows - 1
+                widths(c) = Math.Max(widths(c), g.MeasureString(dg(r, c).Text, dg.Font).Width)
+            Next r
+            widths(c) += 8
+            total += widths(c)
+        Next c
+        With pd.DefaultPageSettings
+            If total > .Bounds.Right - .Margins.Right - x0 Then scale = (.Bounds.Right - .Margins.Right - x0) / total
+        End With
+        x = x0
+        For c = 0 To dg.Columns - 1
+            dg(c).SetBounds(x, y0, widths(c) * scale, dg.HeaderFont.GetHeight(g) + 4)
+            For r = 0 To dg.Rows - 1
+                dg(r, c).SetBounds(x, y0, widths(c) * scale, dg.Font.GetHeight(g) + 4)
+            Next r
+            x += widths(c) * scale
+        Next c
+        RowHeight = dg.Font.GetHeight(g) + 4
     End Sub
 
+    ''' <summary>
+    ''' Draws the title (when PrintTitle), the headers and as many rows as fit above the bottom
+    ''' margin (at least one). True while rows remain; after the last page the next call starts over.
+    ''' </summary>
     Private Function PrintPage(ByVal g As System.Drawing.Graphics) As Boolean
-        ' issue 8
+        Dim y As Single = y0
+        Dim bottom As Single = pd.DefaultPageSettings.Bounds.Bottom - pd.DefaultPageSettings.Margins.Bottom
+        Dim right As Single = x0
+        Dim first As Integer = PrintedRows
+        Dim c As Integer
+        Dim h As Single
+
+        PageCounter += 1
+        If dg.Columns > 0 Then right = dg(dg.Columns - 1).X + dg(dg.Columns - 1).Width
+        If bPrintTitle Then
+            h = dg.CaptionFont.GetHeight(g) + 6
+            Using b As New SolidBrush(dg.CaptionBackColor)
+                g.FillRectangle(b, x0, y, right - x0, h)
+            End Using
+            Using b As New SolidBrush(dg.CaptionForeColor)
+                g.DrawString(m_Title, dg.CaptionFont, b, New RectangleF(x0 + 2, y + 3, right - x0 - 4, h - 6))
+            End Using
+            y += h
+        End If
+        For c = 0 To dg.Columns - 1
+            DrawCell(g, dg(c), y, dg.HeaderBackColor, dg.HeaderForeColor)
+            h = dg(c).Height
+        Next c
+        y += h
+        Do While PrintedRows < dg.Rows
+            If y + RowHeight > bottom AndAlso PrintedRows > first Then Exit Do
+            For c = 0 To dg.Columns - 1
+                DrawCell(g, dg(PrintedRows, c), y, IIf(PrintedRows Mod 2 = 1, dg.AlternatingBackColor, dg.BackColor), dg.ForeColor)
+            Next c
+            y += RowHeight
+            PrintedRows += 1
+        Loop
+        PrintPage = PrintedRows < dg.Rows
+        If Not PrintPage Then FirstPage = True
     End Function
+
+    Private Sub DrawCell(ByVal g As System.Drawing.Graphics, ByVal cell As Cell, ByVal y As Single, ByVal back As Color, ByVal fore As Color)
+        Dim sf As New StringFormat(StringFormatFlags.NoWrap)
+        sf.Trimming = StringTrimming.EllipsisCharacter
+        sf.LineAlignment = StringAlignment.Center
+        If cell.Alignment = HorizontalAlignment.Center Then sf.Alignment = StringAlignment.Center
+        If cell.Alignment = HorizontalAlignment.Right Then sf.Alignment = StringAlignment.Far
+        cell.SetBounds(cell.X, y, cell.Width, cell.Height)
+        Using b As New SolidBrush(back)
+            g.FillRectangle(b, cell.Bounds)
+        End Using
+        Using b As New SolidBrush(fore)
+            g.DrawString(cell.Text, cell.TextFont, b, New RectangleF(cell.X + 2, y, cell.Width - 4, cell.Height), sf)
+        End Using
+        Using p As New Pen(dg.LineColor)
+            g.DrawRectangle(p, cell.X, y, cell.Width, cell.Height)
+        End Using
+    End Sub
 End Class
