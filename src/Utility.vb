@@ -246,6 +246,12 @@ Partial Public Class DataGridPrint
     Dim x0 As Single, y0 As Single
     Dim PrintedRows As Integer
     Dim RowHeight As Single
+    ''' <summary>
+    ''' Page units per hundredth of an inch (the unit of margins and page size): a printer's page is
+    ''' drawn in points, since Mono's printer graphics (libgdiplus on cairo PostScript) places text
+    ''' right only in points; a preview page stays in hundredths.
+    ''' </summary>
+    Dim Pt As Single
     Dim bPrintTitle As Boolean
     Public PageCounter As Integer
     Dim m_Title As String
@@ -300,6 +306,8 @@ Partial Public Class DataGridPrint
 
     Public Sub New(ByVal pdoc As System.Drawing.Printing.PrintDocument, ByVal dgrid As DataGrid, ByVal bBlackWhite As Boolean)
         pd = pdoc
+        ' Mono's preview leaves its preview controller on the document: a later Print would preview again.
+        If pd.PrintController.IsPreview Then pd.PrintController = New System.Drawing.Printing.StandardPrintController
         dg = New Grid(dgrid, bBlackWhite)
         m_Title = dg.CaptionText
         FirstPage = True
@@ -316,6 +324,11 @@ Partial Public Class DataGridPrint
         Dim total As Single, scale As Single = 1
         Dim x As Single
 
+        Pt = 1
+        If Not pd.PrintController.IsPreview Then
+            g.PageUnit = GraphicsUnit.Point
+            Pt = 0.72F
+        End If
         If Not FirstPage Then Exit Sub
         FirstPage = False
         PrintedRows = 0
@@ -329,13 +342,13 @@ Partial Public Class DataGridPrint
             total += widths(c)
         Next c
         With pd.DefaultPageSettings
-            If total > .Bounds.Right - .Margins.Right - x0 Then scale = (.Bounds.Right - .Margins.Right - x0) / total
+            If total > (.Bounds.Right - .Margins.Right - x0) * Pt Then scale = (.Bounds.Right - .Margins.Right - x0) * Pt / total
         End With
-        x = x0
+        x = x0 * Pt
         For c = 0 To dg.Columns - 1
-            dg(c).SetBounds(x, y0, widths(c) * scale, dg.HeaderFont.GetHeight(g) + 4)
+            dg(c).SetBounds(x, y0 * Pt, widths(c) * scale, dg.HeaderFont.GetHeight(g) + 4)
             For r = 0 To dg.Rows - 1
-                dg(r, c).SetBounds(x, y0, widths(c) * scale, dg.Font.GetHeight(g) + 4)
+                dg(r, c).SetBounds(x, y0 * Pt, widths(c) * scale, dg.Font.GetHeight(g) + 4)
             Next r
             x += widths(c) * scale
         Next c
@@ -347,9 +360,10 @@ Partial Public Class DataGridPrint
     ''' margin (at least one). True while rows remain; after the last page the next call starts over.
     ''' </summary>
     Private Function PrintPage(ByVal g As System.Drawing.Graphics) As Boolean
-        Dim y As Single = y0
-        Dim bottom As Single = pd.DefaultPageSettings.Bounds.Bottom - pd.DefaultPageSettings.Margins.Bottom
-        Dim right As Single = x0
+        Dim y As Single = y0 * Pt
+        Dim bottom As Single = (pd.DefaultPageSettings.Bounds.Bottom - pd.DefaultPageSettings.Margins.Bottom) * Pt
+        Dim left As Single = x0 * Pt
+        Dim right As Single = left
         Dim first As Integer = PrintedRows
         Dim c As Integer
         Dim h As Single
@@ -359,10 +373,10 @@ Partial Public Class DataGridPrint
         If bPrintTitle Then
             h = dg.CaptionFont.GetHeight(g) + 6
             Using b As New SolidBrush(dg.CaptionBackColor)
-                g.FillRectangle(b, x0, y, right - x0, h)
+                g.FillRectangle(b, left, y, right - left, h)
             End Using
             Using b As New SolidBrush(dg.CaptionForeColor)
-                g.DrawString(m_Title, dg.CaptionFont, b, New RectangleF(x0 + 2, y + 3, right - x0 - 4, h - 6))
+                g.DrawString(m_Title, dg.CaptionFont, b, New RectangleF(left + 2, y + 3, right - left - 4, h - 6))
             End Using
             y += h
         End If
