@@ -2,6 +2,12 @@ Imports System.Drawing.Printing
 Imports System.Reflection
 
 Public Class PrintTests
+    ' Mono's page settings and preview need an installed printer: the cups-pdf stand-in.
+    Shared Sub New()
+        Dim setup As String = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../../stubs/printer/setup.sh"))
+        Process.Start("bash", """" & setup & """").WaitForExit()
+    End Sub
+
     Private Shared Function MakeGrid(ByVal rows As Integer) As DataGrid
         Dim t As New DataTable("EMP")
         t.Columns.Add("EMPNO", GetType(Integer))
