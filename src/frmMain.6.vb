@@ -243,7 +243,7 @@ Partial Public Class frmMain
 
     End Sub
 
-    Private Sub OnRefreshClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnConnect.Click
+    Private Sub OnRefreshClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnConnect.Click, MenuItem30.Click
         ConnectToDatabase(False, False)
     End Sub
 

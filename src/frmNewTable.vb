@@ -33,6 +33,8 @@ Partial Public Class frmNewTable
 
 
     Private Sub btnOk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
-        ' issue 5
+        NewTableScript = Me.rtxBox.Text
+        frmReturn = True
+        Me.Close()
     End Sub
 End Class

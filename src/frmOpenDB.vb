@@ -168,6 +168,6 @@ Public Class frmOpenDB
 
 
     Private Sub ListBox1_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
-        ' issue 3
+        If ListBox1.SelectedIndex >= 0 Then txbxConnStr.Text = ListBox1.SelectedItem.ToString
     End Sub
 End Class
