@@ -1,0 +1,231 @@
+Imports System.Reflection
+
+' Connect, browse, refresh, create, save and delete through frmMain, against the Oracle stand-in
+' (user SCOTT_BROWSE, made afresh by stubs/oracle/create_user.sh from the script below).
+Public Class BrowseTests
+    Private Const Schema As String =
+        "DROP VIEW IF EXISTS V_BROWSE_NEW;" & vbLf & "DROP VIEW IF EXISTS V_BAD;" & vbLf & "DROP SEQUENCE IF EXISTS SEQ_DEL;" & vbLf &
+        "DROP VIEW IF EXISTS EMP_SALES;" & vbLf & "DROP TABLE IF EXISTS EMP;" & vbLf & "DROP TABLE IF EXISTS DEPT;" & vbLf &
+        "DROP SEQUENCE IF EXISTS EMP_SEQ;" & vbLf &
+        "CREATE TABLE DEPT (DEPTNO NUMBER(2) PRIMARY KEY, DNAME VARCHAR2(14));" & vbLf &
+        "INSERT INTO DEPT VALUES (10, 'ACCOUNTING');" & vbLf &
+        "CREATE TABLE EMP (EMPNO NUMBER(4) PRIMARY KEY, ENAME VARCHAR2(10), SAL NUMBER(7,2));" & vbLf &
+        "INSERT INTO EMP VALUES (7369, 'SMITH', 800), (7499, 'ALLEN', 1600), (7521, 'WARD', 1250), (7566, 'JONES', 2975)," &
+        " (7654, 'MARTIN', 1250), (7698, 'BLAKE', 2850), (7782, 'CLARK', 2450), (7788, 'SCOTT', 3000), (7839, 'KING', 5000)," &
+        " (7844, 'TURNER', 1500), (7876, 'ADAMS', 1100), (7900, 'JAMES', 950), (7902, 'FORD', 3000), (7934, 'MILLER', 1300);" & vbLf &
+        "CREATE VIEW EMP_SALES AS SELECT EMPNO, ENAME FROM EMP WHERE SAL < 2000;" & vbLf &
+        "CREATE SEQUENCE EMP_SEQ START WITH 8000;" & vbLf &
+        "CREATE OR REPLACE PROCEDURE RAISE_SAL(P_EMPNO NUMBER) AS" & vbLf & "BEGIN" & vbLf & "  UPDATE EMP SET SAL = SAL + 1 WHERE EMPNO = P_EMPNO;" & vbLf & "END;" & vbLf & "/" & vbLf &
+        "CREATE OR REPLACE FUNCTION DEPT_TOTAL RETURN NUMBER AS" & vbLf & "BEGIN" & vbLf & "  RETURN 1;" & vbLf & "END;" & vbLf & "/" & vbLf &
+        "CREATE OR REPLACE PACKAGE EMP_PKG AS" & vbLf & "  FUNCTION HEADCOUNT RETURN NUMBER;" & vbLf & "END;" & vbLf & "/" & vbLf &
+        "CREATE OR REPLACE PACKAGE BODY EMP_PKG AS" & vbLf & "  FUNCTION HEADCOUNT RETURN NUMBER AS" & vbLf & "  BEGIN" & vbLf & "    RETURN 14;" & vbLf & "  END;" & vbLf & "END;" & vbLf & "/" & vbLf &
+        "CREATE OR REPLACE TRIGGER EMP_BI BEFORE INSERT ON EMP FOR EACH ROW" & vbLf & "BEGIN" & vbLf & "  NULL;" & vbLf & "END;" & vbLf & "/" & vbLf
+
+    Private Shared created As Boolean
+
+    Private Shared Sub CreateUser()
+        If created Then Exit Sub
+        Dim root As String = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../.."))
+        Dim sql As String = Path.GetTempFileName()
+        File.WriteAllText(sql, Schema)
+        Dim p As Process = Process.Start(New ProcessStartInfo("bash", "stubs/oracle/create_user.sh SCOTT_BROWSE TIGER " & sql) With {.WorkingDirectory = root, .UseShellExecute = False})
+        p.WaitForExit()
+        Assert.Equal(0, p.ExitCode)
+        created = True
+    End Sub
+
+    ' The main window connected to SCOTT_BROWSE without the dialog (as Refresh rebuilds the tree).
+    Private Shared Function Connected() As Dranelix.frmMain
+        CreateUser()
+        Dranelix.AppSettings.gstrOraInst = "ORCL"
+        Dranelix.AppSettings.gstrOraUser = "SCOTT_BROWSE"
+        Dranelix.AppSettings.gstrOraPass = "TIGER"
+        Dranelix.AppSettings.gstrUserName = "SCOTT_BROWSE"
+        Dim f As New Dranelix.frmMain
+        f.Show()
+        Application.DoEvents()
+        Run(f, "SetMode", True, False)
+        Return f
+    End Function
+
+    Private Shared Function Run(ByVal f As Object, ByVal name As String, ByVal ParamArray args() As Object) As Object
+        Return f.GetType().GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, args)
+    End Function
+
+    ' A control of a form (Friend in the program).
+    Private Shared Function C(ByVal f As Object, ByVal name As String) As Object
+        Return f.GetType().GetProperty(name, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)
+    End Function
+
+    Private Shared Function Node(ByVal f As Dranelix.frmMain, ByVal group As Integer, ByVal name As String) As TreeNode
+        For Each n As TreeNode In C(f, "tvwData").Nodes(0).Nodes(group).Nodes
+            If n.Text = name Then Return n
+        Next
+        Return Nothing
+    End Function
+
+    ' Acts on the first dialog of the given type that the code under test shows modally; a message
+    ' box's text goes into the returned list.
+    Private Shared Function OnDialog(ByVal typeName As String, ByVal act As Action(Of Form)) As List(Of String)
+        Dim seen As New List(Of String)
+        Dim t As New Timer With {.Interval = 100}
+        AddHandler t.Tick, Sub()
+                               For Each d As Form In Application.OpenForms
+                                   If d.GetType().Name = typeName Then
+                                       t.Stop()
+                                       Dim fld As FieldInfo = d.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
+                                       seen.Add(d.Text & ": " & If(fld Is Nothing, "", CStr(fld.GetValue(d))))
+                                       act(d)
+                                       Exit For
+                                   End If
+                               Next
+                           End Sub
+        t.Start()
+        Return seen
+    End Function
+
+    Private Shared Sub Press(ByVal d As Form, ByVal text As String)
+        For Each c As Control In d.Controls
+            If c.Text.Replace("&", "") = text Then CType(c, Button).PerformClick() : Exit Sub
+        Next
+        d.Close()
+    End Sub
+
+    <Fact>
+    Public Sub ConnectFillsTreeInOrderWithTags()
+        CreateUser()
+        Using f As New Dranelix.frmMain
+            f.Show()
+            OnDialog("frmOpenDB", Sub(d)
+                                      Dim o As Object = d
+                                      C(o, "txbxConnStr").Text = "orcl"
+                                      C(o, "txbxUserName").Text = "scott_browse"
+                                      C(o, "txbxPassword").Text = "TIGER"
+                                      C(o, "btnOk").PerformClick()
+                                  End Sub)
+            C(f, "MenuItem30").PerformClick()
+            Assert.Equal("SCOTT_BROWSE", Dranelix.AppSettings.gstrOraUser)
+            Dim groups = CType(C(f, "tvwData"), TreeView).Nodes(0).Nodes.Cast(Of TreeNode).Select(Function(n) n.Text).ToArray()
+            Assert.Equal({"Users", "Tables", "Indexes", "Views", "Procedures", "Functions", "Packages", "Triggers", "Sequences", "Types"}, groups)
+            Assert.Equal("Table", Node(f, 1, "EMP").Tag)
+            Assert.Equal("View", Node(f, 3, "EMP_SALES").Tag)
+            Assert.Equal("Procedure", Node(f, 4, "RAISE_SAL").Tag)
+            Assert.Equal("Function", Node(f, 5, "DEPT_TOTAL").Tag)
+            Assert.Equal("Package", Node(f, 6, "EMP_PKG").Tag)
+            Assert.Equal("Trigger", Node(f, 7, "EMP_BI").Tag)
+            Assert.Equal("Sequence", Node(f, 8, "EMP_SEQ").Tag)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub WrongPasswordShowsErrorAndKeepsDialogOpen()
+        CreateUser()
+        Using d As New Dranelix.frmOpenDB
+            d.Show()
+            C(d, "txbxConnStr").Text = "ORCL"
+            C(d, "txbxUserName").Text = "SCOTT_BROWSE"
+            C(d, "txbxPassword").Text = "WRONG"
+            Dim seen = OnDialog("MessageBoxForm", Sub(m) m.Close())
+            C(d, "btnOk").PerformClick()
+            Assert.False(d.ReturnCode)
+            Assert.True(d.Visible)
+            Assert.StartsWith("Connection Error: ", seen.Single())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub BrowseTableShowsAllRows()
+        Using f = Connected()
+            C(f, "tvwData").SelectedNode = Node(f, 1, "EMP")
+            Dim ds As DataSet = C(f, "DataGrid1").DataSource
+            Assert.Equal("SCOTT_BROWSE.EMP", ds.DataSetName)
+            Assert.Equal(14, ds.Tables("EMP").Rows.Count)
+            Assert.Equal("EMP", C(f, "DataGrid1").CaptionText)
+            Assert.True(C(f, "DataGrid1").Visible)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub NavigationMovesAndLabelFollows()
+        Using f = Connected()
+            C(f, "tvwData").SelectedNode = Node(f, 1, "EMP")
+            Assert.Equal("1 of 14", C(f, "lblNavigate").Text)
+            C(f, "btnNavigateBtn").PerformClick()
+            Assert.Equal("14 of 14", C(f, "lblNavigate").Text)
+            C(f, "btnNavigateUp").PerformClick()
+            Assert.Equal("13 of 14", C(f, "lblNavigate").Text)
+            Assert.Equal(13, C(f, "DataGrid1").CurrentRowIndex + 1)
+            C(f, "btnNavigateTop").PerformClick()
+            C(f, "btnNavigateDn").PerformClick()
+            Assert.Equal("2 of 14", C(f, "lblNavigate").Text)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ProcedureAndPackageShowSource()
+        Using f = Connected()
+            C(f, "tvwData").SelectedNode = Node(f, 4, "RAISE_SAL")
+            Assert.Equal("Procedure - RAISE_SAL", C(f, "lblScript").Text)
+            Assert.StartsWith("CREATE OR REPLACE PROCEDURE RAISE_SAL", C(f, "rchScript").Text)
+            C(f, "tvwData").SelectedNode = Node(f, 6, "EMP_PKG")
+            Assert.Contains("CREATE OR REPLACE PACKAGE BODY EMP_PKG", C(f, "rchScript").Text)
+            Assert.Same(C(f, "TabPage2"), C(f, "TabControl1").SelectedTab)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub RefreshKeepsSelection()
+        Using f = Connected()
+            C(f, "tvwData").SelectedNode = Node(f, 3, "EMP_SALES")
+            Dim before As TreeNode = C(f, "tvwData").SelectedNode
+            C(f, "MenuItem4").PerformClick()
+            Assert.NotSame(before, C(f, "tvwData").SelectedNode)
+            Assert.Equal(before.FullPath, C(f, "tvwData").SelectedNode.FullPath)
+            Assert.Equal("EMP_SALES", C(f, "DataGrid1").CaptionText)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub CreateAndSaveView()
+        Using f = Connected()
+            OnDialog("frmNewDBobject", Sub(d)
+                                           C(d, "TextBox1").Text = "v_browse_new"
+                                           C(d, "btnOk").PerformClick()
+                                       End Sub)
+            C(f, "mnuCreateView").PerformClick()
+            Assert.Equal("New View - V_BROWSE_NEW", C(f, "lblScript").Text)
+            C(f, "rchScript").Text = "CREATE OR REPLACE VIEW V_BROWSE_NEW AS SELECT ENAME FROM EMP"
+            C(f, "btnScript").PerformClick()
+            Assert.Same(Node(f, 3, "V_BROWSE_NEW"), C(f, "tvwData").SelectedNode)
+            Assert.Equal(14, CType(C(f, "DataGrid1").DataSource, DataSet).Tables(0).Rows.Count)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub FailingScriptReportsAndChangesNothing()
+        Using f = Connected()
+            C(f, "lblScript").Text = "New View - V_BAD"
+            C(f, "rchScript").Text = "CREATE OR REPLACE VIEW V_BAD AS SELECT * FROM NO_SUCH_TABLE"
+            Dim seen = OnDialog("MessageBoxForm", Sub(m) m.Close())
+            C(f, "btnScript").PerformClick()
+            Assert.Contains("NO_SUCH_TABLE", seen.Single(), StringComparison.OrdinalIgnoreCase)
+            Run(f, "SetMode", True, False)
+            Assert.Null(Node(f, 3, "V_BAD"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub DeleteKeyDropsTheObject()
+        Using f = Connected()
+            C(f, "lblScript").Text = "New Sequence - SEQ_DEL"
+            C(f, "rchScript").Text = "CREATE SEQUENCE SEQ_DEL"
+            C(f, "btnScript").PerformClick()
+            Assert.Same(Node(f, 8, "SEQ_DEL"), C(f, "tvwData").SelectedNode)
+            OnDialog("MessageBoxForm", Sub(m) Press(m, "Yes"))
+            Run(f, "HandleTreeKeyDown", C(f, "tvwData"), New KeyEventArgs(Keys.Delete))
+            Assert.Null(Node(f, 8, "SEQ_DEL"))
+            Run(f, "SetMode", True, False)
+            Assert.Null(Node(f, 8, "SEQ_DEL"))
+        End Using
+    End Sub
+End Class
