@@ -27,6 +27,7 @@ Partial Public Class frmMain
         If Not bRefresh Then
             Dim frm As New frmOpenDB
             frm.SourceTarget = bTarget
+            frm.rbOracle.Checked = True
             frm.ShowDialog()
             If Not frm.ReturnCode Then Exit Sub
             AppSettings.gstrOraInst = AppSettings.connStr
@@ -235,6 +236,8 @@ Partial Public Class frmMain
     ''' The toolbar's images and the Save button follow the tab that shows, as the hover handlers do.
     ''' </summary>
     Private Sub UpdateToolbarImages(ByVal sender As Object, ByVal e As System.EventArgs) Handles TabControl1.SelectedIndexChanged, TabPage1.VisibleChanged, TabPage2.VisibleChanged
+        ' the tab pages change visibility while InitializeComponent builds them, before the images exist
+        If imagingVariables Is Nothing Then Exit Sub
         Me.btnPrint.Image = imagingVariables.StringImage(IIf(Me.DataGrid1.Visible, imagingVariables.gifPrint, imagingVariables.gifPrint0))
         Me.btnFilter.Image = imagingVariables.StringImage(IIf(Me.DataGrid1.Visible, IIf(IsFilterActive, imagingVariables.FilterDescIcon, imagingVariables.gifFilter), imagingVariables.gifFilter0))
         Me.btnFont.Image = imagingVariables.StringImage(IIf(Me.DataGrid1.Visible, imagingVariables.gifFont, imagingVariables.gifFont0))

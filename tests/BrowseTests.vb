@@ -84,6 +84,16 @@ Public Class BrowseTests
         Return seen
     End Function
 
+    ' Create ... from the tree's menu, naming the object in frmNewDBobject: the Script tab then holds
+    ' its template.
+    Private Shared Sub CreateFromMenu(ByVal f As Dranelix.frmMain, ByVal menu As String, ByVal name As String)
+        OnDialog("frmNewDBobject", Sub(d)
+                                       C(d, "TextBox1").Text = name
+                                       C(d, "btnOk").PerformClick()
+                                   End Sub)
+        C(f, menu).PerformClick()
+    End Sub
+
     Private Shared Sub Press(ByVal d As Form, ByVal text As String)
         For Each c As Control In d.Controls
             If c.Text.Replace("&", "") = text Then CType(c, Button).PerformClick() : Exit Sub
@@ -178,9 +188,10 @@ Public Class BrowseTests
         Using f = Connected()
             C(f, "tvwData").SelectedNode = Node(f, 3, "EMP_SALES")
             Dim before As TreeNode = C(f, "tvwData").SelectedNode
+            Dim fullPath As String = before.FullPath
             C(f, "MenuItem4").PerformClick()
             Assert.NotSame(before, C(f, "tvwData").SelectedNode)
-            Assert.Equal(before.FullPath, C(f, "tvwData").SelectedNode.FullPath)
+            Assert.Equal(fullPath, C(f, "tvwData").SelectedNode.FullPath)
             Assert.Equal("EMP_SALES", C(f, "DataGrid1").CaptionText)
         End Using
     End Sub
@@ -188,14 +199,11 @@ Public Class BrowseTests
     <Fact>
     Public Sub CreateAndSaveView()
         Using f = Connected()
-            OnDialog("frmNewDBobject", Sub(d)
-                                           C(d, "TextBox1").Text = "v_browse_new"
-                                           C(d, "btnOk").PerformClick()
-                                       End Sub)
-            C(f, "mnuCreateView").PerformClick()
+            CreateFromMenu(f, "mnuCreateView", "v_browse_new")
             Assert.Equal("New View - V_BROWSE_NEW", C(f, "lblScript").Text)
             C(f, "rchScript").Text = "CREATE OR REPLACE VIEW V_BROWSE_NEW AS SELECT ENAME FROM EMP"
             C(f, "btnScript").PerformClick()
+            Assert.NotNull(Node(f, 3, "V_BROWSE_NEW"))
             Assert.Same(Node(f, 3, "V_BROWSE_NEW"), C(f, "tvwData").SelectedNode)
             Assert.Equal(14, CType(C(f, "DataGrid1").DataSource, DataSet).Tables(0).Rows.Count)
         End Using
@@ -204,11 +212,11 @@ Public Class BrowseTests
     <Fact>
     Public Sub FailingScriptReportsAndChangesNothing()
         Using f = Connected()
-            C(f, "lblScript").Text = "New View - V_BAD"
+            CreateFromMenu(f, "mnuCreateView", "V_BAD")
             C(f, "rchScript").Text = "CREATE OR REPLACE VIEW V_BAD AS SELECT * FROM NO_SUCH_TABLE"
             Dim seen = OnDialog("MessageBoxForm", Sub(m) m.Close())
             C(f, "btnScript").PerformClick()
-            Assert.Contains("NO_SUCH_TABLE", seen.Single(), StringComparison.OrdinalIgnoreCase)
+            Assert.Contains("ORA-00942", seen.Single())
             Run(f, "SetMode", True, False)
             Assert.Null(Node(f, 3, "V_BAD"))
         End Using
@@ -217,9 +225,9 @@ Public Class BrowseTests
     <Fact>
     Public Sub DeleteKeyDropsTheObject()
         Using f = Connected()
-            C(f, "lblScript").Text = "New Sequence - SEQ_DEL"
-            C(f, "rchScript").Text = "CREATE SEQUENCE SEQ_DEL"
+            CreateFromMenu(f, "mnuCreateSequence", "SEQ_DEL")
             C(f, "btnScript").PerformClick()
+            Assert.NotNull(Node(f, 8, "SEQ_DEL"))
             Assert.Same(Node(f, 8, "SEQ_DEL"), C(f, "tvwData").SelectedNode)
             OnDialog("MessageBoxForm", Sub(m) Press(m, "Yes"))
             Run(f, "HandleTreeKeyDown", C(f, "tvwData"), New KeyEventArgs(Keys.Delete))
