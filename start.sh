@@ -8,6 +8,6 @@ if [ ! -f "$exe" ] || [ -n "$(find src stubs -newer "$exe" \( -name '*.vb' -o -n
   dotnet build src/Dranelix.vbproj -v q -nologo
 fi
 bash stubs/oracle/start.sh
-[ -f stubs/printer/setup.sh ] && bash stubs/printer/setup.sh
+[ -f stubs/printer/setup.sh ] && { bash stubs/printer/setup.sh || echo "no PDF printer: printing and preview are not available"; }
 . stubs/env.sh
 exec mono "$exe" "$@"
