@@ -2,13 +2,18 @@ Option Strict On
 Option Explicit On
 Public Class BackgroundForm
 
+    Public Sub New()
+        MyBase.New()
+        InitializeComponent()
+    End Sub
+
     Protected Overrides Sub OnPaint(ByVal e As System.Windows.Forms.PaintEventArgs)
         Dim RelColor As Color = Color.FromKnownColor(KnownColor.ControlText)
         If KnownColor.InactiveCaption.Equals(Color.Black) Then
             RelColor = Color.White
         End If
 
-        Dim MdiChild As frmRelations = New frmRelations
+        Dim MdiChild As frmRelations
         ' The parent must be a frmRelations, since the relation coordinate arrays are read from
         ' it.
         MdiChild = CType(Me.MdiParent, frmRelations)

@@ -86,6 +86,14 @@ Public Class RegisterForm
 
     End Sub
 
+    Private Sub ExpiryTimer_Tick(ByVal sender As Object, ByVal e As System.EventArgs) Handles ExpiryTimer.Tick
+
+        'the offer expires: close the form
+        Me.ExpiryTimer.Enabled = False
+        Me.Close()
+
+    End Sub
+
     Private Sub CancelButton_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles CancelButton.Click
 
         'cancel the form

@@ -22,6 +22,75 @@ Public Class frmRelations
     Public arrRelXRight() As Integer
     Public arrRelYRight() As Integer
 
+    Public Sub New()
+        MyBase.New()
+        InitializeComponent()
+    End Sub
+
+    Private Sub frmRelations_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        strConn = "Provider=MSDAORA; Data Source=" & AppSettings.gstrOraInst & "; " & _
+                  "User ID=" & AppSettings.gstrOraUser & "; " & _
+                  "Password=" & AppSettings.gstrOraPass & ";"
+        arrRelChild = New String() {}
+        arrRelParent = New String() {}
+        arrRelXLeft = New Integer() {}
+        arrRelYLeft = New Integer() {}
+        arrRelXRight = New Integer() {}
+        arrRelYRight = New Integer() {}
+
+        winMainForm = New BackgroundForm
+        winMainForm.MdiParent = Me
+        winMainForm.Location = New Point(0, 0)
+        winMainForm.Size = New Size(SystemInformation.WorkingArea.Width * 2, SystemInformation.WorkingArea.Height * 2)
+        winMainForm.Show()
+
+        Dim objTable As New DataTable
+        Try
+            Dim OleDbConnection1 As New OleDb.OleDbConnection(strConn)
+            OleDbConnection1.Open()
+            Dim myDataAdapter As New OleDb.OleDbDataAdapter("select table_name from user_tables order by table_name", OleDbConnection1)
+            myDataAdapter.Fill(objTable)
+            OleDbConnection1.Close()
+        Catch ex As Exception
+            MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Warning)
+        End Try
+
+        ' Table windows are laid out on a grid of 160 x 180 pixel slots, the slot (n, m) at 80 * n + 10, 90 * m + 10.
+        Dim intPerRow As Integer = Math.Max(1, (Me.ClientSize.Width - 20) \ 160)
+        Dim k As Integer
+        For k = 0 To objTable.Rows.Count - 1
+            Dim strTable As String = CStr(objTable.Rows(k)(0))
+            Dim n As Integer = 2 * (k Mod intPerRow)
+            Dim m As Integer = 2 * (k \ intPerRow)
+            Dim frm As New tblForm
+            frm.Name = "tblFormTable_" & strTable
+            frm.Text = strTable
+            frm.MdiParent = Me
+            frm.Bounds = New Rectangle(80 * n + 10, 90 * m + 10, 150, 170)
+            Dim tv As New TreeView
+            tv.Dock = DockStyle.Fill
+            Dim tnRoot As TreeNode = tv.Nodes.Add(strTable)
+            Dim strNode As String
+            For Each strNode In New String() {"Fields", "Constraints", "Indexes", "Properties"}
+                tnRoot.Nodes.Add(strNode).Tag = strNode & " " & strTable
+            Next
+            tnRoot.Expand()
+            frm.Controls.Add(tv)
+            AddHandler tv.AfterSelect, AddressOf ExpandDetails
+            AddHandler frm.Move, AddressOf moveForm
+            AddHandler frm.Closed, AddressOf resetPos
+            AddHandler frm.ResizeBegin, AddressOf DragStartControl
+            AddHandler frm.ResizeEnd, AddressOf DragStopControl
+            AddConstraints(tv, n, m)
+            frm.Show()
+        Next
+        ' Every window then gives both ends of its relations their position.
+        Dim child As Form
+        For Each child In Me.MdiChildren
+            If TypeOf child Is tblForm Then moveForm(child, EventArgs.Empty)
+        Next
+    End Sub
+
     Private Sub moveForm(ByVal senderControl As Object, ByVal e As System.EventArgs)
         blnDrag = True
         Dim ctl As New Form
@@ -31,11 +100,9 @@ Public Class frmRelations
             ' Only the part of the window name after its first 13 characters is compared with the
             ' table names stored in the relation arrays.
             If arrRelChild(i) = ctl.Name.Substring(13) Then
-                ' -10 means "no position". An end takes the window position only if the opposite
-                ' end already has one; otherwise it becomes -10. The result therefore depends on
-                ' which of the two table windows is moved first.
-                arrRelXLeft(i) = IIf(arrRelXRight(i) = -10, -10, ctl.Left)
-                arrRelYLeft(i) = IIf(arrRelYRight(i) = -10, -10, ctl.Top)
+                ' -10 at both ends means a closed window (resetPos): the relation keeps no position.
+                arrRelXLeft(i) = IIf(arrRelXRight(i) = -10 And arrRelXLeft(i) = -10, -10, ctl.Left)
+                arrRelYLeft(i) = IIf(arrRelYRight(i) = -10 And arrRelYLeft(i) = -10, -10, ctl.Top)
             End If
             If arrRelParent(i) = ctl.Name.Substring(13) Then
                 arrRelXRight(i) = IIf(arrRelXLeft(i) = -10, -10, ctl.Left)
@@ -413,6 +480,7 @@ Public Class frmRelations
                                         objDataSet.Tables(sp & "_Constraint").Clear()
                                     End If
                                     With myDataAdapter
+                                        .TableMappings.Clear()
                                         .TableMappings.Add("Table", sp & "_Constraint")
                                         c = "select table_name from USER_CONSTRAINTS where CONSTRAINT_NAME=?"
                                         .SelectCommand = New OleDb.OleDbCommand(c, OleDbConnection1)

@@ -15,6 +15,13 @@ Public Class frmSecureCode
     Public curAppName As String
     Public frmNumber As String
 
+    Private Sub frmSecureCode_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        Me.Text = curAppName & " - " & Me.Text
+        Label1.Text = "                of " & curAppName & " (product " & frmNumber & ")" & vbCrLf & "gives your Secure Code; type it below:"
+        LinkLabel1.Links(0).LinkData = "http://www.regsoft.net/purchase.php3?productid=" & frmNumber
+        LinkLabel2.Links(0).LinkData = "mailto:info@fabrik.example?subject=" & curAppName & " Secure Code&body=Product " & frmNumber
+    End Sub
+
     ''' <summary>
     ''' Closes the form without reading TextBox1.
     ''' </summary>

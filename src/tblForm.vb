@@ -5,4 +5,9 @@ Option Explicit On
 ''' </summary>
 Public Class tblForm
 
+    Public Sub New()
+        MyBase.New()
+        InitializeComponent()
+    End Sub
+
 End Class
