@@ -30,9 +30,8 @@ Public Class RegisterForm
         Me.ExpiryTimer.Enabled = True
 
         ' Height is set from the Secure Code button's position. Example: 133 + 24 + 2 gives the
-        ' designer's 159 client height. When ScreenWidth is 1024, the button's height is not
-        ' added, so the form ends at its top edge.
-        Me.Height = Me.SecureCodeButton.Top + IIf(ScreenWidth = 1024, 0, SecureCodeButton.Height + 2) + SystemInformation.BorderSize.Height + SystemInformation.FrameBorderSize.Height + SystemInformation.Border3DSize.Height + SystemInformation.CaptionHeight
+        ' designer's 159 client height, so the button stays on the form.
+        Me.Height = Me.SecureCodeButton.Top + SecureCodeButton.Height + 2 + SystemInformation.BorderSize.Height + SystemInformation.FrameBorderSize.Height + SystemInformation.Border3DSize.Height + SystemInformation.CaptionHeight
 
     End Sub
 

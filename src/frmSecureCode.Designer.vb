@@ -47,7 +47,7 @@ Partial Public Class frmSecureCode
         '
         Me.LinkLabel1.Location = New System.Drawing.Point(13, 19)
         Me.LinkLabel1.Name = "LinkLabel1"
-        Me.LinkLabel1.Size = New System.Drawing.Size(65, 13)
+        Me.LinkLabel1.Size = New System.Drawing.Size(65, 16)
         Me.LinkLabel1.TabIndex = 3
         Me.LinkLabel1.TabStop = True
         Me.LinkLabel1.Text = "Registration"
@@ -80,7 +80,7 @@ Partial Public Class frmSecureCode
         '
         Me.LinkLabel2.Location = New System.Drawing.Point(24, 93)
         Me.LinkLabel2.Name = "LinkLabel2"
-        Me.LinkLabel2.Size = New System.Drawing.Size(146, 13)
+        Me.LinkLabel2.Size = New System.Drawing.Size(146, 16)
         Me.LinkLabel2.TabIndex = 4
         Me.LinkLabel2.TabStop = True
         Me.LinkLabel2.Text = "Send Secure Code"

@@ -17,7 +17,7 @@ Public Class frmSecureCode
 
     Private Sub frmSecureCode_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Me.Text = curAppName & " - " & Me.Text
-        Label1.Text = "                of " & curAppName & " (product " & frmNumber & ")" & vbCrLf & "gives your Secure Code; type it below:"
+        Label1.Text = "                      page of " & curAppName & " (product " & frmNumber & ")"
         LinkLabel1.Links(0).LinkData = "http://www.regsoft.net/purchase.php3?productid=" & frmNumber
         LinkLabel2.Links(0).LinkData = "mailto:info@fabrik.example?subject=" & curAppName & " Secure Code&body=Product " & frmNumber
     End Sub
