@@ -48,7 +48,7 @@ Public Class frmRelations
         Try
             Dim OleDbConnection1 As New OleDb.OleDbConnection(strConn)
             OleDbConnection1.Open()
-            Dim myDataAdapter As New OleDb.OleDbDataAdapter("select table_name from user_tables order by table_name", OleDbConnection1)
+            Dim myDataAdapter As New OleDb.OleDbDataAdapter("select TABLE_NAME from USER_TABLES order by TABLE_NAME", OleDbConnection1)
             myDataAdapter.Fill(objTable)
             OleDbConnection1.Close()
         Catch ex As Exception
