@@ -29,7 +29,7 @@ Public Class RelationsTests
 
     Private Shared Function TableTree(ByVal frm As Dranelix.frmRelations, ByVal strTable As String) As TreeView
         For Each child As Form In frm.MdiChildren
-            If child.Name.Substring(13) = strTable Then Return CType(child.Controls(0), TreeView)
+            If TypeOf child Is Dranelix.tblForm AndAlso child.Name.Substring(13) = strTable Then Return CType(child.Controls(0), TreeView)
         Next
         Return Nothing
     End Function
