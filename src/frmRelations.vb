@@ -31,6 +31,8 @@ Public Class frmRelations
         strConn = "Provider=MSDAORA; Data Source=" & AppSettings.gstrOraInst & "; " & _
                   "User ID=" & AppSettings.gstrOraUser & "; " & _
                   "Password=" & AppSettings.gstrOraPass & ";"
+        Me.Size = New Size(CInt(SystemInformation.WorkingArea.Width * 0.9), CInt(SystemInformation.WorkingArea.Height * 0.9))
+        Me.CenterToScreen()
         arrRelChild = New String() {}
         arrRelParent = New String() {}
         arrRelXLeft = New Integer() {}
