@@ -144,9 +144,14 @@ Partial Public Class frmMain
     ''' </summary>
     Private Sub ShowSource(ByVal strName As String, ByVal strKind As String)
         Dim objTable As New DataTable
-        Dim da As New OleDbDataAdapter("SELECT TYPE, LINE, TEXT FROM USER_SOURCE WHERE NAME = ? AND TYPE LIKE ? ORDER BY TYPE, LINE", ConnectionString())
+        Dim strSql As String = "SELECT TYPE, LINE, TEXT FROM USER_SOURCE WHERE NAME = ? AND TYPE LIKE ? ORDER BY TYPE, LINE"
+        If strKind = "Sequence" Then
+            ' a sequence keeps no source: its definition is rebuilt from USER_SEQUENCES
+            strSql = "SELECT 1 AS LINE, 'CREATE SEQUENCE ' || SEQUENCE_NAME || ' MINVALUE ' || MIN_VALUE || ' MAXVALUE ' || MAX_VALUE || ' INCREMENT BY ' || INCREMENT_BY || ' START WITH ' || LAST_NUMBER || CASE CACHE_SIZE WHEN 0 THEN ' NOCACHE' ELSE ' CACHE ' || CACHE_SIZE END || CASE CYCLE_FLAG WHEN 'Y' THEN ' CYCLE' ELSE ' NOCYCLE' END || ';' AS TEXT FROM USER_SEQUENCES WHERE SEQUENCE_NAME = ?"
+        End If
+        Dim da As New OleDbDataAdapter(strSql, ConnectionString())
         da.SelectCommand.Parameters.AddWithValue("@name", strName)
-        da.SelectCommand.Parameters.AddWithValue("@type", UCase(strKind) & "%")
+        If strKind <> "Sequence" Then da.SelectCommand.Parameters.AddWithValue("@type", UCase(strKind) & "%")
         da.Fill(objTable)
 
         Dim sb As New System.Text.StringBuilder

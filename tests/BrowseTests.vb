@@ -179,6 +179,8 @@ Public Class BrowseTests
             Assert.StartsWith("CREATE OR REPLACE PROCEDURE RAISE_SAL", C(f, "rchScript").Text)
             C(f, "tvwData").SelectedNode = Node(f, 6, "EMP_PKG")
             Assert.Contains("CREATE OR REPLACE PACKAGE BODY EMP_PKG", C(f, "rchScript").Text)
+            C(f, "tvwData").SelectedNode = Node(f, 8, "EMP_SEQ")
+            Assert.StartsWith("CREATE SEQUENCE EMP_SEQ MINVALUE 1", C(f, "rchScript").Text)
             Assert.Same(C(f, "TabPage2"), C(f, "TabControl1").SelectedTab)
         End Using
     End Sub

@@ -7,6 +7,7 @@
 ' - CREATE [OR REPLACE] TYPE [BODY] and DROP TYPE [BODY] keep the type's source in the table
 '   SYS$TYPE_SOURCE of the user's schema (stubs/oracle/dictionary.sql), which USER_OBJECTS and
 '   USER_SOURCE read;
+' - USER_SEQUENCES is read from the sequences themselves;
 ' - errors read like Oracle's (ORA-nnnnn).
 Imports System.Data.Common
 Imports System.Text
@@ -38,6 +39,7 @@ Namespace Global.System.Data.OleDb
                 DropType(conn, m.Groups("b").Success, Unquote(m.Groups("n").Value))
                 Return Nothing
             End If
+            If Regex.IsMatch(s, "\bUSER_SEQUENCES\b") Then FillSequences(conn)
             m = Regex.Match(s, "^\s*ALTER\s+TABLE\s+(\S+)\s+MODIFY\s+(?!COLUMN\s)(.*?)\s*;?\s*$", RegexOptions.Singleline)
             If m.Success Then Return Modify(conn, m.Groups(1).Value, m.Groups(2).Value)
             m = Regex.Match(s, "^\s*CREATE\s+(GLOBAL\s+TEMPORARY\s+)?TABLE\s+\S+\s*\(", RegexOptions.Singleline)
@@ -329,6 +331,26 @@ Namespace Global.System.Data.OleDb
                 Throw New OleDbException("ORA-04043: object " & typeName & " does not exist")
             End If
             Run(conn, "DELETE FROM SYS$TYPE_SOURCE WHERE NAME = @p0 AND TYPE IN " & kinds, typeName)
+        End Sub
+
+        ''' <summary>
+        ''' USER_SEQUENCES: MariaDB keeps a sequence's settings in the sequence itself, so a query that
+        ''' names the view first gets them copied into a temporary table of that name.
+        ''' </summary>
+        Private Sub FillSequences(ByVal conn As OleDbConnection)
+            Dim names As New List(Of String)
+            Using c As DbCommand = conn.Inner.CreateCommand()
+                c.CommandText = "SELECT TABLE_NAME FROM information_schema.TABLES WHERE TABLE_SCHEMA = DATABASE() AND TABLE_TYPE = 'SEQUENCE'"
+                Using r As DbDataReader = c.ExecuteReader()
+                    While r.Read()
+                        names.Add(r.GetString(0))
+                    End While
+                End Using
+            End Using
+            Run(conn, "CREATE OR REPLACE TEMPORARY TABLE USER_SEQUENCES (SEQUENCE_NAME VARCHAR2(128), MIN_VALUE NUMBER, MAX_VALUE NUMBER(28), INCREMENT_BY NUMBER, CYCLE_FLAG VARCHAR2(1), CACHE_SIZE NUMBER, LAST_NUMBER NUMBER(28))")
+            For Each n As String In names
+                Run(conn, "INSERT INTO USER_SEQUENCES SELECT @p0, minimum_value, maximum_value, increment, CASE cycle_option WHEN 1 THEN 'Y' ELSE 'N' END, cache_size, next_not_cached_value FROM `" & n.Replace("`", "``") & "`", n)
+            Next
         End Sub
 
         ''' <summary>The message Oracle gives for the MariaDB error ex, or MariaDB's own message.</summary>
