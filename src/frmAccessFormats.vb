@@ -24,7 +24,7 @@ Public Class frmAccessFormats
         Me.Close()
     End Sub
 
-    Private Sub frmAccessFormats_Load(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub frmAccessFormats_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Access2000Option.Select()
     End Sub
 

@@ -83,7 +83,7 @@ Partial Public Class frmConvert
     Public DBView As DataView
     Private ArrDBFieldsDat(,) As String
     Private arrMaxColsHTML() As Object
-    Private MainForm As frmMain
+    Friend MainForm As frmMain
 
     ' Ending the work ... the file gets saved
     Public Function Save()

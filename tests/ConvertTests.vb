@@ -1,0 +1,132 @@
+Imports System.Reflection
+
+' Convert to and Command window (issue 10): Convert in the main window opens frmConvert for the rows
+' the grid shows, which writes them as text, CSV, HTML, an Access database and an Excel workbook; the
+' Command window starts the SQL*Plus stand-in with the connected login.
+Public Class ConvertTests
+    Private Const Flags As BindingFlags = BindingFlags.Instance Or BindingFlags.Public Or BindingFlags.NonPublic
+
+    Private Shared Function Member(ByVal o As Object, ByVal name As String) As Object
+        Dim p As PropertyInfo = o.GetType().GetProperty(name, Flags)
+        If p IsNot Nothing Then Return p.GetValue(o, Nothing)
+        Return o.GetType().GetField(name, Flags).GetValue(o)
+    End Function
+
+    ' Shows a main window whose grid holds SCOTT.EMP (with a ROWID column) as browsing fills it, clicks
+    ' Convert, picks list item `item` in frmConvert and confirms `file` as the save dialog does; in the
+    ' Access format dialog it clicks `accessButton`.
+    Private Shared Sub ConvertGrid(ByVal item As Integer, ByVal file As String, Optional ByVal accessButton As String = "btnOk")
+        Dim ds As New DataSet("SCOTT.EMP")
+        Dim t As DataTable = ds.Tables.Add("EMP")
+        t.Columns.Add("EMPNO", GetType(Decimal))
+        t.Columns.Add("ENAME", GetType(String))
+        t.Columns.Add("ROWID", GetType(String))
+        t.Rows.Add(7369D, "SMITH", "AAAR1")
+        t.Rows.Add(7499D, "ALLEN", "AAAR2")
+        If IO.File.Exists(file) Then IO.File.Delete(file)
+        Using f As New Dranelix.frmMain
+            f.Show()
+            Dim dg As DataGrid = Member(f, "DataGrid1")
+            dg.SetDataBinding(ds, "EMP")
+            dg.Visible = True
+            Dim ticks As Integer
+            Dim drive As New Timer With {.Interval = 200}
+            AddHandler drive.Tick, Sub()
+                                       ticks += 1
+                                       For Each frm As Form In Application.OpenForms.Cast(Of Form).ToArray()
+                                           If ticks > 50 Then
+                                               If Not frm Is f Then frm.Close()
+                                           ElseIf TypeOf frm Is Dranelix.frmAccessFormats Then
+                                               Member(frm, accessButton).PerformClick()
+                                           ElseIf TypeOf frm Is Dranelix.frmConvert AndAlso frm.Tag Is Nothing Then
+                                               frm.Tag = "driven"
+                                               Member(frm, "ListView1").Items(item).Selected = True
+                                               Member(frm, "dlgSave").FileName = file
+                                               frm.BeginInvoke(New MethodInvoker(Sub() frm.GetType().GetMethod("dlgSave_FileOk", Flags).Invoke(frm, New Object() {Nothing, New ComponentModel.CancelEventArgs})))
+                                           End If
+                                       Next
+                                   End Sub
+            drive.Start()
+            f.GetType().GetMethod("ConvertGrid", Flags).Invoke(f, New Object() {Nothing, EventArgs.Empty})
+            drive.Stop()
+        End Using
+    End Sub
+
+    <Theory>
+    <InlineData(0, "txt", "7369" & vbTab & "SMITH")>
+    <InlineData(1, "csv", "7499,ALLEN")>
+    <InlineData(2, "htm", "<TD>7369</TD><TD>SMITH</TD>")>
+    Public Sub GridRowsConvertToTextCsvAndHtml(ByVal item As Integer, ByVal ext As String, ByVal expected As String)
+        Dim file As String = IO.Path.Combine(IO.Path.GetTempPath(), "SCOTT_EMP." & ext)
+        ConvertGrid(item, file)
+        Dim text As String = IO.File.ReadAllText(file)
+        Assert.Contains(expected, text)
+        Assert.DoesNotContain("AAAR1", text)
+    End Sub
+
+    <Fact>
+    Public Sub GridRowsConvertToAccessDatabase()
+        Dim file As String = IO.Path.Combine(IO.Path.GetTempPath(), "SCOTT_EMP.mdb")
+        ConvertGrid(3, file)
+        Using con As New OleDb.OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & file)
+            con.Open()
+            Dim da As New OleDb.OleDbDataAdapter("SELECT EMPNO, ENAME FROM Table_EMP ORDER BY EMPNO", con)
+            Dim rows As New DataTable
+            da.Fill(rows)
+            Assert.Equal(2, rows.Rows.Count)
+            Assert.Equal("ALLEN", rows.Rows(1)("ENAME").ToString)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub CancelledAccessFormatWritesNoDatabase()
+        Dim file As String = IO.Path.Combine(IO.Path.GetTempPath(), "SCOTT_EMP_cancel.mdb")
+        ConvertGrid(3, file, "btnCancel")
+        Assert.False(IO.File.Exists(file))
+    End Sub
+
+    <Fact>
+    Public Sub GridRowsConvertToExcelWorkbook()
+        Dim file As String = IO.Path.Combine(IO.Path.GetTempPath(), "SCOTT_EMP.xls")
+        ConvertGrid(4, file)
+        Dim doc As New Xml.XmlDocument
+        doc.Load(file)
+        Dim ns As New Xml.XmlNamespaceManager(doc.NameTable)
+        ns.AddNamespace("ss", "urn:schemas-microsoft-com:office:spreadsheet")
+        Dim rows As Xml.XmlNodeList = doc.SelectNodes("//ss:Worksheet[@ss:Name='EMP']/ss:Table/ss:Row", ns)
+        Assert.Equal(3, rows.Count)
+        Assert.Equal("ENAME", rows(0).SelectNodes("ss:Cell/ss:Data", ns)(1).InnerText)
+        Assert.Equal("7499", rows(2).SelectNodes("ss:Cell/ss:Data", ns)(0).InnerText)
+        Assert.Equal("ALLEN", rows(2).SelectNodes("ss:Cell/ss:Data", ns)(1).InnerText)
+        Assert.Equal(2, rows(2).SelectNodes("ss:Cell/ss:Data", ns).Count)
+    End Sub
+
+    <Fact>
+    Public Sub CommandWindowStartsSqlPlusWithTheLogin()
+        Dim log As String = IO.Path.Combine(IO.Path.GetTempPath(), "sqlplus_convert.log")
+        Dim bin As String = IO.Path.GetFullPath(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../../stubs/sqlplus/bin"))
+        Dim display As String = Environment.GetEnvironmentVariable("DISPLAY")
+        If IO.File.Exists(log) Then IO.File.Delete(log)
+        Dranelix.AppSettings.gstrOraUser = "SCOTT_CONVERT"
+        Dranelix.AppSettings.gstrOraPass = "tiger"
+        Dranelix.AppSettings.gstrOraInst = "localhost"
+        Using f As New Dranelix.frmMain
+            Dim tv As TreeView = Member(f, "tvwData")
+            tv.Nodes.Add("SCOTT_CONVERT@localhost")
+            Environment.SetEnvironmentVariable("path", bin)
+            Environment.SetEnvironmentVariable("SQLPLUS_STANDIN_LOG", log)
+            Environment.SetEnvironmentVariable("DISPLAY", Nothing)
+            Try
+                Member(f, "mnCmd").PerformClick()
+            Finally
+                Environment.SetEnvironmentVariable("DISPLAY", display)
+            End Try
+        End Using
+        Dim waited As Integer
+        Do While Not IO.File.Exists(log) AndAlso waited < 100
+            Threading.Thread.Sleep(100)
+            waited += 1
+        Loop
+        Assert.Equal("SCOTT_CONVERT/tiger@localhost", IO.File.ReadAllText(log).Trim())
+    End Sub
+End Class
