@@ -68,12 +68,16 @@ Public Class ConvertTests
     Public Sub GridRowsConvertToAccessDatabase()
         Dim file As String = IO.Path.Combine(IO.Path.GetTempPath(), "SCOTT_EMP.mdb")
         ConvertGrid(3, file)
-        Using con As New OleDb.OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & file)
+        ' The program's OLE DB stand-in (the framework's System.Data.OleDb has the same name).
+        Dim jet As Type = GetType(Dranelix.frmMain).Assembly.GetType("System.Data.OleDb.OleDbConnection")
+        Using con As Common.DbConnection = Activator.CreateInstance(jet, "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & file)
             con.Open()
-            Dim da As New OleDb.OleDbDataAdapter("SELECT EMPNO, ENAME FROM Table_EMP ORDER BY EMPNO", con)
+            Dim cmd As Common.DbCommand = con.CreateCommand()
+            cmd.CommandText = "SELECT EMPNO, ENAME FROM Table_EMP ORDER BY EMPNO"
             Dim rows As New DataTable
-            da.Fill(rows)
+            rows.Load(cmd.ExecuteReader())
             Assert.Equal(2, rows.Rows.Count)
+            Assert.Equal(7499, CInt(rows.Rows(1)("EMPNO")))
             Assert.Equal("ALLEN", rows.Rows(1)("ENAME").ToString)
         End Using
     End Sub
