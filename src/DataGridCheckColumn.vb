@@ -1,4 +1,12 @@
+''' <summary>
+''' Check box column over an integer column that holds 1 for ticked and 0 for clear.
+''' </summary>
 Public Class DataGridCheckColumn
     Inherits DataGridBoolColumn
-    ' issue 6
+
+    Public Sub New()
+        TrueValue = 1
+        FalseValue = 0
+        AllowNull = False
+    End Sub
 End Class

@@ -75,12 +75,21 @@ Public Class DataGridComboBox
     Dim PointB As PointF
     Dim ButtonRect As Rectangle
 
+    Public Sub New()
+        MyBase.New()
+        ' Fixed3D, the default the BorderStyle property declares, keeps the combo's own painting;
+        ' the brushes serve the flat painting of the other styles.
+        _borderStyle = System.Windows.Forms.BorderStyle.Fixed3D
+        _TextBrush = New SolidBrush(SystemColors.Window)
+        ButtonColor = Color.LightBlue
+    End Sub
+
 #Region " Fill1"
     ''' <summary>
     ''' _Recordset is captured from DataSource only on the first call, so later calls keep using
     ''' that first table. DataSource must be a DataTable then.
     ''' </summary>
-    Private Sub Fill1(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Fill1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.DataSourceChanged
         Dim Combo As System.Windows.Forms.ComboBox
         Combo = DirectCast(sender, System.Windows.Forms.ComboBox)
 
@@ -104,7 +113,7 @@ Public Class DataGridComboBox
 
 #Region " ComboBoxSearchKeyUpAndDown"
     ' populates the combobox as you type
-    Private Sub ComboBoxSearchKeyUpAndDown(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ComboBoxSearchKeyUpAndDown(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.TextChanged
 
 
         ' Autocompletes the typed text. The first cc characters of each row's DisplayMember are
@@ -366,7 +375,7 @@ Public Class DataGridComboBox
     ''' The hotkey matches either the exact key code or, with Alt held, the hotkey with Alt removed.
     ''' For HotKey = F4 Or Alt, Alt+F4 matches.
     ''' </summary>
-    Private Sub ComboKeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+    Private Sub ComboKeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyDown
         Try
             If (e.KeyCode = Me.HotKey _
                 Or (e.Alt) And (CInt(e.KeyCode) = CInt(Me.HotKey) - Keys.Alt)) _

@@ -176,12 +176,12 @@ Partial Public Class DataGridComboBoxColumn
         ''' </summary>
         Public Clicked As Boolean
 
-        Private Sub DataGridBtn_MouseEnter(ByVal sender As Object, ByVal e As System.EventArgs)
+        Private Sub DataGridBtn_MouseEnter(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.MouseEnter
             ' if the cursor enters the control area while the control is still on the click event then don't change the image.
             If Not Clicked Then Image = StringImage(DataGridComboBoxColumn.HoverColors.Text)
         End Sub
 
-        Private Sub DataGridBtn_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs)
+        Private Sub DataGridBtn_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.MouseLeave
             ' if the cursor leaves the control area while the control is still on the click event then don't change the image.
             If Not Clicked Then Image = StringImage(DataGridComboBoxColumn.VisibleColors.Text)
         End Sub
@@ -877,6 +877,7 @@ Partial Public Class DataGridComboBoxColumn
 
         If Not Value Is Nothing Then
             Value.Controls.Add(combo)
+            Value.Controls.Add(BTN)
         End If
     End Sub
 
@@ -991,6 +992,8 @@ Partial Public Class DataGridComboBoxColumn
     ''' is left open.
     ''' </summary>
     Private Shared Function StringImage(ByVal ImgStr As String) As Image
+        ' An image that was never assigned gives no image.
+        If ImgStr Is Nothing Then Return Nothing
         Dim UniCodeEncoding As Encoding = Encoding.Default
         Dim StringToBase64 As Byte()
         ReDim StringToBase64(ImgStr.Length - 1)
@@ -1188,11 +1191,56 @@ Partial Public Class DataGridComboBoxColumn
         End Select
     End Function
 
+    ''' <summary>
+    ''' Shows the combo over the cell with the cell's value, remembering that value for Commit and
+    ''' Abort. The extra button is shown at the cell's right end only when ShowExtraButton is set.
+    ''' </summary>
     Protected Overloads Overrides Sub Edit(ByVal Source As CurrencyManager, ByVal Rownum As Integer, ByVal Bounds As Rectangle, ByVal [ReadOnly] As Boolean, ByVal InstantText As String, ByVal CellIsVisible As Boolean)
-        ' issue 6
+        OldDataGridCellValue = GetColumnValueAtRow(Source, Rownum)
+        DataGridCursorRow = Rownum
+        combo.Bounds = New Rectangle(Bounds.X, Bounds.Y, Bounds.Width, combo.Height)
+        combo.Text = GetString(OldDataGridCellValue)
+        If InstantText IsNot Nothing Then combo.Text = InstantText
+        combo.Enabled = Not [ReadOnly]
+        combo.Visible = CellIsVisible
+        If CellIsVisible Then
+            combo.BringToFront()
+            If combo.ShowExtraButton Then
+                BTN.Bounds = New Rectangle(Bounds.Right - Bounds.Height, Bounds.Y, Bounds.Height, Bounds.Height)
+                BTN.Visible = True
+                BTN.BringToFront()
+            End If
+            combo.Focus()
+        End If
+        bUserChanged = True
     End Sub
 
-    Public Sub New(ByVal ParamArray args() As Object)
-        ' issue 6
+    ''' <summary>
+    ''' DataSource is the list; DisplayMember and ValueMember are indexes of its columns.
+    ''' </summary>
+    Public Sub New(ByVal DataSource As DataTable, ByVal DisplayMember As Integer, ByVal ValueMember As Integer, ByVal SearchInList As Boolean, ByVal CaseSensitiveSearch As Boolean, ByVal CallDictionary As Boolean, ByVal DisplayMode As DisplayModes, ByVal allDictionaryColumns As Integer, ByVal ShowExtraButton As Boolean)
+        combo = New DataGridComboBox
+        BTN = New DataGridBtn
+        combo.Visible = False
+        BTN.Visible = False
+        ResultsTable = DataSource
+        DisplayMemberCell = New StringCellStyle(DataSource.Columns(DisplayMember).ColumnName)
+        ValueMemberCell = New StringCellStyle(DataSource.Columns(ValueMember).ColumnName)
+        Me.DisplayMode = DisplayMode
+        With combo
+            .DataSource = DataSource
+            .DisplayMember = DisplayMemberCell.Text
+            .ValueMember = ValueMemberCell.Text
+            .SearchInList = SearchInList
+            .CaseSensitiveSearch = CaseSensitiveSearch
+            .CallDictionary = CallDictionary
+            .allDictionaryColumns = allDictionaryColumns
+            .ShowExtraButton = ShowExtraButton
+            .ChildFields = New String() {""}
+            .MasterFields = New String() {""}
+        End With
+        ResultTable = ResultsTable.Copy
     End Sub
+
+
 End Class

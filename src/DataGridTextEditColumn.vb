@@ -682,8 +682,28 @@ Public Class DataGridTextEditColumn
 #End Region
 
 
+    Public Sub New()
+        txtBox = New TextEdit()
+        txtBox.Multiline = False
+        txtBox.BorderStyle = BorderStyle.None
+        txtBox.Visible = False
+        xMargin = 2
+        yMargin = 1
+    End Sub
+
+    ' Shows the text box over the cell, holding the cell's text, and enters the editing state.
     Protected Overloads Overrides Sub Edit(ByVal Source As CurrencyManager, ByVal Rownum As Integer, ByVal Bounds As Rectangle, ByVal [ReadOnly] As Boolean, ByVal InstantText As String, ByVal CellIsVisible As Boolean)
-        ' issue 6
+        oldValue = New TextCellStyle(DisplayText(GetColumnValueAtRow(Source, Rownum)))
+        cellText = oldValue.Text
+        txtBox.Bounds = New Rectangle(Bounds.X + xMargin, Bounds.Y + yMargin, Bounds.Width - xMargin * 2, Bounds.Height - yMargin)
+        txtBox.Text = CStr(IIf(InstantText Is Nothing, cellText, InstantText))
+        txtBox.ReadOnly = [ReadOnly]
+        txtBox.Visible = CellIsVisible
+        If CellIsVisible Then
+            txtBox.BringToFront()
+            txtBox.Focus()
+        End If
+        Inverted = True
     End Sub
 End Class
 

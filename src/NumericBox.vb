@@ -13,6 +13,10 @@ Partial Public Class NumericBox
     Private sNavigate As String = IGNORE
     Private lastCursorIsOnStart As Boolean
 
+    Public Sub New()
+        InitializeComponent()
+    End Sub
+
     Protected Overrides Function ProcessKeyPreview(ByRef m As System.Windows.Forms.Message) As Boolean
         Try
             ' Navigation keys are acted on only while forNavigation is already True. It is set
@@ -24,7 +28,7 @@ Partial Public Class NumericBox
                 ' values.
                 Select Case m.WParam.ToInt32()
                     Case System.Windows.Forms.Keys.Enter
-                        Finalize()
+                        Finalize(Me, System.EventArgs.Empty)
                         dg = CType(Parent, System.Windows.Forms.DataGrid)
                         dc = dg.CurrentCell
                         ' ColumnNumber is zero-based. With 5 visible columns, column 4 is the
@@ -36,7 +40,7 @@ Partial Public Class NumericBox
                         End If
 
                     Case System.Windows.Forms.Keys.Escape
-                        Finalize()
+                        Finalize(Me, System.EventArgs.Empty)
                         sNavigate = IGNORE
 
                     Case System.Windows.Forms.Keys.PageUp
@@ -44,12 +48,12 @@ Partial Public Class NumericBox
                         ' Page Up records a move only when the current row is not the first
                         ' one.
                         If dg.CurrentRowIndex > 0 Then
-                            Finalize()
+                            Finalize(Me, System.EventArgs.Empty)
                             sNavigate = PGUP
                         End If
 
                     Case System.Windows.Forms.Keys.PageDown
-                        Finalize()
+                        Finalize(Me, System.EventArgs.Empty)
                         sNavigate = PGDN
 
                     Case System.Windows.Forms.Keys.End
@@ -63,11 +67,11 @@ Partial Public Class NumericBox
                             ' End leaves the cell only when the caret is already at the end
                             ' and the cell is not in the last visible column.
                             If dc.ColumnNumber + 1 <> dg.VisibleColumnCount And isOnEnd Then
-                                Finalize()
+                                Finalize(Me, System.EventArgs.Empty)
                                 sNavigate = [END]
                             End If
                         Else
-                            If Editor.SelectionStart = 0 Then lastCursorIsOnStart = True
+                            If isOnEnd Then lastCursorIsOnStart = True
                         End If
 
                     Case System.Windows.Forms.Keys.Home
@@ -76,7 +80,7 @@ Partial Public Class NumericBox
                             dc = dg.CurrentCell
                             Dim isOnStart As Boolean = Editor.SelectionStart = 0
                             If dc.ColumnNumber > 0 And isOnStart Then
-                                Finalize()
+                                Finalize(Me, System.EventArgs.Empty)
                                 sNavigate = HOME
                             End If
                         Else
@@ -89,7 +93,7 @@ Partial Public Class NumericBox
                             dg = CType(Parent, System.Windows.Forms.DataGrid)
                             dc = dg.CurrentCell
                             If dc.ColumnNumber > 0 And isOnStart Then
-                                Finalize()
+                                Finalize(Me, System.EventArgs.Empty)
                                 sNavigate = NAV_LEFT
                             End If
                             ' Any Left press while armed disarms the flag, whether or not a
@@ -102,7 +106,7 @@ Partial Public Class NumericBox
                     Case System.Windows.Forms.Keys.Up
                         dg = CType(Parent, System.Windows.Forms.DataGrid)
                         If dg.CurrentRowIndex > 0 Then
-                            Finalize()
+                            Finalize(Me, System.EventArgs.Empty)
                             sNavigate = UP
                         End If
 
@@ -112,7 +116,7 @@ Partial Public Class NumericBox
                         Dim isOnEnd As Boolean = Editor.SelectionStart + Editor.SelectionLength >= Editor.TextLength
                         If lastCursorIsOnStart Then
                             If isOnEnd Then
-                                Finalize()
+                                Finalize(Me, System.EventArgs.Empty)
                                 sNavigate = NAV_RIGHT
                             End If
                             lastCursorIsOnStart = False
@@ -121,7 +125,7 @@ Partial Public Class NumericBox
                         End If
 
                     Case System.Windows.Forms.Keys.Down
-                        Finalize()
+                        Finalize(Me, System.EventArgs.Empty)
                         sNavigate = DOWN
 
                 End Select

@@ -4,6 +4,10 @@ Partial Public Class NumericTextBox
     ''' </summary>
     Public forNavigation As Boolean
 
+    Public Sub New()
+        InitializeComponent()
+    End Sub
+
     Private _delimiterChar As String
     Public Property DelimiterChar() As String
         Get
@@ -196,9 +200,10 @@ Partial Public Class NumericTextBox
             End If
             If MaxValue <> 0 Then
                 Dim d1 As Double = CDbl(IIf(_delimiterChar = ".", Text, Replace(Text, _delimiterChar, ".")))
-                ' Unlike the min check, exceeding the max while typing also replaces the text.
+                ' Unlike the min check, exceeding the max while typing also puts back the text
+                ' the box had on entry.
                 If d1 > MaxValue Then
-                    Text = _Text
+                    Text = _PrevText
                     showError(CStr(IIf(ErrMessageMaxValue = "", "Max value is " & CStr(MaxValue), ErrMessageMaxValue)))
                 End If
             End If
@@ -209,7 +214,7 @@ Partial Public Class NumericTextBox
     End Sub
 
 #Region "ToolTipError"
-    Private Sub HideToolTip(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub HideToolTip(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Leave
         toolTipErrProvider.SetToolTip(Me, "")
     End Sub
     Private Sub showError(ByVal err As String)

@@ -68,7 +68,15 @@ Public Class frmDG
     Dim oldGrid As NumericGridState
     Dim myGrid As TableGridState
     Dim myCurrentCell As DataGridCell
-    Private Sub frmDG_Load(ByVal sender As Object, ByVal e As System.EventArgs)
+
+    Public Sub New()
+        InitializeComponent()
+        ts = New DataGridTableStyle
+        ' Escape reaches frmDG_KeyDown from any control of the form.
+        KeyPreview = True
+    End Sub
+
+    Private Sub frmDG_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Try
             btnCancel.Image = MakeImage(sCancelBtn)
             btnOk.Image = MakeImage(sOkBtn)
@@ -317,7 +325,7 @@ Public Class frmDG
         End Try
 
     End Sub
-    Private Sub frmDG_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+    Private Sub frmDG_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyDown
 
         If e.KeyCode = Keys.Escape Then
             ' Escape reports the starting row, so cancelling leaves the combo box selection
@@ -400,6 +408,8 @@ Public Class frmDG
     ''' bytes as an image. The string must map back to the exact image bytes, or FromStream throws.
     ''' </summary>
     Private Function MakeImage(ByVal Data As String) As System.Drawing.Image
+        ' An image that was never assigned gives no image.
+        If Data Is Nothing Then Return Nothing
         Dim B As System.Text.Encoding
         B = System.Text.Encoding.Default
         Dim Dt() As Byte

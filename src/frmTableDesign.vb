@@ -23,7 +23,17 @@ Partial Public Class frmTableDesign
     Private tDTC As System.Data.DataTable
     Private frmMainOwner As frmMain
 
-    Private Sub frmTableDesign_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Public Sub New()
+        MyBase.New()
+        InitializeComponent()
+        tDTC = New DataTable
+        tData = New DataTable
+        tDataUpdt = New DataTable
+        ' Lends XlsColDataType and RightFieldNameOracle; its constructor opens nothing.
+        frmMainOwner = New frmMain
+    End Sub
+
+    Private Sub frmTableDesign_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load
         Text = CStr(IIf(bCreateTable, "Create Table " & TableName, TableName & " Table Design"))
 
         If bCreateTable = True Then
@@ -605,7 +615,7 @@ Partial Public Class frmTableDesign
         p_oConnection.Close()
     End Sub
 
-    Private Sub rchBox_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub rchBox_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles rchBox.Leave
         ' Validates without messages when the script box loses focus.
         CheckGridData(False)
     End Sub
