@@ -1,0 +1,149 @@
+Imports System.Reflection
+Imports System.Data.OleDb
+
+''' <summary>
+''' Design Table (issue 6) on the Oracle stand-in as user SCOTT_DESIGN, and the NumericBox editor.
+''' </summary>
+Public Class DesignTests
+
+    Private Shared Function Conn() As String
+        Return "Provider=MSDAORA; Data Source=" & UCase(Dranelix.AppSettings.gstrOraInst) & "; User ID=SCOTT_DESIGN; Password=tiger;"
+    End Function
+
+    Private Shared Sub Exec(ByVal sql As String)
+        Using c As New OleDbConnection(Conn())
+            c.Open()
+            Try
+                Call New OleDbCommand(sql, c).ExecuteNonQuery()
+            Catch ex As Exception
+            End Try
+        End Using
+    End Sub
+
+    Private Shared Function Columns(ByVal table As String) As String
+        Dim t As New DataTable
+        Using c As New OleDbConnection(Conn())
+            c.Open()
+            Dim cmd As New OleDbCommand("select column_name, data_type, data_length from user_tab_columns where table_name=? order by column_id", c)
+            cmd.Parameters.AddWithValue("t", table)
+            Call New OleDbDataAdapter(cmd).Fill(t)
+        End Using
+        Return String.Join(",", t.Rows.Cast(Of DataRow).Select(Function(r) r(0).ToString & " " & r(1).ToString & " " & r(2).ToString))
+    End Function
+
+    Private Shared Function Field(ByVal o As Object, ByVal name As String) As Object
+        Dim p = o.GetType().GetProperty(name, BindingFlags.NonPublic Or BindingFlags.Instance)
+        If p IsNot Nothing Then Return p.GetValue(o)
+        Return o.GetType().GetField(name, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(o)
+    End Function
+
+    Private Shared Sub CallPrivate(ByVal o As Object, ByVal name As String, ByVal ParamArray args() As Object)
+        o.GetType().GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(o, args)
+    End Sub
+
+    ''' <summary>Clicks Ok; a message box it shows is closed and its text returned.</summary>
+    Private Shared Function ClickOk(ByVal f As Dranelix.frmTableDesign) As String
+        Dim shown As String = ""
+        Dim tm As New Timer With {.Interval = 300}
+        AddHandler tm.Tick, Sub()
+                                For Each w As Form In Application.OpenForms.Cast(Of Form).ToArray()
+                                    If w IsNot f AndAlso w.GetType().Name.Contains("MessageBox") Then
+                                        For Each ctl As Control In w.Controls
+                                            shown &= ctl.Text
+                                        Next
+                                        shown &= w.Text
+                                        w.Close()
+                                    End If
+                                Next
+                            End Sub
+        tm.Start()
+        CallPrivate(f, "btnOk_Click", Field(f, "btnOk"), EventArgs.Empty)
+        tm.Stop()
+        Return shown
+    End Function
+
+    Private Shared Function OpenDesign(ByVal table As String, ByVal create As Boolean) As Dranelix.frmTableDesign
+        Dim f As New Dranelix.frmTableDesign
+        f.TableName = table
+        f.strConnect = Conn()
+        f.bCreateTable = create
+        f.Show()
+        Application.DoEvents()
+        Return f
+    End Function
+
+    <Fact>
+    Public Sub DesignShowsColumnsAndAddModifyDropReachTheDatabase()
+        Exec("DROP TABLE DT_ITEMS")
+        Exec("CREATE TABLE DT_ITEMS (ID NUMBER(6) NOT NULL, NAME VARCHAR2(10), NOTE VARCHAR2(20))")
+        Dim f = OpenDesign("DT_ITEMS", False)
+        Dim grid As DataTable = Field(f, "tDataUpdt")
+        Assert.Equal("ID,NAME,NOTE", String.Join(",", grid.Rows.Cast(Of DataRow).Select(Function(r) r("FieldName").ToString)))
+        Assert.Equal(7, CType(Field(f, "DataGrid1"), DataGrid).TableStyles(0).GridColumnStyles.Count)
+        Dim added = grid.NewRow()
+        added("FieldName") = "PRICE"
+        added("FieldType") = "VARCHAR2"
+        added("FieldLength") = 8
+        grid.Rows.Add(added)
+        grid.Select("FieldName='NAME'")(0)("FieldLength") = 30
+        grid.Select("FieldName='NOTE'")(0).Delete()
+        Assert.Equal("", ClickOk(f))
+        Assert.True(f.Updated)
+        Assert.Equal("ID NUMBER 22,NAME VARCHAR2 30,PRICE VARCHAR2 8", Columns("DT_ITEMS"))
+    End Sub
+
+    <Fact>
+    Public Sub CreateTableWithTwoColumns()
+        Exec("DROP TABLE DT_NEW")
+        Dim f = OpenDesign("DT_NEW", True)
+        Dim grid As DataTable = Field(f, "tDataUpdt")
+        For Each n In {"CODE", "TITLE"}
+            Dim r = grid.NewRow()
+            r("FieldName") = n
+            r("PrimaryKey") = If(n = "CODE", 1, 0)
+            grid.Rows.Add(r)
+        Next
+        Assert.Equal("", ClickOk(f))
+        Assert.True(f.Updated)
+        Assert.Equal("CODE VARCHAR2 10,TITLE VARCHAR2 10", Columns("DT_NEW"))
+    End Sub
+
+    <Fact>
+    Public Sub RefusedStatementReportsAnError()
+        Exec("DROP TABLE DT_BAD")
+        Exec("CREATE TABLE DT_BAD (ID NUMBER(6))")
+        Dim f = OpenDesign("DT_BAD", False)
+        Dim grid As DataTable = Field(f, "tDataUpdt")
+        Dim r = grid.NewRow()
+        r("FieldName") = "ID2"
+        r("FieldType") = "NUMBER"
+        r("FieldPrecision") = 8
+        grid.Rows.Add(r)
+        ' XlsColDataType knows no NUMBER, so the precision lands in the length slot: NUMBER().
+        Dim shown = ClickOk(f)
+        Assert.Contains("Cannot update DT_BAD", shown)
+        Assert.False(f.Updated)
+        Assert.Equal("ID NUMBER 22", Columns("DT_BAD"))
+    End Sub
+
+    <Fact>
+    Public Sub NumericBoxKeepsGoodInputAndRefusesBad()
+        Dim nb As New Dranelix.NumericBox
+        Dim ed = nb.Editor
+        ed.MinValue = 10
+        ed.MaxValue = 100
+        ed.DelimiterChar = "."
+        ed.Text = "50"
+        CallPrivate(ed, "OnGotFocus", EventArgs.Empty)
+        ed.Text = "42"
+        CallPrivate(ed, "OnLostFocus", EventArgs.Empty)
+        Assert.Equal("42", ed.Text)
+        ed.Text = "5"
+        CallPrivate(ed, "OnLostFocus", EventArgs.Empty)
+        Assert.Equal("50", ed.Text)
+        ' Typing past the maximum puts back the text the box had on entry, not an empty box.
+        ed.Text = "500"
+        CallPrivate(ed, "OnKeyUp", New KeyEventArgs(Keys.D0))
+        Assert.Equal("50", ed.Text)
+    End Sub
+End Class
