@@ -11,9 +11,7 @@ Partial Public Class frmMain
         If Not (CStr(node.Tag) = "Table" Or (node.Level = 2 And node.Parent.Index = 1)) Then Exit Sub
         Dim frm As New frmTableDesign
         frm.TableName = node.Text
-        frm.strConnect = "Provider=MSDAORA; Data Source=" & UCase(AppSettings.gstrOraInst) & "; " & _
-                         "User ID=" & UCase(AppSettings.gstrOraUser) & "; " & _
-                         "Password=" & AppSettings.gstrOraPass & ";"
+        frm.strConnect = ConnectionString()
         frm.vData = tvwData
         frm.bCreateTable = False
         frm.ShowDialog()

@@ -1,20 +1,36 @@
 Imports System.Reflection
-Imports System.Data.OleDb
+Imports System.Data.Common
 
 ''' <summary>
 ''' Design Table (issue 6) on the Oracle stand-in as user SCOTT_DESIGN, and the NumericBox editor.
 ''' </summary>
 Public Class DesignTests
 
+    Private Shared created As Boolean
+
     Private Shared Function Conn() As String
-        Return "Provider=MSDAORA; Data Source=" & UCase(Dranelix.AppSettings.gstrOraInst) & "; User ID=SCOTT_DESIGN; Password=tiger;"
+        If Not created Then
+            Dim root As String = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../.."))
+            Dim p As Process = Process.Start(New ProcessStartInfo("bash", "stubs/oracle/create_user.sh SCOTT_DESIGN TIGER") With {.WorkingDirectory = root, .UseShellExecute = False})
+            p.WaitForExit()
+            created = True
+        End If
+        Return "Provider=MSDAORA; Data Source=ORCL; User ID=SCOTT_DESIGN; Password=TIGER;"
+    End Function
+
+    ''' <summary>A connection of the program's OLE DB classes (the stand-in).</summary>
+    Private Shared Function Open() As DbConnection
+        Dim c As DbConnection = Activator.CreateInstance(GetType(Dranelix.AppSettings).Assembly.GetType("System.Data.OleDb.OleDbConnection"), Conn())
+        c.Open()
+        Return c
     End Function
 
     Private Shared Sub Exec(ByVal sql As String)
-        Using c As New OleDbConnection(Conn())
-            c.Open()
+        Using c = Open()
+            Dim cmd = c.CreateCommand()
+            cmd.CommandText = sql
             Try
-                Call New OleDbCommand(sql, c).ExecuteNonQuery()
+                cmd.ExecuteNonQuery()
             Catch ex As Exception
             End Try
         End Using
@@ -22,11 +38,10 @@ Public Class DesignTests
 
     Private Shared Function Columns(ByVal table As String) As String
         Dim t As New DataTable
-        Using c As New OleDbConnection(Conn())
-            c.Open()
-            Dim cmd As New OleDbCommand("select column_name, data_type, data_length from user_tab_columns where table_name=? order by column_id", c)
-            cmd.Parameters.AddWithValue("t", table)
-            Call New OleDbDataAdapter(cmd).Fill(t)
+        Using c = Open()
+            Dim cmd = c.CreateCommand()
+            cmd.CommandText = "select column_name, data_type, data_length from user_tab_columns where table_name='" & table & "' order by column_id"
+            t.Load(cmd.ExecuteReader())
         End Using
         Return String.Join(",", t.Rows.Cast(Of DataRow).Select(Function(r) r(0).ToString & " " & r(1).ToString & " " & r(2).ToString))
     End Function
@@ -48,10 +63,9 @@ Public Class DesignTests
         AddHandler tm.Tick, Sub()
                                 For Each w As Form In Application.OpenForms.Cast(Of Form).ToArray()
                                     If w IsNot f AndAlso w.GetType().Name.Contains("MessageBox") Then
-                                        For Each ctl As Control In w.Controls
-                                            shown &= ctl.Text
-                                        Next
-                                        shown &= w.Text
+                                        ' Mono's message box draws its text, which it keeps in msgbox_text.
+                                        Dim fi = w.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
+                                        shown &= w.Text & ": " & If(fi Is Nothing, "", fi.GetValue(w))
                                         w.Close()
                                     End If
                                 Next
