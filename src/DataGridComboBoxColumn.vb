@@ -795,7 +795,7 @@ Partial Public Class DataGridComboBoxColumn
     ''' member rather than the value member, and the first empty child field always ends the key
     ''' list.
     ''' </summary>
-    Protected Overloads Sub Paint(ByVal g As Graphics, ByVal Bounds As Rectangle, ByVal Source As CurrencyManager, ByVal RowNum As Integer, ByVal BackBrush As Brush, ByVal ForeBrush As Brush, ByVal AlignToRight As Boolean)
+    Protected Overloads Overrides Sub Paint(ByVal g As Graphics, ByVal Bounds As Rectangle, ByVal Source As CurrencyManager, ByVal RowNum As Integer, ByVal BackBrush As Brush, ByVal ForeBrush As Brush, ByVal AlignToRight As Boolean)
         Dim ColumnText As String
         Try
             ' The value is converted to String implicitly, and a FormatException leaves ColumnText
