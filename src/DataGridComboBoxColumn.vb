@@ -262,6 +262,15 @@ Partial Public Class DataGridComboBoxColumn
         RaiseEvent Click(Me, e)
     End Sub
 
+    ' A change typed or chosen in the combo tells the grid that the cell changed, so a row added in
+    ' the grid is kept.
+    Private Sub _combo_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles combo.TextChanged, combo.SelectedIndexChanged
+        If combo.Visible And combo.ContainsFocus Then
+            bUserChanged = True
+            ColumnStartedEditing(combo)
+        End If
+    End Sub
+
     Private Sub _combo_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles combo.DoubleClick
         RaiseEvent DoubleClick(Me, e)
     End Sub
@@ -798,9 +807,9 @@ Partial Public Class DataGridComboBoxColumn
     Protected Overloads Overrides Sub Paint(ByVal g As Graphics, ByVal Bounds As Rectangle, ByVal Source As CurrencyManager, ByVal RowNum As Integer, ByVal BackBrush As Brush, ByVal ForeBrush As Brush, ByVal AlignToRight As Boolean)
         Dim ColumnText As String
         Try
-            ' The value is converted to String implicitly, and a FormatException leaves ColumnText
+            ' DBNull reads as NullText, as in the other Paint; a FormatException leaves ColumnText
             ' as Nothing.
-            ColumnText = GetColumnValueAtRow(Source, RowNum)
+            ColumnText = GetString(GetColumnValueAtRow(Source, RowNum))
         Catch e As FormatException
         End Try
 
@@ -1212,7 +1221,8 @@ Partial Public Class DataGridComboBoxColumn
             End If
             combo.Focus()
         End If
-        bUserChanged = True
+        ' Commit writes only after the user changes the combo (see _combo_TextChanged).
+        bUserChanged = False
     End Sub
 
     ''' <summary>
@@ -1228,6 +1238,8 @@ Partial Public Class DataGridComboBoxColumn
         ValueMemberCell = New StringCellStyle(DataSource.Columns(ValueMember).ColumnName)
         Me.DisplayMode = DisplayMode
         With combo
+            ' A binding context of its own fills the list now, before the combo joins a grid.
+            .BindingContext = New BindingContext
             .DataSource = DataSource
             .DisplayMember = DisplayMemberCell.Text
             .ValueMember = ValueMemberCell.Text

@@ -21,6 +21,12 @@ Public Class DataGridNumericColumn
             .MaxLength = IIf(MaxLength > 0, MaxLength, 32767)
             .DecimalLength = DecimalLength
         End With
+        AddHandler numBox.Editor.TextChanged, AddressOf numBox_TextChanged
+    End Sub
+
+    ' Typing tells the grid that the cell changed, so a row added in the grid is kept.
+    Private Sub numBox_TextChanged(ByVal sender As Object, ByVal e As EventArgs)
+        If isEditing And numBox.ContainsFocus Then ColumnStartedEditing(numBox)
     End Sub
 
     Protected Overloads Overrides Sub Edit(ByVal Source As CurrencyManager, ByVal Rownum As Integer, ByVal Bounds As Rectangle, ByVal [ReadOnly] As Boolean, ByVal InstantText As String, ByVal CellIsVisible As Boolean)

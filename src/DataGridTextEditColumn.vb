@@ -198,6 +198,8 @@ Public Class DataGridTextEditColumn
     End Sub
 
     Private Sub txtBox_TextChanged(ByVal sender As Object, ByVal e As EventArgs) Handles txtBox.TextChanged
+        ' Typing tells the grid that the cell changed, so a row added in the grid is kept.
+        If Inverted And txtBox.Focused Then ColumnStartedEditing(txtBox)
         RaiseEvent TextChanged(Me, e)
     End Sub
 
