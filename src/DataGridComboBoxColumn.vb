@@ -176,12 +176,12 @@ Partial Public Class DataGridComboBoxColumn
         ''' </summary>
         Public Clicked As Boolean
 
-        Private Sub DataGridBtn_MouseEnter(ByVal sender As Object, ByVal e As System.EventArgs)
+        Private Sub DataGridBtn_MouseEnter(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.MouseEnter
             ' if the cursor enters the control area while the control is still on the click event then don't change the image.
             If Not Clicked Then Image = StringImage(DataGridComboBoxColumn.HoverColors.Text)
         End Sub
 
-        Private Sub DataGridBtn_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs)
+        Private Sub DataGridBtn_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.MouseLeave
             ' if the cursor leaves the control area while the control is still on the click event then don't change the image.
             If Not Clicked Then Image = StringImage(DataGridComboBoxColumn.VisibleColors.Text)
         End Sub
@@ -260,6 +260,15 @@ Partial Public Class DataGridComboBoxColumn
     ''' </summary>
     Private Sub _combo_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles combo.Click
         RaiseEvent Click(Me, e)
+    End Sub
+
+    ' A change typed or chosen in the combo tells the grid that the cell changed, so a row added in
+    ' the grid is kept.
+    Private Sub _combo_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles combo.TextChanged, combo.SelectedIndexChanged
+        If combo.Visible And combo.ContainsFocus Then
+            bUserChanged = True
+            ColumnStartedEditing(combo)
+        End If
     End Sub
 
     Private Sub _combo_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles combo.DoubleClick
@@ -795,12 +804,12 @@ Partial Public Class DataGridComboBoxColumn
     ''' member rather than the value member, and the first empty child field always ends the key
     ''' list.
     ''' </summary>
-    Protected Overloads Sub Paint(ByVal g As Graphics, ByVal Bounds As Rectangle, ByVal Source As CurrencyManager, ByVal RowNum As Integer, ByVal BackBrush As Brush, ByVal ForeBrush As Brush, ByVal AlignToRight As Boolean)
+    Protected Overloads Overrides Sub Paint(ByVal g As Graphics, ByVal Bounds As Rectangle, ByVal Source As CurrencyManager, ByVal RowNum As Integer, ByVal BackBrush As Brush, ByVal ForeBrush As Brush, ByVal AlignToRight As Boolean)
         Dim ColumnText As String
         Try
-            ' The value is converted to String implicitly, and a FormatException leaves ColumnText
+            ' DBNull reads as NullText, as in the other Paint; a FormatException leaves ColumnText
             ' as Nothing.
-            ColumnText = GetColumnValueAtRow(Source, RowNum)
+            ColumnText = GetString(GetColumnValueAtRow(Source, RowNum))
         Catch e As FormatException
         End Try
 
@@ -877,6 +886,7 @@ Partial Public Class DataGridComboBoxColumn
 
         If Not Value Is Nothing Then
             Value.Controls.Add(combo)
+            Value.Controls.Add(BTN)
         End If
     End Sub
 
@@ -991,6 +1001,8 @@ Partial Public Class DataGridComboBoxColumn
     ''' is left open.
     ''' </summary>
     Private Shared Function StringImage(ByVal ImgStr As String) As Image
+        ' An image that was never assigned gives no image.
+        If ImgStr Is Nothing Then Return Nothing
         Dim UniCodeEncoding As Encoding = Encoding.Default
         Dim StringToBase64 As Byte()
         ReDim StringToBase64(ImgStr.Length - 1)
@@ -1188,11 +1200,59 @@ Partial Public Class DataGridComboBoxColumn
         End Select
     End Function
 
+    ''' <summary>
+    ''' Shows the combo over the cell with the cell's value, remembering that value for Commit and
+    ''' Abort. The extra button is shown at the cell's right end only when ShowExtraButton is set.
+    ''' </summary>
     Protected Overloads Overrides Sub Edit(ByVal Source As CurrencyManager, ByVal Rownum As Integer, ByVal Bounds As Rectangle, ByVal [ReadOnly] As Boolean, ByVal InstantText As String, ByVal CellIsVisible As Boolean)
-        ' issue 6
+        OldDataGridCellValue = GetColumnValueAtRow(Source, Rownum)
+        DataGridCursorRow = Rownum
+        combo.Bounds = New Rectangle(Bounds.X, Bounds.Y, Bounds.Width, combo.Height)
+        combo.Text = GetString(OldDataGridCellValue)
+        If InstantText IsNot Nothing Then combo.Text = InstantText
+        combo.Enabled = Not [ReadOnly]
+        combo.Visible = CellIsVisible
+        If CellIsVisible Then
+            combo.BringToFront()
+            If combo.ShowExtraButton Then
+                BTN.Bounds = New Rectangle(Bounds.Right - Bounds.Height, Bounds.Y, Bounds.Height, Bounds.Height)
+                BTN.Visible = True
+                BTN.BringToFront()
+            End If
+            combo.Focus()
+        End If
+        ' Commit writes only after the user changes the combo (see _combo_TextChanged).
+        bUserChanged = False
     End Sub
 
-    Public Sub New(ByVal ParamArray args() As Object)
-        ' issue 6
+    ''' <summary>
+    ''' DataSource is the list; DisplayMember and ValueMember are indexes of its columns.
+    ''' </summary>
+    Public Sub New(ByVal DataSource As DataTable, ByVal DisplayMember As Integer, ByVal ValueMember As Integer, ByVal SearchInList As Boolean, ByVal CaseSensitiveSearch As Boolean, ByVal CallDictionary As Boolean, ByVal DisplayMode As DisplayModes, ByVal allDictionaryColumns As Integer, ByVal ShowExtraButton As Boolean)
+        combo = New DataGridComboBox
+        BTN = New DataGridBtn
+        combo.Visible = False
+        BTN.Visible = False
+        ResultsTable = DataSource
+        DisplayMemberCell = New StringCellStyle(DataSource.Columns(DisplayMember).ColumnName)
+        ValueMemberCell = New StringCellStyle(DataSource.Columns(ValueMember).ColumnName)
+        Me.DisplayMode = DisplayMode
+        With combo
+            ' A binding context of its own fills the list now, before the combo joins a grid.
+            .BindingContext = New BindingContext
+            .DataSource = DataSource
+            .DisplayMember = DisplayMemberCell.Text
+            .ValueMember = ValueMemberCell.Text
+            .SearchInList = SearchInList
+            .CaseSensitiveSearch = CaseSensitiveSearch
+            .CallDictionary = CallDictionary
+            .allDictionaryColumns = allDictionaryColumns
+            .ShowExtraButton = ShowExtraButton
+            .ChildFields = New String() {""}
+            .MasterFields = New String() {""}
+        End With
+        ResultTable = ResultsTable.Copy
     End Sub
+
+
 End Class

@@ -198,6 +198,8 @@ Public Class DataGridTextEditColumn
     End Sub
 
     Private Sub txtBox_TextChanged(ByVal sender As Object, ByVal e As EventArgs) Handles txtBox.TextChanged
+        ' Typing tells the grid that the cell changed, so a row added in the grid is kept.
+        If Inverted And txtBox.Focused Then ColumnStartedEditing(txtBox)
         RaiseEvent TextChanged(Me, e)
     End Sub
 
@@ -459,7 +461,7 @@ Public Class DataGridTextEditColumn
     End Sub
 
     ' Paints the value in the text box. 
-    Protected Overloads Sub Paint(ByVal g As Graphics, ByVal Bounds As Rectangle, ByVal Source As CurrencyManager, ByVal RowNum As Integer, ByVal BackBrush As Brush, ByVal ForeBrush As Brush, ByVal AlignToRight As Boolean)
+    Protected Overloads Overrides Sub Paint(ByVal g As Graphics, ByVal Bounds As Rectangle, ByVal Source As CurrencyManager, ByVal RowNum As Integer, ByVal BackBrush As Brush, ByVal ForeBrush As Brush, ByVal AlignToRight As Boolean)
         Dim fishValue As String
         Try
             fishValue = DisplayText(GetColumnValueAtRow(Source, RowNum))
@@ -682,8 +684,28 @@ Public Class DataGridTextEditColumn
 #End Region
 
 
+    Public Sub New()
+        txtBox = New TextEdit()
+        txtBox.Multiline = False
+        txtBox.BorderStyle = BorderStyle.None
+        txtBox.Visible = False
+        xMargin = 2
+        yMargin = 1
+    End Sub
+
+    ' Shows the text box over the cell, holding the cell's text, and enters the editing state.
     Protected Overloads Overrides Sub Edit(ByVal Source As CurrencyManager, ByVal Rownum As Integer, ByVal Bounds As Rectangle, ByVal [ReadOnly] As Boolean, ByVal InstantText As String, ByVal CellIsVisible As Boolean)
-        ' issue 6
+        oldValue = New TextCellStyle(DisplayText(GetColumnValueAtRow(Source, Rownum)))
+        cellText = oldValue.Text
+        txtBox.Bounds = New Rectangle(Bounds.X + xMargin, Bounds.Y + yMargin, Bounds.Width - xMargin * 2, Bounds.Height - yMargin)
+        txtBox.Text = CStr(IIf(InstantText Is Nothing, cellText, InstantText))
+        txtBox.ReadOnly = [ReadOnly]
+        txtBox.Visible = CellIsVisible
+        If CellIsVisible Then
+            txtBox.BringToFront()
+            txtBox.Focus()
+        End If
+        Inverted = True
     End Sub
 End Class
 
