@@ -16,4 +16,6 @@ for _exe in "$_stubs"/bin/sqlplus.out/*.exe; do
   [ -f "$_exe" ] && cp -f "$_exe" "$_stubs/bin/sqlplusw.exe" && chmod +x "$_stubs/bin/sqlplusw.exe"
 done
 export PATH="$_stubs/bin:$PATH"
+# the Command window looks for sqlplusw.exe in the folders of the variable "path", split at ";"
+export path="$_stubs/bin"
 export MONO_IOMAP=all

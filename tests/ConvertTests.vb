@@ -108,7 +108,6 @@ Public Class ConvertTests
     <Fact>
     Public Sub CommandWindowStartsSqlPlusWithTheLogin()
         Dim log As String = IO.Path.Combine(IO.Path.GetTempPath(), "sqlplus_convert.log")
-        Dim bin As String = IO.Path.GetFullPath(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../../stubs/sqlplus/bin"))
         Dim display As String = Environment.GetEnvironmentVariable("DISPLAY")
         If IO.File.Exists(log) Then IO.File.Delete(log)
         Dranelix.AppSettings.gstrOraUser = "SCOTT_CONVERT"
@@ -117,7 +116,6 @@ Public Class ConvertTests
         Using f As New Dranelix.frmMain
             Dim tv As TreeView = Member(f, "tvwData")
             tv.Nodes.Add("SCOTT_CONVERT@localhost")
-            Environment.SetEnvironmentVariable("path", bin)
             Environment.SetEnvironmentVariable("SQLPLUS_STANDIN_LOG", log)
             Environment.SetEnvironmentVariable("DISPLAY", Nothing)
             Try
