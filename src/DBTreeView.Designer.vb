@@ -254,6 +254,12 @@ Partial Class DBTreeView
         MenuEditReplace.Text = "Replace"
         EditSeparatorFont.Text = "-"
         MenuEditFont.Text = "Font"
+        '
+        'menuEdit
+        '
+        menuEdit = New System.Windows.Forms.ContextMenu()
+        menuEdit.MergeMenu(MenuItemEdit)
+        DbTree.ContextMenu = menuEdit
         Me.Dock = System.Windows.Forms.DockStyle.Fill
         Me.ResumeLayout(False)
 

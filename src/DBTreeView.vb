@@ -1,5 +1,12 @@
 Public Class DBTreeView
 
+  Public Sub New()
+    MyBase.New()
+    InitializeComponent()
+    ' The tree opens in the font last chosen through Font.
+    DbTree.Font = New Font(vXmlTreeFontName, vXmlTreeFontSize, FontValue(vXmlTreeFontStyle))
+  End Sub
+
   Public cSize As System.Drawing.Size
 
   Public Property TreeView() As TreeView
@@ -845,7 +852,7 @@ Public Class DBTreeView
             Case "Find"
               subMnu.Enabled = True
             Case "Find Next"
-              subMnu.Enabled = (Not findStr = String.Empty)
+              subMnu.Enabled = (Not Lastfind = String.Empty)
             Case "Replace"
               subMnu.Enabled = True
             Case "Font"
@@ -1074,13 +1081,13 @@ Public Class DBTreeView
     Dim fromTop, ftm, mot, col, row, column, arValue, sumF, fofs As Integer
 
     Try
-      If findStr = String.Empty Then Exit Sub
+      If Lastfind = String.Empty Then Exit Sub
 
       ' The match list is rebuilt only when the search text changes; replacing text does not
       ' rebuild it, so later indexes still refer to the original matches.
-      If FindPrevious <> findStr Then
+      If FindPrevious <> Lastfind Then
         SearchFound = False
-        FindPrevious = findStr
+        FindPrevious = Lastfind
         ReDim FindStrings(0)
 
         enuTable = mDataSet.Tables.GetEnumerator
@@ -1096,7 +1103,7 @@ Public Class DBTreeView
               For ri = 0 To dtb.Columns.Count - 1
                 If drw.Table.Columns(ri).ColumnMapping <> MappingType.Hidden Then
                   'find string
-                  fofs = IIf(whole_word, InStr(drw(ri).ToString, findStr), InStr(LCase(drw(ri).ToString), LCase(findStr)))
+                  fofs = IIf(rMatchCapital, InStr(drw(ri).ToString, Lastfind), InStr(LCase(drw(ri).ToString), LCase(Lastfind)))
                   If fofs > 0 Then
                     SearchFound = True
                     ReDim Preserve FindStrings(FindStrings.GetUpperBound(0) + 1)
@@ -1111,27 +1118,27 @@ Public Class DBTreeView
           End If
         End While
         ' Example with three matches, FindStrings 0 to 3: searching forward visits 1, 2, 3, and
-        ' reaching 4 reports the end and restarts at 1. With searchFromTop it visits 3, 2, 1 and
+        ' reaching 4 reports the end and restarts at 1. With rSearchUp it visits 3, 2, 1 and
         ' wraps at 0.
-        fromPos = IIf(searchFromTop, FindStrings.GetUpperBound(0), 1)
+        fromPos = IIf(rSearchUp, FindStrings.GetUpperBound(0), 1)
       End If
 
       If Not SearchFound Then
         MessageBox.Show("The specified text was not found", "Find", MessageBoxButtons.OK, MessageBoxIcon.Information)
-      ElseIf fromPos = IIf(searchFromTop, 0, FindStrings.GetUpperBound(0) + 1) Then
-        MessageBox.Show("The document has been searched up to " & IIf(searchFromTop, "top", "bottom"), "Find", MessageBoxButtons.OK, MessageBoxIcon.Information)
-        fromPos = IIf(searchFromTop, FindStrings.GetUpperBound(0), 1)
+      ElseIf fromPos = IIf(rSearchUp, 0, FindStrings.GetUpperBound(0) + 1) Then
+        MessageBox.Show("The document has been searched up to " & IIf(rSearchUp, "top", "bottom"), "Find", MessageBoxButtons.OK, MessageBoxIcon.Information)
+        fromPos = IIf(rSearchUp, FindStrings.GetUpperBound(0), 1)
       Else
         trn = DbTree.Nodes(0)
         Try
           While True
             ' Matches are found by comparing the full tag; if none matches, trn becomes Nothing
             ' and the catch ends the walk without a message.
-            If IIf(whole_word, trn.Tag = FindStrings(fromPos), LCase(trn.Tag) = LCase(FindStrings(fromPos))) Then
-              ' ReplaceYet 1 replaces the current match and 2 replaces every match; any other
+            If IIf(rMatchCapital, trn.Tag = FindStrings(fromPos), LCase(trn.Tag) = LCase(FindStrings(fromPos))) Then
+              ' Lastsearch 1 replaces the current match and 2 replaces every match; any other
               ' value only selects it.
-              If ReplaceYet = 1 Then
-                trn.Text = Replace(trn.Text, findStr, replStr)
+              If Lastsearch = 1 Then
+                trn.Text = Replace(trn.Text, Lastfind, Lastreplace)
                 ftm = InStr(trn.Tag, "^A!")
                 mot = InStr(trn.Tag, "^B!")
                 col = InStr(trn.Tag, "^C!")
@@ -1145,15 +1152,15 @@ Public Class DBTreeView
                 mDataSet.AcceptChanges()
                 Modified = True
                 xmlModified = True
-              ElseIf ReplaceYet = 2 Then
+              ElseIf Lastsearch = 2 Then
                 ' Replace all walks the tree from the root and consumes FindStrings in order. This
                 ' works because the search visits a row, its fields and then its child rows in the
                 ' same order as the tree.
                 fromTop = 1 : trn = DbTree.Nodes(0)
                 While True
 
-                  If IIf(whole_word, trn.Tag = FindStrings(fromTop), LCase(trn.Tag) = LCase(FindStrings(fromTop))) Then
-                    trn.Text = Replace(trn.Text, findStr, replStr)
+                  If IIf(rMatchCapital, trn.Tag = FindStrings(fromTop), LCase(trn.Tag) = LCase(FindStrings(fromTop))) Then
+                    trn.Text = Replace(trn.Text, Lastfind, Lastreplace)
                     ftm = InStr(trn.Tag, "^A!")
                     mot = InStr(trn.Tag, "^B!")
                     col = InStr(trn.Tag, "^C!")
@@ -1172,7 +1179,7 @@ Public Class DBTreeView
                 xmlModified = True
               End If
               DbTree.SelectedNode = trn
-              If searchFromTop Then
+              If rSearchUp Then
                 fromPos -= 1
               Else
                 fromPos += 1
@@ -1190,7 +1197,7 @@ Public Class DBTreeView
         If searchMulti Then
           Dim ds As frmFind
           ds = New frmFind
-          ds.Text = IIf(ReplaceYet = 0, "Find", "Replace")
+          ds.Text = IIf(Lastsearch = 0, "Find", "Replace")
           ds.ShowDialog()
           If ds.Result Then
             MenuEditFindNext.PerformClick()
@@ -1229,7 +1236,7 @@ Public Class DBTreeView
             'loop through all columns in dataTable
             If crw.Table.Columns(i).ColumnMapping <> MappingType.Hidden Then
 
-              a = InStr(crw(i).ToString, findStr)
+              a = InStr(crw(i).ToString, Lastfind)
               If a > 0 Then
                 SearchFound = True
                 ReDim Preserve FindStrings(FindStrings.GetUpperBound(0) + 1)

@@ -2,8 +2,34 @@ Imports System.Windows.Forms.Form
 Imports System.Windows.Forms.SendKeys
 Imports System.Windows.Forms
 Public Class DateTimeBox
+    ''' <summary>
+    ''' The grid move a navigation key asked for, kept from key-down to key-up.
+    ''' </summary>
     Private pendingKey As String
     Private keyHandled As Boolean
+
+    Public Sub New()
+        MyBase.New()
+        InitializeComponent()
+    End Sub
+
+    Protected Overrides Function ProcessKeyPreview(ByRef m As System.Windows.Forms.Message) As Boolean
+        ' Only key-down (WM_KEYDOWN) is read; Left, Right, Home and End leave the cell only from
+        ' the edge of the text.
+        If m.Msg = &H100 Then
+            Select Case m.WParam.ToInt32()
+                Case Keys.PageUp : pendingKey = "PGUP"
+                Case Keys.PageDown : pendingKey = "PGDN"
+                Case Keys.Up : pendingKey = "UP"
+                Case Keys.Down, Keys.Enter : pendingKey = "DOWN"
+                Case Keys.Home : If TimeInput.SelectionStart = 0 Then pendingKey = "HOME"
+                Case Keys.End : If TimeInput.SelectionStart >= TimeInput.TextLength Then pendingKey = "END"
+                Case Keys.Left : If TimeInput.SelectionStart = 0 Then pendingKey = "LEFT"
+                Case Keys.Right : If TimeInput.SelectionStart >= TimeInput.TextLength Then pendingKey = "RIGHT"
+            End Select
+        End If
+        Return MyBase.ProcessKeyPreview(m)
+    End Function
 
     Private Sub AMPM_Click(ByVal sender As Object, ByVal e As _
      System.EventArgs) Handles AMPM.Click
@@ -12,7 +38,7 @@ Public Class DateTimeBox
     End Sub
 
     Private Sub MoveGridCell(ByVal sender As Object, ByVal e As _
-     System.EventArgs)
+     System.EventArgs) Handles TimeInput.KeyUp
         Try
             If pendingKey <> "" Then
                 ' Assumes the direct parent is a DataGrid; otherwise the cast fails, the Catch

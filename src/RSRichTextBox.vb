@@ -139,8 +139,8 @@ Public Class RSRichTextBox
                 ' Advance the location by the length of the search text.
                 searchLocation = searchLocation + LengtOfTheSearchText
             Loop While SearchResults > -1
-            Me.ResumeLayout()
         End If
+        Me.ResumeLayout()
     End Sub
 
     Public Sub TextBackColorSet(ByVal BackColorDefault As Color)

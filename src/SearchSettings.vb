@@ -20,12 +20,6 @@ Public Module SearchSettings
     Public Historydoneuzmia As Boolean
     Public HideCursorOn As Boolean
 
-    ' issue 12: DBTreeView names the same state differently
-    Public findStr As String = ""
-    Public replStr As String = ""
-    Public whole_word As Boolean
-    Public searchFromTop As Boolean
-    Public ReplaceYet As Boolean
     Public searchMulti As Boolean
     Public SearchFound As Boolean
     Public xmlModified As Boolean
@@ -36,7 +30,14 @@ Public Module SearchSettings
     Public vPreviewTreeFontSize As Integer = 8
     Public vPreviewTreeFontStyle As String = "Regular"
 
+    ''' <summary>
+    ''' Reads a style as Font.Style.ToString writes it, e.g. "Bold, Italic"; anything else is Regular.
+    ''' </summary>
     Public Function FontValue(ByVal style As String) As FontStyle
-        ' issue 12
+        Try
+            Return CType([Enum].Parse(GetType(FontStyle), style), FontStyle)
+        Catch ex As Exception
+            Return FontStyle.Regular
+        End Try
     End Function
 End Module

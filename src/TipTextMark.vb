@@ -3,4 +3,9 @@
 ''' </summary>
 Public Class TipTextMark
 
+    Public Sub New()
+        MyBase.New()
+        InitializeComponent()
+    End Sub
+
 End Class

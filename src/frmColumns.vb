@@ -14,12 +14,13 @@ Public Class frmColumns
     End Sub
 
     ''' <summary>
-    ''' Read by the caller after the form closes. Escape and Cancel set it to False, while Ok and
-    ''' Enter close without touching it, so it keeps whatever value it had before.
+    ''' Read by the caller after the form closes. Ok and Enter set it to True, Escape and Cancel to
+    ''' False.
     ''' </summary>
     Public Result As Boolean
 
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
+        Result = True
         Me.Close()
     End Sub
 
@@ -28,6 +29,7 @@ Public Class frmColumns
     ''' </summary>
     Private Sub TextBox1_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBox1.KeyDown
         If e.KeyCode = Keys.Enter Then
+            Result = True
             Me.Close()
         ElseIf e.KeyCode = Keys.Escape Then
             Result = False
@@ -37,6 +39,7 @@ Public Class frmColumns
 
     Private Sub ComboBox1_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles ComboBox1.KeyDown
         If e.KeyCode = Keys.Enter Then
+            Result = True
             Me.Close()
         ElseIf e.KeyCode = Keys.Escape Then
             Result = False
@@ -46,6 +49,7 @@ Public Class frmColumns
 
     Private Sub txbxValue_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txbxValue.KeyDown
         If e.KeyCode = Keys.Enter Then
+            Result = True
             Me.Close()
         ElseIf e.KeyCode = Keys.Escape Then
             Result = False

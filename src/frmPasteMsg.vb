@@ -3,6 +3,14 @@ Option Explicit On
 
 Public Class frmPasteMsg
 
+	Public Sub New()
+		MyBase.New()
+
+		'This call is required by the Windows Form Designer.
+		InitializeComponent()
+
+	End Sub
+
 	''' <summary>
 	''' Stays 0 if the window closes without a button press; 1 and 2 follow button order, 3 is
 	''' cancel.
@@ -24,7 +32,7 @@ Public Class frmPasteMsg
 		Me.Close()
 	End Sub
 
-	Private Sub frmPasteMsg_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+	Private Sub frmPasteMsg_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load
 		Button1.Select()
 	End Sub
 End Class
