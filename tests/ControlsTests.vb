@@ -1,0 +1,184 @@
+Imports System.Reflection
+
+Public Class ControlsTests
+    Private Const LibraryXml As String = "<library>" &
+        "<book><title>Dune</title><author>Herbert</author><chapter><name>Desert</name></chapter><chapter><name>Spice</name></chapter></book>" &
+        "<book><title>Emma</title><author>Austen</author><chapter><name>Highbury</name></chapter></book>" &
+        "</library>"
+
+    ' A DBTreeView on a shown form, given a DataSet read from an XML file of two nested tables.
+    Private Shared Function NewTree(ByVal f As Form) As Dranelix.DBTreeView
+        Dim path As String = IO.Path.GetTempFileName()
+        IO.File.WriteAllText(path, LibraryXml)
+        Dim ds As New DataSet
+        ds.ReadXml(path)
+        IO.File.Delete(path)
+        Dim tv As New Dranelix.DBTreeView
+        f.Controls.Add(tv)
+        f.Show()
+        tv.DataSet = ds
+        Application.DoEvents()
+        Return tv
+    End Function
+
+    Private Shared Function Root(ByVal tv As Dranelix.DBTreeView) As TreeNode
+        Return tv.DbTree.Nodes(0)
+    End Function
+
+    ' Clicks an item of the tree's context menu, as a user does after clicking in the tree.
+    Private Shared Sub ClickMenu(ByVal tv As Dranelix.DBTreeView, ByVal ParamArray path() As String)
+        tv.TreeHasFocus = True
+        Dim items As Menu.MenuItemCollection = tv.DbTree.ContextMenu.MenuItems
+        Dim item As MenuItem = Nothing
+        For Each text As String In path
+            item = items.Cast(Of MenuItem)().First(Function(m) m.Text = text)
+            items = item.MenuItems
+        Next
+        item.PerformClick()
+    End Sub
+
+    ' Answers the next modal dialog of type T once it shows.
+    Private Shared Sub WhenShown(Of T As Form)(ByVal answer As Action(Of T))
+        Dim tm As New Timer With {.Interval = 50}
+        AddHandler tm.Tick, Sub()
+                                Dim dlg = Application.OpenForms.Cast(Of Form)().OfType(Of T)().FirstOrDefault(Function(x) x.Visible)
+                                If dlg IsNot Nothing Then
+                                    tm.Stop()
+                                    answer(dlg)
+                                End If
+                            End Sub
+        tm.Start()
+    End Sub
+
+    Private Shared Function Find(ByVal f As Form, ByVal name As String) As Control
+        Return f.Controls.Find(name, True)(0)
+    End Function
+
+    <Fact>
+    Public Sub TreeShowsRowsAndEditsAValueInPlace()
+        Using f As New Form
+            Dim tv = NewTree(f)
+            Assert.Equal(2, Root(tv).Nodes.Count)
+            Dim title As TreeNode = Root(tv).Nodes(0).Nodes(0)
+            Assert.Equal("Dune", title.Text)
+            Assert.Equal("Spice", Root(tv).Nodes(0).Nodes(3).Nodes(0).Text)
+
+            tv.DbTree.SelectedNode = title
+            Assert.True(tv.StartNodeEdit(title))
+            Dim box = CType(tv.Controls("TreeTextBox"), RichTextBox)
+            box.Text = "Dune Messiah"
+            box.Modified = True
+            ' A click on the tree commits the edit.
+            GetType(Control).GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(tv.DbTree, {EventArgs.Empty})
+            Assert.Equal("Dune Messiah", tv.DataSet.Tables("book").Rows(0)("title"))
+            Assert.Equal("Dune Messiah", Root(tv).Nodes(0).Nodes(0).Text)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub CopiedRowPastesAfterTheSelectedRowWithItsChildren()
+        Using f As New Form
+            Dim tv = NewTree(f)
+            tv.DbTree.SelectedNode = Root(tv).Nodes(1)
+            ClickMenu(tv, "Copy")
+            tv.DbTree.SelectedNode = Root(tv).Nodes(0)
+            WhenShown(Of Dranelix.frmPasteMsg)(Sub(d) CType(Find(d, "Button2"), Button).PerformClick())
+            ClickMenu(tv, "Paste")
+            Dim books As DataTable = tv.DataSet.Tables("book")
+            Assert.Equal(3, books.Rows.Count)
+            Assert.Equal("Emma", books.Rows(1)("title"))
+            Assert.Equal("Highbury", Root(tv).Nodes(1).Nodes(2).Nodes(0).Text)
+            Assert.Equal(4, tv.DataSet.Tables("chapter").Rows.Count)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub InsertsANewRowAndANewField()
+        Using f As New Form
+            Dim tv = NewTree(f)
+            tv.DbTree.SelectedNode = Root(tv).Nodes(0).Nodes(0)
+            WhenShown(Of Dranelix.frmPasteMsg)(Sub(d) CType(Find(d, "Button2"), Button).PerformClick())
+            ClickMenu(tv, "Insert", "Insert new Row")
+            Assert.Equal(3, tv.DataSet.Tables("book").Rows.Count)
+
+            tv.DbTree.SelectedNode = Root(tv).Nodes(0)
+            WhenShown(Of Dranelix.frmColumns)(Sub(d)
+                                                 Find(d, "TextBox1").Text = "year"
+                                                 Find(d, "txbxValue").Text = "1965"
+                                                 CType(Find(d, "Button1"), Button).PerformClick()
+                                             End Sub)
+            ClickMenu(tv, "Insert", "Insert new Field")
+            Assert.Equal("1965", tv.DataSet.Tables("book").Rows(0)("year"))
+            Assert.Contains(Root(tv).Nodes(0).Nodes.Cast(Of TreeNode)(), Function(n) n.Text = "1965")
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub DeletesARowWithItsChildren()
+        Using f As New Form
+            Dim tv = NewTree(f)
+            tv.DbTree.SelectedNode = Root(tv).Nodes(0)
+            ClickMenu(tv, "Delete")
+            Assert.Equal(1, Root(tv).Nodes.Count)
+            Assert.Equal("Emma", tv.DataSet.Tables("book").Rows(0)("title"))
+            Assert.Equal(1, tv.DataSet.Tables("chapter").Rows.Count)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub FindsAndReplacesAWord()
+        Using f As New Form
+            Dim tv = NewTree(f)
+            WhenShown(Of Dranelix.frmFind)(Sub(d)
+                                               Find(d, "cbxFind").Text = "Spice"
+                                               Find(d, "cbxReplace").Text = "Sand"
+                                               CType(Find(d, "btnReplaceAll"), Button).PerformClick()
+                                           End Sub)
+            ClickMenu(tv, "Replace")
+            Assert.Equal("Sand", tv.DataSet.Tables("chapter").Rows(1)("name"))
+            Assert.Equal("Sand", Root(tv).Nodes(0).Nodes(3).Nodes(0).Text)
+
+            tv.DbTree.SelectedNode = Root(tv)
+            WhenShown(Of Dranelix.frmFind)(Sub(d)
+                                               Find(d, "cbxFind").Text = "Sand"
+                                               CType(Find(d, "btnFind"), Button).PerformClick()
+                                           End Sub)
+            ClickMenu(tv, "Find")
+            Assert.Equal("Sand", tv.DbTree.SelectedNode.Text)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub DateTimeBoxAcceptsAGoodDateAndRefusesABadOne()
+        Using f As New Form
+            Dim dtb As New Dranelix.DateTimeBox
+            Dim other As New TextBox With {.Top = 40}
+            dtb.TimeInput.Stencil = Dranelix.DateTimeTextBox.Stencils.DDMMYYYY
+            f.Controls.AddRange({dtb, other})
+            f.Show()
+            dtb.TimeInput.Focus()
+            SendKeys.SendWait("24/12/2020")
+            other.Focus()
+            Application.DoEvents()
+            Assert.Equal("24/12/2020", dtb.TimeInput.Text)
+
+            dtb.TimeInput.Focus()
+            dtb.TimeInput.SelectAll()
+            SendKeys.SendWait("x31/02/2021")
+            other.Focus()
+            Application.DoEvents()
+            Assert.Equal("24/12/2020", dtb.TimeInput.Text)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub DataTableDistinctKeepsOneRowPerValue()
+        Dim t As New DataTable
+        t.Columns.Add("city")
+        For Each c As String In {"Oslo", "Rome", "Oslo"}
+            t.Rows.Add(c)
+        Next
+        Dim d = New Dranelix.DataTableDistinct().SelectDistinct(t, "city")
+        Assert.Equal({"Oslo", "Rome"}, d.Rows.Cast(Of DataRow)().Select(Function(r) CStr(r(0))))
+    End Sub
+End Class
