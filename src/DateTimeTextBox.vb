@@ -30,6 +30,11 @@ Public Class DateTimeTextBox
 
 #End Region
 
+    Public Sub New()
+        MyBase.New()
+        InitializeComponent()
+    End Sub
+
 #Region "Properties"
 
     Private Structure SegmentState
@@ -149,7 +154,7 @@ Public Class DateTimeTextBox
     ''' Sets the full text length per stencil, separators included. It is 10 for four-digit-year
     ''' dates, 8 for two-digit-year dates and times with seconds, and 5 for hours and minutes.
     ''' </summary>
-    Private Sub InitializeStencil(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub InitializeStencil(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.HandleCreated, MyBase.Enter
         Try
             If (eStencil = Stencils.DDMMYYYY Or eStencil = Stencils.MMDDYYYY Or eStencil = Stencils.YYYYMMDD) Then
                 txtTextLength = 10
@@ -1013,9 +1018,10 @@ Public Class DateTimeTextBox
                         If yr = -1 Then
                             yr = Date.Now.Year
                         Else
-                            ' Two-digit years pivot at 29: 85 becomes 1985 and 24 becomes 2024.
-                            ' The digits are joined as text and then converted back to Integer.
-                            yr = IIf(yr > 29, "19", "20") + CType(yr, String)
+                            ' Two-digit years pivot at 29: 85 becomes 1985, 24 becomes 2024 and 00
+                            ' becomes 2000. The two digits are joined as text and then converted
+                            ' back to Integer.
+                            yr = IIf(yr > 29, "19", "20") + Format(yr, "00")
                         End If
                     End If
                     ' Leap-year test: divisible by 4, and not by 100 unless also by 400. CInt(yr /

@@ -21,6 +21,51 @@ Partial Public Class frmFilter
 
     End Sub
 
+    ''' <summary>
+    ''' DataGrid1 shows _filterTable's one criteria row, a column per column of the table: a value
+    ''' typed there must be equal; the button of a text or number column opens frmFilterString or
+    ''' frmFilterNumeric, that of a date column frmFilterDate, and their expressions go to tblXtra.
+    ''' </summary>
+    Private Sub frmFilter_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        Dim frm As New frmMain
+        Dim dtd As New DataTableDistinct
+        Dim srcTable As DataTable = Nothing
+        Dim ts As New DataGridTableStyle
+        Dim colStyle As DataGridColumnStyle
+
+        Me.Text = "Filter " & Title
+        If Not dGrid Is Nothing Then srcTable = CType(CType(dGrid.BindingContext(dGrid.DataSource, dGrid.DataMember), CurrencyManager).List, DataView).Table
+        ts.MappingName = _filterTable.TableName
+        For Each col As DataColumn In _filterTable.Columns
+            Select Case frm.XlsColDataType(col.DataType.Name)
+                Case 2
+                    Dim dtCol As New DataGridXPButtonColumn
+                    AddHandler dtCol.ButtonClick, AddressOf dtcombo
+                    colStyle = dtCol
+                Case 0, 1, 3, 9
+                    ' the drop-down offers the column's values; its extra button the sub-dialog
+                    Dim cbCol As New DataGridComboBoxColumn(dtd.SelectDistinct(srcTable, col.ColumnName), 0, 0, True, False, True, DataGridComboBoxColumn.DisplayModes.ShowDisplayMember, 0, False)
+                    cbCol.combo.ShowExtraButton = True
+                    cbCol.combo.CallDictionary = False
+                    If frm.XlsColDataType(col.DataType.Name) < 2 Then
+                        AddHandler cbCol.ClickExtraButton, AddressOf combo_sub
+                    Else
+                        AddHandler cbCol.ClickExtraButton, AddressOf numbercombo
+                    End If
+                    colStyle = cbCol
+                Case Else
+                    colStyle = New DataGridTextBoxColumn
+            End Select
+            colStyle.MappingName = col.ColumnName
+            colStyle.HeaderText = col.ColumnName
+            colStyle.NullText = String.Empty
+            ts.GridColumnStyles.Add(colStyle)
+        Next
+        DataGrid1.TableStyles.Add(ts)
+        DataGrid1.DataSource = _filterTable
+        getfltr()
+    End Sub
+
     Private Sub combo_sub(ByVal s As Object, ByVal e As EventArgs)
         Try
             Dim col_combo As DataGridComboBoxColumn
