@@ -44,9 +44,7 @@ Partial Public Class frmFilter
                     colStyle = dtCol
                 Case 0, 1, 3, 9
                     ' the drop-down offers the column's values; its extra button the sub-dialog
-                    Dim cbCol As New DataGridComboBoxColumn(dtd.SelectDistinct(srcTable, col.ColumnName), 0, 0, True, False, True, DataGridComboBoxColumn.DisplayModes.ShowDisplayMember, 0, False)
-                    cbCol.combo.ShowExtraButton = True
-                    cbCol.combo.CallDictionary = False
+                    Dim cbCol As New DataGridComboBoxColumn(dtd.SelectDistinct(srcTable, col.ColumnName), 0, 0, False, False, False, DataGridComboBoxColumn.DisplayModes.ShowDisplayMember, 0, True)
                     If frm.XlsColDataType(col.DataType.Name) < 2 Then
                         AddHandler cbCol.ClickExtraButton, AddressOf combo_sub
                     Else
