@@ -148,6 +148,17 @@ Public Class ControlsTests
         End Using
     End Sub
 
+    ' Types into the box as the keyboard does: the box's key-press handling, the text box's insert, key-up.
+    Private Shared Sub TypeInto(ByVal t As TextBox, ByVal text As String)
+        Dim flags = BindingFlags.NonPublic Or BindingFlags.Instance
+        For Each c As Char In text
+            Dim e As New KeyPressEventArgs(c)
+            t.GetType().GetMethod("OnKeyPress", flags).Invoke(t, {e})
+            If Not e.Handled Then t.SelectedText = c
+            t.GetType().GetMethod("OnKeyUp", flags).Invoke(t, {New KeyEventArgs(Keys.None)})
+        Next
+    End Sub
+
     <Fact>
     Public Sub DateTimeBoxAcceptsAGoodDateAndRefusesABadOne()
         Using f As New Form
@@ -157,14 +168,15 @@ Public Class ControlsTests
             f.Controls.AddRange({dtb, other})
             f.Show()
             dtb.TimeInput.Focus()
-            SendKeys.SendWait("24/12/2020")
+            TypeInto(dtb.TimeInput, "24122020")
             other.Focus()
             Application.DoEvents()
             Assert.Equal("24/12/2020", dtb.TimeInput.Text)
 
             dtb.TimeInput.Focus()
             dtb.TimeInput.SelectAll()
-            SendKeys.SendWait("x31/02/2021")
+            TypeInto(dtb.TimeInput, "x31022021")
+            Assert.Equal("31/02/2021", dtb.TimeInput.Text)
             other.Focus()
             Application.DoEvents()
             Assert.Equal("24/12/2020", dtb.TimeInput.Text)
