@@ -53,6 +53,7 @@ Partial Class DBTreeView
         '
         DbTree.Name = "DBtrVw"
         DbTree.ItemHeight = 13
+        DbTree.Dock = System.Windows.Forms.DockStyle.Fill
         '
         'TreeTextBox
         '
@@ -173,7 +174,7 @@ Partial Class DBTreeView
         'dlgFont
         '
         dlgFont = New System.Windows.Forms.FontDialog()
-        Me.Controls.AddRange(New System.Windows.Forms.Control() {Me.HideXMLTree, Me.TreeTextBox, Me.TextBoxLabel, Me.TopPanel, Me.BottomPanel, Me.DbTree})
+        Me.Controls.AddRange(New System.Windows.Forms.Control() {Me.HideXMLTree, Me.TreeTextBox, Me.TextBoxLabel, Me.DbTree, Me.TopPanel, Me.BottomPanel})
         Me.TreeTextBox.Name = "TreeTextBox"
         Me.TreeTextBox.Size = New System.Drawing.Size(60, 50)
         Me.TreeTextBox.Text = ""
