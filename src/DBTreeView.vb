@@ -415,7 +415,7 @@ Public Class DBTreeView
           drw = xmlPasteDS.Tables(table).NewRow
           Dim m As Integer
           For m = 0 To mDataSet.Tables(table).Columns.Count - 1
-            drw(m) = CStr(mDataSet.Tables(table).Rows(row).Item(m))
+            drw(m) = mDataSet.Tables(table).Rows(row).Item(m)
           Next
           xmlPasteDS.Tables(table).Rows.Add(drw)
 
@@ -458,7 +458,7 @@ Public Class DBTreeView
           End If
           drwNew = xmlPasteDS.Tables(cdr(m).Table.TableName).NewRow
           For n = 0 To cdr(m).Table.Columns.Count - 1
-            drwNew(n) = CStr(cdr(m)(n))
+            drwNew(n) = cdr(m)(n)
           Next
           xmlPasteDS.Tables(cdr(m).Table.TableName).Rows.Add(drwNew)
           ' The recursion walks relations of the source table while dtb is the matching table in
@@ -561,7 +561,7 @@ Public Class DBTreeView
             ElseIf mDataSet.Tables(table).Columns(m).ColumnName = table & "_Id" Then
               drw(m) = mDataSet.Tables(table).Rows.Count
             Else
-              drw(m) = CStr(xmlPasteDS.Tables(table).Rows(0)(m))
+              drw(m) = xmlPasteDS.Tables(table).Rows(0)(m)
             End If
           Next
 
@@ -633,7 +633,7 @@ Public Class DBTreeView
             ElseIf dtb.Columns(n).ColumnName = dtb.TableName & "_Id" Then
               drw(n) = mDataSet.Tables(dtb.TableName).Rows.Count
             Else
-              drw(n) = CStr(cdr(m)(n))
+              drw(n) = cdr(m)(n)
             End If
           Next
           mDataSet.Tables(dtb.TableName).Rows.Add(drw)

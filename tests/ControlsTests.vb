@@ -3,7 +3,7 @@ Imports System.Reflection
 Public Class ControlsTests
     Private Const LibraryXml As String = "<library>" &
         "<book><title>Dune</title><author>Herbert</author><chapter><name>Desert</name></chapter><chapter><name>Spice</name></chapter></book>" &
-        "<book><title>Emma</title><author>Austen</author><chapter><name>Highbury</name></chapter></book>" &
+        "<book><title>Emma</title><chapter><name>Highbury</name></chapter></book>" &
         "</library>"
 
     ' A DBTreeView on a shown form, given a DataSet read from an XML file of two nested tables.
