@@ -554,12 +554,11 @@ Public Class DBTreeView
 
           drw = mDataSet.Tables(table).NewRow
           For m = 0 To mDataSet.Tables(table).Columns.Count - 1
-            ' The parent link receives the parent's row position i, and the row's own _Id receives
-            ' the row count before insertion, e.g. 5 existing rows give 5.
+            ' The parent link receives the _Id of the parent row at position i, and the row's own
+            ' _Id keeps the next value NewRow gave it.
             If mDataSet.Tables(table).Columns(m).ColumnName = fStr & "_Id" And fStr <> "" Then
-              drw(m) = i
+              drw(m) = mDataSet.Tables(fStr).Rows(i)(fStr & "_Id")
             ElseIf mDataSet.Tables(table).Columns(m).ColumnName = table & "_Id" Then
-              drw(m) = mDataSet.Tables(table).Rows.Count
             Else
               drw(m) = xmlPasteDS.Tables(table).Rows(0)(m)
             End If
@@ -628,10 +627,9 @@ Public Class DBTreeView
           For n = 0 To dtb.Columns.Count - 1
             If dtb.Columns(n).ColumnName = srcTable.TableName & "_Id" Then
               ' Each copied child links to the new parent's _Id value, not the one in xmlPasteDS,
-              ' and takes its own _Id from its table's current row count.
+              ' and keeps the next _Id of its table that NewRow gave it.
               drw(n) = CStr(parentRow(srcTable.TableName & "_Id"))
             ElseIf dtb.Columns(n).ColumnName = dtb.TableName & "_Id" Then
-              drw(n) = mDataSet.Tables(dtb.TableName).Rows.Count
             Else
               drw(n) = cdr(m)(n)
             End If
@@ -922,9 +920,8 @@ Public Class DBTreeView
           drw = mDataSet.Tables(table).NewRow
           For m As Integer = 0 To mDataSet.Tables(table).Columns.Count - 1
             If mDataSet.Tables(table).Columns(m).ColumnName = fStr & "_Id" And fStr <> "" Then
-              drw(m) = i
+              drw(m) = mDataSet.Tables(fStr).Rows(i)(fStr & "_Id")
             ElseIf mDataSet.Tables(table).Columns(m).ColumnName = table & "_Id" Then
-              drw(m) = mDataSet.Tables(table).Rows.Count
             Else
               ' Columns other than the two key columns get their DefaultValue, which is DBNull
               ' unless one was set.

@@ -122,6 +122,12 @@ Public Class ControlsTests
             Assert.Equal(1, Root(tv).Nodes.Count)
             Assert.Equal("Emma", tv.DataSet.Tables("book").Rows(0)("title"))
             Assert.Equal(1, tv.DataSet.Tables("chapter").Rows.Count)
+
+            ' A row inserted after a delete takes a key of its own.
+            tv.DbTree.SelectedNode = Root(tv).Nodes(0)
+            WhenShown(Of Dranelix.frmPasteMsg)(Sub(d) CType(Find(d, "Button2"), Button).PerformClick())
+            ClickMenu(tv, "Insert", "Insert new Row")
+            Assert.Equal(2, tv.DataSet.Tables("book").Rows.Count)
         End Using
     End Sub
 
