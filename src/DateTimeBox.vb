@@ -3,7 +3,7 @@ Imports System.Windows.Forms.SendKeys
 Imports System.Windows.Forms
 Public Class DateTimeBox
     ''' <summary>
-    ''' The grid move a navigation key asked for, kept from key-down to key-up.
+    ''' The grid move a navigation key asked for, recorded in the key preview and made on key-down.
     ''' </summary>
     Private pendingKey As String
     Private keyHandled As Boolean
@@ -15,7 +15,8 @@ Public Class DateTimeBox
 
     Protected Overrides Function ProcessKeyPreview(ByRef m As System.Windows.Forms.Message) As Boolean
         ' Only key-down (WM_KEYDOWN) is read; Left, Right, Home and End leave the cell only from
-        ' the edge of the text.
+        ' the edge of the text. False lets the box still receive every key, and the grid's own
+        ' preview is skipped so that MoveGridCell alone moves the cell.
         If m.Msg = &H100 Then
             Select Case m.WParam.ToInt32()
                 Case Keys.PageUp : pendingKey = "PGUP"
@@ -28,7 +29,7 @@ Public Class DateTimeBox
                 Case Keys.Right : If TimeInput.SelectionStart >= TimeInput.TextLength Then pendingKey = "RIGHT"
             End Select
         End If
-        Return MyBase.ProcessKeyPreview(m)
+        Return False
     End Function
 
     Private Sub AMPM_Click(ByVal sender As Object, ByVal e As _
@@ -38,7 +39,7 @@ Public Class DateTimeBox
     End Sub
 
     Private Sub MoveGridCell(ByVal sender As Object, ByVal e As _
-     System.EventArgs) Handles TimeInput.KeyUp
+     System.EventArgs) Handles TimeInput.KeyDown
         Try
             If pendingKey <> "" Then
                 ' Assumes the direct parent is a DataGrid; otherwise the cast fails, the Catch

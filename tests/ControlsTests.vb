@@ -190,6 +190,26 @@ Public Class ControlsTests
     End Sub
 
     <Fact>
+    Public Sub DateTimeBoxInAGridMovesDownOnTheDownKey()
+        Using f As New Form
+            Dim t As New DataTable
+            t.Columns.Add("d")
+            For Each v As String In {"a", "b", "c"}
+                t.Rows.Add(v)
+            Next
+            Dim grid As New DataGrid With {.DataSource = t, .Size = New Size(300, 200)}
+            Dim dtb As New Dranelix.DateTimeBox
+            f.Controls.Add(grid)
+            f.Show()
+            grid.Controls.Add(dtb)
+            grid.CurrentCell = New DataGridCell(0, 0)
+            Dim down As Message = Message.Create(dtb.TimeInput.Handle, &H100, New IntPtr(Keys.Down), IntPtr.Zero)
+            GetType(Control).GetMethod("ProcessKeyMessage", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(dtb.TimeInput, {down})
+            Assert.Equal(1, grid.CurrentRowIndex)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub DataTableDistinctKeepsOneRowPerValue()
         Dim t As New DataTable
         t.Columns.Add("city")
