@@ -4,7 +4,7 @@ Imports System.Reflection
 ' (user SCOTT_BROWSE, made afresh by stubs/oracle/create_user.sh from the script below).
 Public Class BrowseTests
     Private Const Schema As String =
-        "DROP VIEW IF EXISTS V_BROWSE_NEW;" & vbLf & "DROP VIEW IF EXISTS V_BAD;" & vbLf & "DROP SEQUENCE IF EXISTS SEQ_DEL;" & vbLf &
+        "DROP VIEW IF EXISTS V_BROWSE_NEW;" & vbLf & "DELETE FROM SYS$TYPE_SOURCE;" & vbLf & "DROP VIEW IF EXISTS V_BAD;" & vbLf & "DROP SEQUENCE IF EXISTS SEQ_DEL;" & vbLf &
         "DROP VIEW IF EXISTS EMP_SALES;" & vbLf & "DROP TABLE IF EXISTS EMP;" & vbLf & "DROP TABLE IF EXISTS DEPT;" & vbLf &
         "DROP SEQUENCE IF EXISTS EMP_SEQ;" & vbLf &
         "CREATE TABLE DEPT (DEPTNO NUMBER(2) PRIMARY KEY, DNAME VARCHAR2(14));" & vbLf &
@@ -236,6 +236,21 @@ Public Class BrowseTests
             Assert.Null(Node(f, 8, "SEQ_DEL"))
             Run(f, "SetMode", True, False)
             Assert.Null(Node(f, 8, "SEQ_DEL"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub TypeIsCreatedListedShownAndDropped()
+        Using f = Connected()
+            CreateFromMenu(f, "mnuCreateType", "POINT")
+            C(f, "rchScript").Text = "CREATE OR REPLACE TYPE POINT AS OBJECT (X NUMBER, Y NUMBER)"
+            C(f, "btnScript").PerformClick()
+            Assert.Same(Node(f, 9, "POINT"), C(f, "tvwData").SelectedNode)
+            Assert.StartsWith("CREATE OR REPLACE TYPE POINT AS OBJECT (X NUMBER, Y NUMBER)", C(f, "rchScript").Text)
+            OnDialog("MessageBoxForm", Sub(m) Press(m, "Yes"))
+            C(f, "mnuDeleteType").PerformClick()
+            Run(f, "SetMode", True, False)
+            Assert.Null(Node(f, 9, "POINT"))
         End Using
     End Sub
 End Class
