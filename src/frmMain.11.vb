@@ -21,7 +21,7 @@ Partial Public Class frmMain
                     fltr = New frmFilter
                     With fltr
                         .Title = DataGrid1.CaptionText
-                        .sConn = "Provider=MSDAORA; Data Source=" & AppSettings.gstrOraInst & "; User ID=" & AppSettings.gstrOraUser & "; Password=" & AppSettings.gstrOraPass & ";"
+                        .sConn = ConnectionString()
                         .tableName = dv.Table.TableName
                         .dGrid = DataGrid1
                         ' one empty criteria row with the table's column types, and one for the
