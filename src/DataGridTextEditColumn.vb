@@ -198,6 +198,8 @@ Public Class DataGridTextEditColumn
     End Sub
 
     Private Sub txtBox_TextChanged(ByVal sender As Object, ByVal e As EventArgs) Handles txtBox.TextChanged
+        ' Typing tells the grid that the cell changed, so a row added in the grid is kept.
+        If Inverted And txtBox.Focused Then ColumnStartedEditing(txtBox)
         RaiseEvent TextChanged(Me, e)
     End Sub
 
@@ -459,7 +461,7 @@ Public Class DataGridTextEditColumn
     End Sub
 
     ' Paints the value in the text box. 
-    Protected Overloads Sub Paint(ByVal g As Graphics, ByVal Bounds As Rectangle, ByVal Source As CurrencyManager, ByVal RowNum As Integer, ByVal BackBrush As Brush, ByVal ForeBrush As Brush, ByVal AlignToRight As Boolean)
+    Protected Overloads Overrides Sub Paint(ByVal g As Graphics, ByVal Bounds As Rectangle, ByVal Source As CurrencyManager, ByVal RowNum As Integer, ByVal BackBrush As Brush, ByVal ForeBrush As Brush, ByVal AlignToRight As Boolean)
         Dim fishValue As String
         Try
             fishValue = DisplayText(GetColumnValueAtRow(Source, RowNum))
