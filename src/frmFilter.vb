@@ -23,34 +23,28 @@ Partial Public Class frmFilter
 
     ''' <summary>
     ''' DataGrid1 shows _filterTable's one criteria row, a column per column of the table: a value
-    ''' typed there must be equal; the button of a text or number column opens frmFilterString or
-    ''' frmFilterNumeric, that of a date column frmFilterDate, and their expressions go to tblXtra.
+    ''' typed there must be equal; the button in a cell opens frmFilterString, frmFilterNumeric or
+    ''' frmFilterDate for the column's type, and their expressions go to tblXtra.
     ''' </summary>
     Private Sub frmFilter_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim frm As New frmMain
-        Dim dtd As New DataTableDistinct
-        Dim srcTable As DataTable = Nothing
         Dim ts As New DataGridTableStyle
         Dim colStyle As DataGridColumnStyle
 
         Me.Text = "Filter " & Title
-        If Not dGrid Is Nothing Then srcTable = CType(CType(dGrid.BindingContext(dGrid.DataSource, dGrid.DataMember), CurrencyManager).List, DataView).Table
         ts.MappingName = _filterTable.TableName
         For Each col As DataColumn In _filterTable.Columns
+            Dim btnCol As New DataGridXPButtonColumn
             Select Case frm.XlsColDataType(col.DataType.Name)
+                Case 0, 1
+                    AddHandler btnCol.ButtonClick, Sub(s, nm, ty) combo_sub(s, EventArgs.Empty)
+                    colStyle = btnCol
                 Case 2
-                    Dim dtCol As New DataGridXPButtonColumn
-                    AddHandler dtCol.ButtonClick, AddressOf dtcombo
-                    colStyle = dtCol
-                Case 0, 1, 3, 9
-                    ' the drop-down offers the column's values; its extra button the sub-dialog
-                    Dim cbCol As New DataGridComboBoxColumn(dtd.SelectDistinct(srcTable, col.ColumnName), 0, 0, False, False, False, DataGridComboBoxColumn.DisplayModes.ShowDisplayMember, 0, True)
-                    If frm.XlsColDataType(col.DataType.Name) < 2 Then
-                        AddHandler cbCol.ClickExtraButton, AddressOf combo_sub
-                    Else
-                        AddHandler cbCol.ClickExtraButton, AddressOf numbercombo
-                    End If
-                    colStyle = cbCol
+                    AddHandler btnCol.ButtonClick, AddressOf dtcombo
+                    colStyle = btnCol
+                Case 3, 9
+                    AddHandler btnCol.ButtonClick, Sub(s, nm, ty) numbercombo(s, EventArgs.Empty)
+                    colStyle = btnCol
                 Case Else
                     colStyle = New DataGridTextBoxColumn
             End Select
@@ -66,7 +60,7 @@ Partial Public Class frmFilter
 
     Private Sub combo_sub(ByVal s As Object, ByVal e As EventArgs)
         Try
-            Dim col_combo As DataGridComboBoxColumn
+            Dim col_combo As DataGridColumnStyle
             col_combo = s
             Dim fltrstr As New frmFilterString
 
@@ -101,7 +95,7 @@ Partial Public Class frmFilter
 
     Private Sub numbercombo(ByVal s As Object, ByVal e As EventArgs)
         Try
-            Dim col_combo As DataGridComboBoxColumn
+            Dim col_combo As DataGridColumnStyle
             col_combo = s
             Dim fltrnum As New frmFilterNumeric
 

@@ -59,19 +59,12 @@ Public Class FilterTests
         Assert.Equal(0, queue.Count)
     End Sub
 
-    ''' <summary>Clicks the button of the criteria grid's column, as the user does in its cell.</summary>
+    ''' <summary>Clicks the button in the criteria grid's cell of the column, as the user does.</summary>
     Private Shared Sub ClickColumnButton(ByVal frm As Form, ByVal column As String)
         Dim grid As DataGrid = Field(frm, "DataGrid1")
         Dim cs As DataGridColumnStyle = grid.TableStyles(0).GridColumnStyles(column)
         Dim rc As Rectangle = grid.GetCellBounds(0, grid.TableStyles(0).GridColumnStyles.IndexOf(cs))
-        If TypeOf cs Is Dranelix.DataGridXPButtonColumn Then
-            grid.GetType().GetMethod("OnMouseUp", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(grid, New Object() {New MouseEventArgs(MouseButtons.Left, 1, rc.Right - 4, rc.Y + 4, 0)})
-        Else
-            ' the combo column's extra button, shown while its cell is edited
-            grid.CurrentCell = New DataGridCell(0, grid.TableStyles(0).GridColumnStyles.IndexOf(cs))
-            Application.DoEvents()
-            CType(Field(cs, "BTN"), PictureBox).GetType().GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Field(cs, "BTN"), New Object() {EventArgs.Empty})
-        End If
+        grid.GetType().GetMethod("OnMouseUp", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(grid, New Object() {New MouseEventArgs(MouseButtons.Left, 1, rc.Right - 4, rc.Y + 4, 0)})
     End Sub
 
     Private Shared Function Dialog(ByVal op1 As String, ByVal v1 As String, Optional ByVal op2 As String = "", Optional ByVal v2 As String = "") As Action(Of Form)
