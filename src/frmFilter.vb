@@ -35,16 +35,14 @@ Partial Public Class frmFilter
         ts.MappingName = _filterTable.TableName
         For Each col As DataColumn In _filterTable.Columns
             Dim btnCol As New DataGridXPButtonColumn
+            colStyle = btnCol
             Select Case frm.XlsColDataType(col.DataType.Name)
                 Case 0, 1
                     AddHandler btnCol.ButtonClick, Sub(s, nm, ty) combo_sub(s, EventArgs.Empty)
-                    colStyle = btnCol
                 Case 2
                     AddHandler btnCol.ButtonClick, AddressOf dtcombo
-                    colStyle = btnCol
                 Case 3, 9
                     AddHandler btnCol.ButtonClick, Sub(s, nm, ty) numbercombo(s, EventArgs.Empty)
-                    colStyle = btnCol
                 Case Else
                     colStyle = New DataGridTextBoxColumn
             End Select
