@@ -41,6 +41,7 @@ Partial Public Class frmMain
                         End If
                     End With
                 End If
+                ShowPosition()
             End If
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.Exclamation, "Filter records")

@@ -102,6 +102,7 @@ Public Class FilterTests
         Using f = MainWithRows()
             ClickFilter(f, Sub(d) ClickColumnButton(d, "SAL"), Dialog(">", "2000", "!=", "2975"), SetFilter)
             Assert.Equal("CLARK", Shown(f))
+            Assert.Equal("1 of 1", CType(Field(f, "lblNavigate"), Label).Text)
             ClickFilter(f)
             Assert.Equal("SMITH,ALLEN,JONES,CLARK", Shown(f))
         End Using
