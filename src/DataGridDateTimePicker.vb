@@ -174,13 +174,13 @@ Public Class DataGridDateTimePicker
         tmp_box.Height = picker.Height
         tmp_box.UseExtColumns = True
 
-        ' Count the lines of the cell text
-        Do
-            While pos <> -1
-                pos = tmp_box.Text.IndexOf(Localization.RangeSweep.DataCellSignifier, pos + 1)
-                lines += 1
-            End While
-        Loop
+        ' Count the lines of the cell text; a separator that reads Nothing leaves one line
+        While pos <> -1
+            lines += 1
+            If Localization.RangeSweep.DataCellSignifier Is Nothing OrElse pos + 1 >= tmp_box.Text.Length Then Exit While
+            pos = tmp_box.Text.IndexOf(Localization.RangeSweep.DataCellSignifier, pos + 1)
+        End While
+        Return lines * tmp_box.Height + _ButtonMargin
     End Function 'GetPreferredHeight
 
 
@@ -446,6 +446,10 @@ Public Class DataGridDateTimePicker
         ' Forwarded before the height change below, so listeners see the picker at its previous
         ' size.
         RaiseEvent ValueChanged(Me, e)
+        If picker.Visible And picker.Enabled Then
+            _IsEditing = True
+            ColumnStartedEditing(picker)
+        End If
 
         Try
             ' A cleared picker collapses to zero height.
@@ -727,7 +731,30 @@ Public Class DataGridDateTimePicker
 
 
 
+    ''' <summary>
+    ''' A column made without a picker gets a hidden one that shows dates in its CustomFormat.
+    ''' </summary>
+    Public Sub New()
+        picker = New RSDateTimePicker
+        picker.Visible = False
+        picker.Format = DateTimePickerFormat.Custom
+        _TextMargin = 2
+        _ButtonMargin = 1
+    End Sub
+
+    ' Shows the picker over the cell holding the cell's date; a change of the picker starts the edit
     Protected Overloads Overrides Sub Edit(ByVal Source As CurrencyManager, ByVal Rownum As Integer, ByVal Bounds As Rectangle, ByVal [ReadOnly] As Boolean, ByVal InstantText As String, ByVal CellIsVisible As Boolean)
-        ' issue 11
+        Dim Value As Object = GetColumnValueAtRow(Source, Rownum)
+        _MyCellStyle = New TextCellStyle(GetCalendarCString(Value))
+        If IsDate(Value) Then picker.Value = CDate(Value)
+        If InstantText IsNot Nothing Then picker.Text = InstantText
+        picker.Bounds = New Rectangle(Bounds.X + _TextMargin, Bounds.Y + _ButtonMargin, Bounds.Width - _TextMargin * 2, Bounds.Height - _ButtonMargin)
+        picker.Enabled = Not [ReadOnly]
+        _IsEditing = False
+        picker.Visible = CellIsVisible
+        If CellIsVisible Then
+            picker.BringToFront()
+            picker.Focus()
+        End If
     End Sub
 End Class

@@ -361,7 +361,17 @@ Partial Public Class DataGridLabelColumn
 #End Region
 
 
+    ''' <summary>
+    ''' The label is made hidden; the padding insets it within the cell.
+    ''' </summary>
+    Public Sub New()
+        Label = New RSLabel
+        Label.Visible = False
+        PaddingX = 2
+        PaddingY = 1
+    End Sub
+
     Protected Overrides Function GetPreferredHeight(ByVal g As Graphics, ByVal Value As Object) As Integer
-        ' issue 11
+        Return GetPreferredSize(g, Value).Height
     End Function
 End Class

@@ -14,10 +14,12 @@ Public Class DataGridMemoColumn
             Dim memoEditForm As frmMemoTxtBox = New frmMemoTxtBox
             With memoEditForm
                 .Icon = New frmMain().Icon
+                titleMemo = Me.HeaderText
                 .Text = titleMemo
+                .rchtbMemo.ReadOnly = [ReadOnly]
                 ' A DBNull value shows as NullText, so the user sees the grid's placeholder.
                 .rchtbMemo.Text = TextOf(GetColumnValueAtRow(Source, Rownum))
-                ' The text is saved back however the dialog was closed.
+                ' The text is saved back however the dialog was closed, when it changed.
                 .ShowDialog()
 
                 ' Read the text before Dispose, while the control still exists.
@@ -34,7 +36,7 @@ Public Class DataGridMemoColumn
                     newVal = Convert.DBNull
                 End If
 
-                SetColumnValueAtRow(Source, Rownum, newVal)
+                If Not [ReadOnly] And newMemo <> TextOf(GetColumnValueAtRow(Source, Rownum)) Then SetColumnValueAtRow(Source, Rownum, newVal)
             End With
         End If
     End Sub
@@ -65,12 +67,17 @@ Public Class DataGridMemoColumn
     End Sub
 
     Protected Overrides Function GetMinimumHeight() As Integer
+        Return Me.DataGridTableStyle.DataGrid.Font.Height + 2
     End Function
 
     Protected Overrides Function GetPreferredHeight(ByVal g As System.Drawing.Graphics, ByVal Value As Object) As Integer
+        Return GetPreferredSize(g, Value).Height
     End Function
 
+    ' The text on one line in the grid's font, with a margin of 2 pixels on each side
     Protected Overrides Function GetPreferredSize(ByVal g As System.Drawing.Graphics, ByVal Value As Object) As System.Drawing.Size
+        Dim sz As System.Drawing.Size = System.Drawing.Size.Ceiling(g.MeasureString(TextOf(Value), Me.DataGridTableStyle.DataGrid.Font))
+        Return New System.Drawing.Size(sz.Width + 4, sz.Height + 2)
     End Function
 
 #Region " Painting "

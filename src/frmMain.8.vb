@@ -130,6 +130,7 @@ Partial Public Class frmMain
             da.Fill(ds, strName)
         End If
         DataGrid1.CaptionText = strName
+        ApplyGridOptions(ds.Tables(strName))
         DataGrid1.SetDataBinding(ds, strName)
         DataGrid1.Visible = True
         pnlNavigate.Visible = True

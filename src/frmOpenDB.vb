@@ -10,6 +10,8 @@ Public Class frmOpenDB
         MyBase.New()
         InitializeComponent()
         AddHandler ListBox1.SelectedIndexChanged, AddressOf ListBox1_SelectedIndexChanged
+        chbSaveInfo.Visible = Not AppSettings.BOOLConnNeverSave
+        btnConnections.Visible = Not AppSettings.BOOLConnNoList
     End Sub
 
     Private Sub btnOk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOk.Click

@@ -4,6 +4,7 @@
 '   the body of a CREATE PROCEDURE / FUNCTION / PACKAGE / TRIGGER keeps its text;
 ' - ALTER TABLE t MODIFY (col ...) changes only what it names, keeping the column's other attributes;
 ' - RENAME a TO b and DROP TABLE t CASCADE CONSTRAINTS;
+' - SELECT ROWID, t.* FROM table t: the ROWID is the row's primary key as text (else its number);
 ' - CREATE [OR REPLACE] TYPE [BODY] and DROP TYPE [BODY] keep the type's source in the table
 '   SYS$TYPE_SOURCE of the user's schema (stubs/oracle/dictionary.sql), which USER_OBJECTS and
 '   USER_SOURCE read;
@@ -42,6 +43,8 @@ Namespace Global.System.Data.OleDb
             If m.Success Then Return Modify(conn, m.Groups(1).Value, m.Groups(2).Value)
             m = Regex.Match(s, "^\s*CREATE\s+(GLOBAL\s+TEMPORARY\s+)?TABLE\s+\S+\s*\(", RegexOptions.Singleline)
             If m.Success Then Return InlineConstraints(s, m.Length - 1)
+            m = Regex.Match(s, "^\s*SELECT\s+ROWID\s*,\s*(\w+)\.\*\s+FROM\s+(\S+)\s+\1\s*$")
+            If m.Success Then Return "SELECT " & RowId(conn, m.Groups(2).Value, m.Groups(1).Value) & " AS ROWID, " & s.Substring(m.Groups(1).Index)
             m = Regex.Match(s, "^\s*RENAME\s+(\S+)\s+TO\s+(\S+?)\s*;?\s*$")
             If m.Success Then Return "RENAME TABLE " & m.Groups(1).Value & " TO " & m.Groups(2).Value
             m = Regex.Match(s, "^(\s*DROP\s+TABLE\s+\S+\s+CASCADE)\s+CONSTRAINTS(\s+PURGE)?\s*;?\s*$")
@@ -293,6 +296,14 @@ Namespace Global.System.Data.OleDb
                     Return v
                 End Using
             End Using
+        End Function
+
+        ''' <summary>The ROWID of a row of table (as alias): its primary key as text, else its number.</summary>
+        Private Function RowId(ByVal conn As OleDbConnection, ByVal table As String, ByVal [alias] As String) As String
+            Dim key As String = Convert.ToString(Run(conn, "SELECT GROUP_CONCAT(COLUMN_NAME ORDER BY ORDINAL_POSITION) FROM information_schema.KEY_COLUMN_USAGE " & _
+                                                          "WHERE TABLE_SCHEMA = DATABASE() AND TABLE_NAME = @p0 AND CONSTRAINT_NAME = 'PRIMARY'", Unquote(table)))
+            If key = "" Then Return "ROW_NUMBER() OVER ()"
+            Return "CONCAT_WS(',', " & [alias] & "." & key.Replace(",", ", " & [alias] & ".") & ")"
         End Function
 
         Private Sub AddParameter(ByVal c As DbCommand, ByVal name As String, ByVal value As Object)
