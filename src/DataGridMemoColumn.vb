@@ -5,12 +5,16 @@ Public Class DataGridMemoColumn
     Inherits System.Windows.Forms.DataGridColumnStyle
 
     Dim titleMemo As String
+    ' the row whose memo window was last shown, until the grid commits or aborts: the grid calls
+    ' Edit again for the cell it has just edited (on scrolling to it), and the window opens once
+    Dim intShownRow As Integer = -1
 
 #Region " Edit Hack "
 
     Protected Overrides Sub Edit(ByVal Source As System.Windows.Forms.CurrencyManager, ByVal Rownum As Integer, ByVal Bounds As System.Drawing.Rectangle, ByVal [ReadOnly] As Boolean, ByVal InstantText As String, ByVal CellIsVisible As Boolean)
         ' Only visible cells open the dialog; ShowDialog blocks until it closes.
-        If CellIsVisible Then
+        If CellIsVisible And Rownum <> intShownRow Then
+            intShownRow = Rownum
             Dim memoEditForm As frmMemoTxtBox = New frmMemoTxtBox
             With memoEditForm
                 .Icon = New frmMain().Icon
@@ -60,10 +64,12 @@ Public Class DataGridMemoColumn
     ''' Always reports success, since Edit writes the value as soon as the dialog closes.
     ''' </summary>
     Protected Overrides Function Commit(ByVal DataSource As System.Windows.Forms.CurrencyManager, ByVal RowNum As Integer) As Boolean
+        intShownRow = -1
         Return True
     End Function
 
     Protected Overrides Sub Abort(ByVal RowNum As Integer)
+        intShownRow = -1
     End Sub
 
     Protected Overrides Function GetMinimumHeight() As Integer
