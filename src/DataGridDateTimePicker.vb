@@ -222,9 +222,9 @@ Public Class DataGridDateTimePicker
         Dim Message As String
         Try
             Message = GetCalendarCString(GetColumnValueAtRow(Source, RowNum))
-            ' Empty text skips reformatting. Otherwise the stored value is parsed as a date and
-            ' shown in the picker's CustomFormat.
-            If Message <> "" Then Message = Format(CDate(Message), picker.CustomFormat)
+            ' Text that is no date (empty, NullText) is drawn as is. Otherwise the stored value is
+            ' parsed as a date and shown in the picker's CustomFormat.
+            If IsDate(Message) Then Message = Format(CDate(Message), picker.CustomFormat)
         Catch ex As FormatException
 
         End Try
@@ -250,7 +250,7 @@ Public Class DataGridDateTimePicker
 
 
     ' Actual paint method
-    Protected Overloads Sub Paint(ByVal g As Graphics, _
+    Protected Overloads Overrides Sub Paint(ByVal g As Graphics, _
                         ByVal Bounds As System.Drawing.Rectangle, _
                         ByVal Source As System.Windows.Forms.CurrencyManager, _
                         ByVal RowNum As Integer, _
@@ -263,10 +263,9 @@ Public Class DataGridDateTimePicker
 
         ' Retrieve the desired message
         Try
-            ' A FormatException leaves the cell text unchanged. Empty text is drawn as is, without
-            ' date formatting.
+            ' Text that is no date (empty, NullText) is drawn as is, without date formatting.
             Message = GetCalendarCString(GetColumnValueAtRow(Source, RowNum))
-            If Message <> "" Then Message = Format(CDate(Message), picker.CustomFormat)
+            If IsDate(Message) Then Message = Format(CDate(Message), picker.CustomFormat)
         Catch e As FormatException
         End Try
 
@@ -351,9 +350,9 @@ Public Class DataGridDateTimePicker
     End Sub
 
 
-	' Restores the text of the cell style on the picker
+	' Restores the date of the cell style on the picker (text that is no date leaves it)
     Private Sub RollbackValue()
-        Me.picker.Text = _MyCellStyle.Text
+        If IsDate(_MyCellStyle.Text) Then Me.picker.Value = CDate(_MyCellStyle.Text)
     End Sub
 
 
@@ -747,7 +746,7 @@ Public Class DataGridDateTimePicker
         Dim Value As Object = GetColumnValueAtRow(Source, Rownum)
         _MyCellStyle = New TextCellStyle(GetCalendarCString(Value))
         If IsDate(Value) Then picker.Value = CDate(Value)
-        If InstantText IsNot Nothing Then picker.Text = InstantText
+        If IsDate(InstantText) Then picker.Value = CDate(InstantText)
         picker.Bounds = New Rectangle(Bounds.X + _TextMargin, Bounds.Y + _ButtonMargin, Bounds.Width - _TextMargin * 2, Bounds.Height - _ButtonMargin)
         picker.Enabled = Not [ReadOnly]
         _IsEditing = False

@@ -292,7 +292,7 @@ Partial Public Class DataGridLabelColumn
     ''' <param name="ForeBrush">Specifies the color of the foreground to use</param>
     ''' <param name="AlignToRight"> Boolean specifying the Alignment of the text</param>
     ''' <remarks></remarks>
-    Protected Overloads Sub Paint(ByVal g As Graphics, _
+    Protected Overloads Overrides Sub Paint(ByVal g As Graphics, _
          ByVal Bounds As Rectangle, _
          ByVal Source As CurrencyManager, _
          ByVal RowNum As Integer, _

@@ -99,7 +99,7 @@ Public Class DataGridMemoColumn
         Paint(g, Bounds, txt, AlignToRight)
     End Sub
 
-    Protected Overloads Sub Paint(ByVal g As System.Drawing.Graphics, ByVal Bounds As System.Drawing.Rectangle, ByVal Source As System.Windows.Forms.CurrencyManager, ByVal RowNum As Integer, ByVal BackBrush As System.Drawing.Brush, ByVal ForeBrush As System.Drawing.Brush, ByVal AlignToRight As Boolean)
+    Protected Overloads Overrides Sub Paint(ByVal g As System.Drawing.Graphics, ByVal Bounds As System.Drawing.Rectangle, ByVal Source As System.Windows.Forms.CurrencyManager, ByVal RowNum As Integer, ByVal BackBrush As System.Drawing.Brush, ByVal ForeBrush As System.Drawing.Brush, ByVal AlignToRight As Boolean)
         Dim txt As String = TextOf(GetColumnValueAtRow(Source, RowNum))
 
         Paint(g, Bounds, txt, BackBrush, ForeBrush, AlignToRight)

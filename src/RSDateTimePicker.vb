@@ -6,6 +6,8 @@ Public Class RSDateTimePicker : Inherits DateTimePicker
 
         ' WParam carries the key or character code; each message overwrites it.
         PreProcessKey = m.WParam.ToInt32
+        ' The key then goes on as for any control, so a picker that is not the system's own sees it.
+        b = MyBase.ProcessKeyMessage(m)
         Return b
     End Function
 End Class

@@ -64,6 +64,10 @@ Partial Public Class frmMain
         DataGrid1.TableStyles.Clear()
         DataGrid1.TableStyles.Add(ts)
         DataGrid1.ReadOnly = ts.ReadOnly
+        ' the grid's own row colours too: Mono's grid paints the rows with them
+        DataGrid1.BackColor = ts.BackColor
+        DataGrid1.AlternatingBackColor = ts.AlternatingBackColor
+        DataGrid1.ForeColor = ts.ForeColor
         If AppSettings.BOOLAllowEdit Then
             AddHandler tblData.RowChanged, AddressOf SaveGridRow
             AddHandler tblData.RowDeleted, AddressOf SaveGridRow
