@@ -174,13 +174,13 @@ Public Class DataGridDateTimePicker
         tmp_box.Height = picker.Height
         tmp_box.UseExtColumns = True
 
-        ' Count the lines of the cell text
-        Do
-            While pos <> -1
-                pos = tmp_box.Text.IndexOf(Localization.RangeSweep.DataCellSignifier, pos + 1)
-                lines += 1
-            End While
-        Loop
+        ' Count the lines of the cell text; a separator that reads Nothing leaves one line
+        While pos <> -1
+            lines += 1
+            If Localization.RangeSweep.DataCellSignifier Is Nothing OrElse pos + 1 >= tmp_box.Text.Length Then Exit While
+            pos = tmp_box.Text.IndexOf(Localization.RangeSweep.DataCellSignifier, pos + 1)
+        End While
+        Return lines * tmp_box.Height + _ButtonMargin
     End Function 'GetPreferredHeight
 
 
@@ -222,9 +222,9 @@ Public Class DataGridDateTimePicker
         Dim Message As String
         Try
             Message = GetCalendarCString(GetColumnValueAtRow(Source, RowNum))
-            ' Empty text skips reformatting. Otherwise the stored value is parsed as a date and
-            ' shown in the picker's CustomFormat.
-            If Message <> "" Then Message = Format(CDate(Message), picker.CustomFormat)
+            ' Text that is no date (empty, NullText) is drawn as is. Otherwise the stored value is
+            ' parsed as a date and shown in the picker's CustomFormat.
+            If IsDate(Message) Then Message = Format(CDate(Message), picker.CustomFormat)
         Catch ex As FormatException
 
         End Try
@@ -250,7 +250,7 @@ Public Class DataGridDateTimePicker
 
 
     ' Actual paint method
-    Protected Overloads Sub Paint(ByVal g As Graphics, _
+    Protected Overloads Overrides Sub Paint(ByVal g As Graphics, _
                         ByVal Bounds As System.Drawing.Rectangle, _
                         ByVal Source As System.Windows.Forms.CurrencyManager, _
                         ByVal RowNum As Integer, _
@@ -263,10 +263,9 @@ Public Class DataGridDateTimePicker
 
         ' Retrieve the desired message
         Try
-            ' A FormatException leaves the cell text unchanged. Empty text is drawn as is, without
-            ' date formatting.
+            ' Text that is no date (empty, NullText) is drawn as is, without date formatting.
             Message = GetCalendarCString(GetColumnValueAtRow(Source, RowNum))
-            If Message <> "" Then Message = Format(CDate(Message), picker.CustomFormat)
+            If IsDate(Message) Then Message = Format(CDate(Message), picker.CustomFormat)
         Catch e As FormatException
         End Try
 
@@ -351,9 +350,9 @@ Public Class DataGridDateTimePicker
     End Sub
 
 
-	' Restores the text of the cell style on the picker
+	' Restores the date of the cell style on the picker (text that is no date leaves it)
     Private Sub RollbackValue()
-        Me.picker.Text = _MyCellStyle.Text
+        If IsDate(_MyCellStyle.Text) Then Me.picker.Value = CDate(_MyCellStyle.Text)
     End Sub
 
 
@@ -446,6 +445,10 @@ Public Class DataGridDateTimePicker
         ' Forwarded before the height change below, so listeners see the picker at its previous
         ' size.
         RaiseEvent ValueChanged(Me, e)
+        If picker.Visible And picker.Enabled Then
+            _IsEditing = True
+            ColumnStartedEditing(picker)
+        End If
 
         Try
             ' A cleared picker collapses to zero height.
@@ -727,7 +730,30 @@ Public Class DataGridDateTimePicker
 
 
 
+    ''' <summary>
+    ''' A column made without a picker gets a hidden one that shows dates in its CustomFormat.
+    ''' </summary>
+    Public Sub New()
+        picker = New RSDateTimePicker
+        picker.Visible = False
+        picker.Format = DateTimePickerFormat.Custom
+        _TextMargin = 2
+        _ButtonMargin = 1
+    End Sub
+
+    ' Shows the picker over the cell holding the cell's date; a change of the picker starts the edit
     Protected Overloads Overrides Sub Edit(ByVal Source As CurrencyManager, ByVal Rownum As Integer, ByVal Bounds As Rectangle, ByVal [ReadOnly] As Boolean, ByVal InstantText As String, ByVal CellIsVisible As Boolean)
-        ' issue 11
+        Dim Value As Object = GetColumnValueAtRow(Source, Rownum)
+        _MyCellStyle = New TextCellStyle(GetCalendarCString(Value))
+        If IsDate(Value) Then picker.Value = CDate(Value)
+        If IsDate(InstantText) Then picker.Value = CDate(InstantText)
+        picker.Bounds = New Rectangle(Bounds.X + _TextMargin, Bounds.Y + _ButtonMargin, Bounds.Width - _TextMargin * 2, Bounds.Height - _ButtonMargin)
+        picker.Enabled = Not [ReadOnly]
+        _IsEditing = False
+        picker.Visible = CellIsVisible
+        If CellIsVisible Then
+            picker.BringToFront()
+            picker.Focus()
+        End If
     End Sub
 End Class

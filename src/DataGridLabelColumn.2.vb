@@ -292,7 +292,7 @@ Partial Public Class DataGridLabelColumn
     ''' <param name="ForeBrush">Specifies the color of the foreground to use</param>
     ''' <param name="AlignToRight"> Boolean specifying the Alignment of the text</param>
     ''' <remarks></remarks>
-    Protected Overloads Sub Paint(ByVal g As Graphics, _
+    Protected Overloads Overrides Sub Paint(ByVal g As Graphics, _
          ByVal Bounds As Rectangle, _
          ByVal Source As CurrencyManager, _
          ByVal RowNum As Integer, _
@@ -361,7 +361,17 @@ Partial Public Class DataGridLabelColumn
 #End Region
 
 
+    ''' <summary>
+    ''' The label is made hidden; the padding insets it within the cell.
+    ''' </summary>
+    Public Sub New()
+        Label = New RSLabel
+        Label.Visible = False
+        PaddingX = 2
+        PaddingY = 1
+    End Sub
+
     Protected Overrides Function GetPreferredHeight(ByVal g As Graphics, ByVal Value As Object) As Integer
-        ' issue 11
+        Return GetPreferredSize(g, Value).Height
     End Function
 End Class

@@ -5,19 +5,25 @@ Public Class DataGridMemoColumn
     Inherits System.Windows.Forms.DataGridColumnStyle
 
     Dim titleMemo As String
+    ' the row whose memo window was last shown, until the grid commits or aborts: the grid calls
+    ' Edit again for the cell it has just edited (on scrolling to it), and the window opens once
+    Dim intShownRow As Integer = -1
 
 #Region " Edit Hack "
 
     Protected Overrides Sub Edit(ByVal Source As System.Windows.Forms.CurrencyManager, ByVal Rownum As Integer, ByVal Bounds As System.Drawing.Rectangle, ByVal [ReadOnly] As Boolean, ByVal InstantText As String, ByVal CellIsVisible As Boolean)
         ' Only visible cells open the dialog; ShowDialog blocks until it closes.
-        If CellIsVisible Then
+        If CellIsVisible And Rownum <> intShownRow Then
+            intShownRow = Rownum
             Dim memoEditForm As frmMemoTxtBox = New frmMemoTxtBox
             With memoEditForm
                 .Icon = New frmMain().Icon
+                titleMemo = Me.HeaderText
                 .Text = titleMemo
+                .rchtbMemo.ReadOnly = [ReadOnly]
                 ' A DBNull value shows as NullText, so the user sees the grid's placeholder.
                 .rchtbMemo.Text = TextOf(GetColumnValueAtRow(Source, Rownum))
-                ' The text is saved back however the dialog was closed.
+                ' The text is saved back however the dialog was closed, when it changed.
                 .ShowDialog()
 
                 ' Read the text before Dispose, while the control still exists.
@@ -34,7 +40,7 @@ Public Class DataGridMemoColumn
                     newVal = Convert.DBNull
                 End If
 
-                SetColumnValueAtRow(Source, Rownum, newVal)
+                If Not [ReadOnly] And newMemo <> TextOf(GetColumnValueAtRow(Source, Rownum)) Then SetColumnValueAtRow(Source, Rownum, newVal)
             End With
         End If
     End Sub
@@ -58,19 +64,26 @@ Public Class DataGridMemoColumn
     ''' Always reports success, since Edit writes the value as soon as the dialog closes.
     ''' </summary>
     Protected Overrides Function Commit(ByVal DataSource As System.Windows.Forms.CurrencyManager, ByVal RowNum As Integer) As Boolean
+        intShownRow = -1
         Return True
     End Function
 
     Protected Overrides Sub Abort(ByVal RowNum As Integer)
+        intShownRow = -1
     End Sub
 
     Protected Overrides Function GetMinimumHeight() As Integer
+        Return Me.DataGridTableStyle.DataGrid.Font.Height + 2
     End Function
 
     Protected Overrides Function GetPreferredHeight(ByVal g As System.Drawing.Graphics, ByVal Value As Object) As Integer
+        Return GetPreferredSize(g, Value).Height
     End Function
 
+    ' The text on one line in the grid's font, with a margin of 2 pixels on each side
     Protected Overrides Function GetPreferredSize(ByVal g As System.Drawing.Graphics, ByVal Value As Object) As System.Drawing.Size
+        Dim sz As System.Drawing.Size = System.Drawing.Size.Ceiling(g.MeasureString(TextOf(Value), Me.DataGridTableStyle.DataGrid.Font))
+        Return New System.Drawing.Size(sz.Width + 4, sz.Height + 2)
     End Function
 
 #Region " Painting "
@@ -86,7 +99,7 @@ Public Class DataGridMemoColumn
         Paint(g, Bounds, txt, AlignToRight)
     End Sub
 
-    Protected Overloads Sub Paint(ByVal g As System.Drawing.Graphics, ByVal Bounds As System.Drawing.Rectangle, ByVal Source As System.Windows.Forms.CurrencyManager, ByVal RowNum As Integer, ByVal BackBrush As System.Drawing.Brush, ByVal ForeBrush As System.Drawing.Brush, ByVal AlignToRight As Boolean)
+    Protected Overloads Overrides Sub Paint(ByVal g As System.Drawing.Graphics, ByVal Bounds As System.Drawing.Rectangle, ByVal Source As System.Windows.Forms.CurrencyManager, ByVal RowNum As Integer, ByVal BackBrush As System.Drawing.Brush, ByVal ForeBrush As System.Drawing.Brush, ByVal AlignToRight As Boolean)
         Dim txt As String = TextOf(GetColumnValueAtRow(Source, RowNum))
 
         Paint(g, Bounds, txt, BackBrush, ForeBrush, AlignToRight)
