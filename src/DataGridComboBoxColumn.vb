@@ -186,6 +186,15 @@ Partial Public Class DataGridComboBoxColumn
             If Not Clicked Then Image = StringImage(DataGridComboBoxColumn.VisibleColors.Text)
         End Sub
 
+        ' With no image (the images are hidden), the button is drawn as a plain "..." button.
+        Protected Overrides Sub OnPaint(ByVal pe As PaintEventArgs)
+            MyBase.OnPaint(pe)
+            If Image Is Nothing Then
+                ControlPaint.DrawButton(pe.Graphics, ClientRectangle, ButtonState.Normal)
+                TextRenderer.DrawText(pe.Graphics, "...", Font, ClientRectangle, SystemColors.ControlText)
+            End If
+        End Sub
+
     End Class
 
     ''' <summary>
@@ -1207,7 +1216,8 @@ Partial Public Class DataGridComboBoxColumn
     Protected Overloads Overrides Sub Edit(ByVal Source As CurrencyManager, ByVal Rownum As Integer, ByVal Bounds As Rectangle, ByVal [ReadOnly] As Boolean, ByVal InstantText As String, ByVal CellIsVisible As Boolean)
         OldDataGridCellValue = GetColumnValueAtRow(Source, Rownum)
         DataGridCursorRow = Rownum
-        combo.Bounds = New Rectangle(Bounds.X, Bounds.Y, Bounds.Width, combo.Height)
+        ' the extra button takes the cell's right end, beside the combo's own drop-down arrow
+        combo.Bounds = New Rectangle(Bounds.X, Bounds.Y, Bounds.Width - IIf(combo.ShowExtraButton, Bounds.Height, 0), combo.Height)
         combo.Text = GetString(OldDataGridCellValue)
         If InstantText IsNot Nothing Then combo.Text = InstantText
         combo.Enabled = Not [ReadOnly]

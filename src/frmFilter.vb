@@ -30,19 +30,22 @@ Partial Public Class frmFilter
         Dim frm As New frmMain
         Dim ts As New DataGridTableStyle
         Dim colStyle As DataGridColumnStyle
+        Dim dv As DataView = CType(dGrid.BindingContext(dGrid.DataSource, dGrid.DataMember), CurrencyManager).List
 
         Me.Text = "Filter " & Title
         ts.MappingName = _filterTable.TableName
         For Each col As DataColumn In _filterTable.Columns
-            Dim btnCol As New DataGridXPButtonColumn
-            colStyle = btnCol
-            Select Case frm.XlsColDataType(col.DataType.Name)
-                Case 0, 1
-                    AddHandler btnCol.ButtonClick, Sub(s, nm, ty) combo_sub(s, EventArgs.Empty)
+            Dim colType As Integer = frm.XlsColDataType(col.DataType.Name)
+            Select Case colType
+                Case 0, 1, 3, 9
+                    ' a drop-down of the values the grid shows; the extra button opens frmFilterString or frmFilterNumeric
+                    Dim comboCol As New DataGridComboBoxColumn(dv.ToTable(True, col.ColumnName), 0, 0, True, False, False, DataGridComboBoxColumn.DisplayModes.ShowDisplayMember, 0, True)
+                    colStyle = comboCol
+                    If colType < 2 Then AddHandler comboCol.ClickExtraButton, AddressOf combo_sub Else AddHandler comboCol.ClickExtraButton, AddressOf numbercombo
                 Case 2
+                    Dim btnCol As New DataGridXPButtonColumn
+                    colStyle = btnCol
                     AddHandler btnCol.ButtonClick, AddressOf dtcombo
-                Case 3, 9
-                    AddHandler btnCol.ButtonClick, Sub(s, nm, ty) numbercombo(s, EventArgs.Empty)
                 Case Else
                     colStyle = New DataGridTextBoxColumn
             End Select
@@ -52,13 +55,15 @@ Partial Public Class frmFilter
             ts.GridColumnStyles.Add(colStyle)
         Next
         DataGrid1.TableStyles.Add(ts)
+        ' the blank caption would leave the criteria row no room above the scroll bar
+        DataGrid1.CaptionVisible = False
         DataGrid1.DataSource = _filterTable
         getfltr()
     End Sub
 
     Private Sub combo_sub(ByVal s As Object, ByVal e As EventArgs)
         Try
-            Dim col_combo As DataGridColumnStyle
+            Dim col_combo As DataGridComboBoxColumn
             col_combo = s
             Dim fltrstr As New frmFilterString
 
@@ -93,7 +98,7 @@ Partial Public Class frmFilter
 
     Private Sub numbercombo(ByVal s As Object, ByVal e As EventArgs)
         Try
-            Dim col_combo As DataGridColumnStyle
+            Dim col_combo As DataGridComboBoxColumn
             col_combo = s
             Dim fltrnum As New frmFilterNumeric
 

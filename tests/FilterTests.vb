@@ -59,10 +59,19 @@ Public Class FilterTests
         Assert.Equal(0, queue.Count)
     End Sub
 
-    ''' <summary>Clicks the button in the criteria grid's cell of the column, as the user does.</summary>
+    ''' <summary>
+    ''' Clicks the button in the criteria grid's cell of the column, as the user does: a text or
+    ''' number column's combo shows its extra button in the current cell.
+    ''' </summary>
     Private Shared Sub ClickColumnButton(ByVal frm As Form, ByVal column As String)
         Dim grid As DataGrid = Field(frm, "DataGrid1")
         Dim cs As DataGridColumnStyle = grid.TableStyles(0).GridColumnStyles(column)
+        If TypeOf cs Is Dranelix.DataGridComboBoxColumn Then
+            grid.CurrentCell = New DataGridCell(0, grid.TableStyles(0).GridColumnStyles.IndexOf(cs))
+            Dim btn As Control = Field(cs, "BTN")
+            btn.GetType().GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(btn, New Object() {EventArgs.Empty})
+            Return
+        End If
         Dim rc As Rectangle = grid.GetCellBounds(0, grid.TableStyles(0).GridColumnStyles.IndexOf(cs))
         grid.GetType().GetMethod("OnMouseUp", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(grid, New Object() {New MouseEventArgs(MouseButtons.Left, 1, rc.Right - 4, rc.Y + 4, 0)})
     End Sub
