@@ -25,31 +25,19 @@ Public Class BrowseTests
 
     Private Shared Sub CreateUser()
         If created Then Exit Sub
-        Dim root As String = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../.."))
-        Dim sql As String = Path.GetTempFileName()
-        File.WriteAllText(sql, Schema)
-        Dim p As Process = Process.Start(New ProcessStartInfo("bash", "stubs/oracle/create_user.sh SCOTT_BROWSE TIGER " & sql) With {.WorkingDirectory = root, .UseShellExecute = False})
-        p.WaitForExit()
-        Assert.Equal(0, p.ExitCode)
+        CreateOracleUser("SCOTT_BROWSE", Schema)
         created = True
     End Sub
 
     ' The main window connected to SCOTT_BROWSE without the dialog (as Refresh rebuilds the tree).
     Private Shared Function Connected() As Dranelix.frmMain
         CreateUser()
-        Dranelix.AppSettings.gstrOraInst = "ORCL"
-        Dranelix.AppSettings.gstrOraUser = "SCOTT_BROWSE"
-        Dranelix.AppSettings.gstrOraPass = "TIGER"
-        Dranelix.AppSettings.gstrUserName = "SCOTT_BROWSE"
+        ConnectAs("SCOTT_BROWSE")
         Dim f As New Dranelix.frmMain
         f.Show()
         Application.DoEvents()
-        Run(f, "SetMode", True, False)
+        RunPrivate(f, "SetMode", True, False)
         Return f
-    End Function
-
-    Private Shared Function Run(ByVal f As Object, ByVal name As String, ByVal ParamArray args() As Object) As Object
-        Return f.GetType().GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, args)
     End Function
 
     ' A control of a form (Friend in the program).
@@ -62,26 +50,6 @@ Public Class BrowseTests
             If n.Text = name Then Return n
         Next
         Return Nothing
-    End Function
-
-    ' Acts on the first dialog of the given type that the code under test shows modally; a message
-    ' box's text goes into the returned list.
-    Private Shared Function OnDialog(ByVal typeName As String, ByVal act As Action(Of Form)) As List(Of String)
-        Dim seen As New List(Of String)
-        Dim t As New Timer With {.Interval = 100}
-        AddHandler t.Tick, Sub()
-                               For Each d As Form In Application.OpenForms
-                                   If d.GetType().Name = typeName Then
-                                       t.Stop()
-                                       Dim fld As FieldInfo = d.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
-                                       seen.Add(d.Text & ": " & If(fld Is Nothing, "", CStr(fld.GetValue(d))))
-                                       act(d)
-                                       Exit For
-                                   End If
-                               Next
-                           End Sub
-        t.Start()
-        Return seen
     End Function
 
     ' Create ... from the tree's menu, naming the object in frmNewDBobject: the Script tab then holds
@@ -219,7 +187,7 @@ Public Class BrowseTests
             Dim seen = OnDialog("MessageBoxForm", Sub(m) m.Close())
             C(f, "btnScript").PerformClick()
             Assert.Contains("ORA-00942", seen.Single())
-            Run(f, "SetMode", True, False)
+            RunPrivate(f, "SetMode", True, False)
             Assert.Null(Node(f, 3, "V_BAD"))
         End Using
     End Sub
@@ -232,9 +200,9 @@ Public Class BrowseTests
             Assert.NotNull(Node(f, 8, "SEQ_DEL"))
             Assert.Same(Node(f, 8, "SEQ_DEL"), C(f, "tvwData").SelectedNode)
             OnDialog("MessageBoxForm", Sub(m) Press(m, "Yes"))
-            Run(f, "HandleTreeKeyDown", C(f, "tvwData"), New KeyEventArgs(Keys.Delete))
+            RunPrivate(f, "HandleTreeKeyDown", C(f, "tvwData"), New KeyEventArgs(Keys.Delete))
             Assert.Null(Node(f, 8, "SEQ_DEL"))
-            Run(f, "SetMode", True, False)
+            RunPrivate(f, "SetMode", True, False)
             Assert.Null(Node(f, 8, "SEQ_DEL"))
         End Using
     End Sub
@@ -249,7 +217,7 @@ Public Class BrowseTests
             Assert.StartsWith("CREATE OR REPLACE TYPE POINT AS OBJECT (X NUMBER, Y NUMBER)", C(f, "rchScript").Text)
             OnDialog("MessageBoxForm", Sub(m) Press(m, "Yes"))
             C(f, "mnuDeleteType").PerformClick()
-            Run(f, "SetMode", True, False)
+            RunPrivate(f, "SetMode", True, False)
             Assert.Null(Node(f, 9, "POINT"))
         End Using
     End Sub

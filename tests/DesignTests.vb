@@ -10,9 +10,7 @@ Public Class DesignTests
 
     Private Shared Function Conn() As String
         If Not created Then
-            Dim root As String = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../.."))
-            Dim p As Process = Process.Start(New ProcessStartInfo("bash", "stubs/oracle/create_user.sh SCOTT_DESIGN TIGER") With {.WorkingDirectory = root, .UseShellExecute = False})
-            p.WaitForExit()
+            CreateOracleUser("SCOTT_DESIGN")
             created = True
         End If
         Return "Provider=MSDAORA; Data Source=ORCL; User ID=SCOTT_DESIGN; Password=TIGER;"

@@ -10,27 +10,15 @@ Public Class OptionsTests
         "CREATE TABLE NOTES (ID NUMBER(4) PRIMARY KEY, REMARK VARCHAR2(2000));" & vbLf &
         "INSERT INTO NOTES VALUES (1, 'A long text'), (2, 'Another');" & vbLf
 
-    ' A fresh schema for each test that changes rows.
-    Private Shared Sub CreateUser()
-        Dim root As String = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../.."))
-        Dim sql As String = Path.GetTempFileName()
-        File.WriteAllText(sql, Schema)
-        Dim p As Process = Process.Start(New ProcessStartInfo("bash", "stubs/oracle/create_user.sh SCOTT_OPT TIGER " & sql) With {.WorkingDirectory = root, .UseShellExecute = False})
-        p.WaitForExit()
-        Assert.Equal(0, p.ExitCode)
-    End Sub
-
     ' The main window connected to SCOTT_OPT, showing a table as FillGrid fills it.
     Private Shared Function Shown(ByVal table As String) As Dranelix.frmMain
-        CreateUser()
-        Dranelix.AppSettings.gstrOraInst = "ORCL"
-        Dranelix.AppSettings.gstrOraUser = "SCOTT_OPT"
-        Dranelix.AppSettings.gstrOraPass = "TIGER"
-        Dranelix.AppSettings.gstrUserName = "SCOTT_OPT"
+        ' a fresh schema for each test that changes rows
+        CreateOracleUser("SCOTT_OPT", Schema)
+        ConnectAs("SCOTT_OPT")
         Dim f As New Dranelix.frmMain
         f.Show()
         Application.DoEvents()
-        Run(f, "FillGrid", table, True)
+        RunPrivate(f, "FillGrid", table, True)
         Application.DoEvents()
         Return f
     End Function
@@ -45,10 +33,6 @@ Public Class OptionsTests
         Dranelix.AppSettings.strDateTimeFormat = "DD MM YYYY"
         Dranelix.AppSettings.strDateTimeDelimiter = "/"
     End Sub
-
-    Private Shared Function Run(ByVal f As Object, ByVal name As String, ByVal ParamArray args() As Object) As Object
-        Return f.GetType().GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, args)
-    End Function
 
     Private Shared Function Grid(ByVal f As Object) As DataGrid
         Return f.GetType().GetProperty("DataGrid1", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)
@@ -72,25 +56,6 @@ Public Class OptionsTests
             t.Load(cmd.ExecuteReader())
         End Using
         Return t
-    End Function
-
-    ' Acts on the first dialog of the given type shown modally; a message box's text is returned.
-    Private Shared Function OnDialog(ByVal typeName As String, ByVal act As Action(Of Form)) As List(Of String)
-        Dim seen As New List(Of String)
-        Dim t As New Timer With {.Interval = 100}
-        AddHandler t.Tick, Sub()
-                               For Each d As Form In Application.OpenForms
-                                   If d.GetType().Name = typeName Then
-                                       t.Stop()
-                                       Dim fld As FieldInfo = d.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
-                                       seen.Add(d.Text & ": " & If(fld Is Nothing, "", CStr(fld.GetValue(d))))
-                                       act(d)
-                                       Exit For
-                                   End If
-                               Next
-                           End Sub
-        t.Start()
-        Return seen
     End Function
 
     <Fact>

@@ -2,20 +2,12 @@ Public Class RelationsTests
 
     ' user SCOTT_REL: REL_EMP.DEPTNO references REL_DEPT
     Private Shared Sub CreateSchema()
-        Dim root As String = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", ".."))
-        Dim sql As String = Path.Combine(Path.GetTempPath(), "scott_rel.sql")
-        File.WriteAllText(sql, "DROP TABLE IF EXISTS REL_EMP;" & vbLf & "DROP TABLE IF EXISTS REL_DEPT;" & vbLf & _
+        CreateOracleUser("SCOTT_REL", "DROP TABLE IF EXISTS REL_EMP;" & vbLf & "DROP TABLE IF EXISTS REL_DEPT;" & vbLf & _
             "CREATE TABLE REL_DEPT (DEPTNO NUMBER(2) PRIMARY KEY, DNAME VARCHAR2(14));" & vbLf & _
             "CREATE TABLE REL_EMP (EMPNO NUMBER(4) PRIMARY KEY, ENAME VARCHAR2(10), DEPTNO NUMBER(2), " & _
             "CONSTRAINT FK_REL_EMP_DEPT FOREIGN KEY (DEPTNO) REFERENCES REL_DEPT (DEPTNO));" & vbLf & _
             "INSERT INTO REL_DEPT VALUES (10, 'SALES');" & vbLf & "INSERT INTO REL_DEPT VALUES (20, 'OPS');" & vbLf)
-        Dim p As Process = Process.Start("bash", """" & Path.Combine(root, "stubs/oracle/create_user.sh") & """ SCOTT_REL TIGER """ & sql & """")
-        p.WaitForExit()
-        Assert.Equal(0, p.ExitCode)
-        AppSettings.gstrOraInst = "ORCL"
-        AppSettings.gstrOraUser = "SCOTT_REL"
-        AppSettings.gstrOraPass = "TIGER"
-        AppSettings.gstrUserName = "SCOTT_REL"
+        ConnectAs("SCOTT_REL")
     End Sub
 
     Private Shared Function OpenRelations() As Dranelix.frmRelations
