@@ -32,33 +32,6 @@ Namespace Global.System.Data.OleDb
             End Set
         End Property
 
-        Public Shadows Property InsertCommand() As OleDbCommand
-            Get
-                Return CType(MyBase.InsertCommand, OleDbCommand)
-            End Get
-            Set(ByVal value As OleDbCommand)
-                MyBase.InsertCommand = value
-            End Set
-        End Property
-
-        Public Shadows Property UpdateCommand() As OleDbCommand
-            Get
-                Return CType(MyBase.UpdateCommand, OleDbCommand)
-            End Get
-            Set(ByVal value As OleDbCommand)
-                MyBase.UpdateCommand = value
-            End Set
-        End Property
-
-        Public Shadows Property DeleteCommand() As OleDbCommand
-            Get
-                Return CType(MyBase.DeleteCommand, OleDbCommand)
-            End Get
-            Set(ByVal value As OleDbCommand)
-                MyBase.DeleteCommand = value
-            End Set
-        End Property
-
     End Class
 
 End Namespace
