@@ -14,7 +14,7 @@ Partial Public Class frmMain
         frm.strConnect = ConnectionString()
         frm.vData = tvwData
         frm.bCreateTable = False
-        frm.ShowDialog()
+        frm.ShowDialog(Me)
         If frm.Updated Then ShowSelectedNodePath(Nothing, Nothing)
     End Sub
 

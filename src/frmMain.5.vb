@@ -103,6 +103,10 @@ Partial Public Class frmMain
                 lngColDataType = 3
             Case "DECIMAL"
                 lngColDataType = 3
+            Case "NUMBER"
+                lngColDataType = 3
+            Case "FLOAT"
+                lngColDataType = 3
             Case "ADBIGINT"
                 lngColDataType = 3
             Case "ADCURRENCY"

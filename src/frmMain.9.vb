@@ -19,7 +19,7 @@ Partial Public Class frmMain
             frmDesign.strConnect = ConnectionString()
             frmDesign.vData = tvwData
             frmDesign.bCreateTable = True
-            frmDesign.ShowDialog()
+            frmDesign.ShowDialog(Me)
             If frmDesign.Updated Then
                 SetMode(True, bTarget)
                 SelectObjectNode(strName, ObjectKind)

@@ -29,11 +29,11 @@ Partial Public Class frmTableDesign
         tDTC = New DataTable
         tData = New DataTable
         tDataUpdt = New DataTable
-        ' Lends XlsColDataType and RightFieldNameOracle; its constructor opens nothing.
-        frmMainOwner = New frmMain
     End Sub
 
     Private Sub frmTableDesign_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load
+        ' The main window that opens the design lends XlsColDataType and RightFieldNameOracle.
+        frmMainOwner = CType(Owner, frmMain)
         Text = CStr(IIf(bCreateTable, "Create Table " & TableName, TableName & " Table Design"))
 
         If bCreateTable = True Then

@@ -38,10 +38,11 @@ Public Class DesignTests
         Dim t As New DataTable
         Using c = Open()
             Dim cmd = c.CreateCommand()
-            cmd.CommandText = "select column_name, data_type, data_length from user_tab_columns where table_name='" & table & "' order by column_id"
+            cmd.CommandText = "select column_name, data_type, data_length, data_precision, data_scale, data_default from user_tab_columns where table_name='" & table & "' order by column_id"
             t.Load(cmd.ExecuteReader())
         End Using
-        Return String.Join(",", t.Rows.Cast(Of DataRow).Select(Function(r) r(0).ToString & " " & r(1).ToString & " " & r(2).ToString))
+        ' Name, type and length, then precision, scale and default where the column has them.
+        Return String.Join(",", t.Rows.Cast(Of DataRow).Select(Function(r) String.Join(" ", r.ItemArray.Where(Function(v) Not IsDBNull(v)))))
     End Function
 
     Private Shared Function Field(ByVal o As Object, ByVal name As String) As Object
@@ -79,7 +80,8 @@ Public Class DesignTests
         f.TableName = table
         f.strConnect = Conn()
         f.bCreateTable = create
-        f.Show()
+        ' As the main window's Design Table and Create Table do: the design is owned by it.
+        f.Show(New Dranelix.frmMain)
         Application.DoEvents()
         Return f
     End Function
@@ -94,30 +96,40 @@ Public Class DesignTests
         Assert.Equal(7, CType(Field(f, "DataGrid1"), DataGrid).TableStyles(0).GridColumnStyles.Count)
         Dim added = grid.NewRow()
         added("FieldName") = "PRICE"
-        added("FieldType") = "VARCHAR2"
-        added("FieldLength") = 8
+        added("FieldType") = "NUMBER"
+        added("FieldPrecision") = 8
+        added("FieldScale") = 2
+        added("FieldDefault") = "0"
         grid.Rows.Add(added)
         grid.Select("FieldName='NAME'")(0)("FieldLength") = 30
+        grid.Select("FieldName='ID'")(0)("FieldPrecision") = 10
         grid.Select("FieldName='NOTE'")(0).Delete()
         Assert.Equal("", ClickOk(f))
         Assert.True(f.Updated)
-        Assert.Equal("ID NUMBER 22,NAME VARCHAR2 30,PRICE VARCHAR2 8", Columns("DT_ITEMS"))
+        Assert.Equal("ID NUMBER 22 10 0,NAME VARCHAR2 30,PRICE NUMBER 22 8 2 0.00", Columns("DT_ITEMS"))
     End Sub
 
     <Fact>
-    Public Sub CreateTableWithTwoColumns()
+    Public Sub CreateTableWithNumberAndTextColumns()
         Exec("DROP TABLE DT_NEW")
         Dim f = OpenDesign("DT_NEW", True)
         Dim grid As DataTable = Field(f, "tDataUpdt")
-        For Each n In {"CODE", "TITLE"}
+        For Each c In {({"ID", "NUMBER", "6", "", ""}), ({"PRICE", "NUMBER", "8", "2", "0"}), ({"TITLE", "VARCHAR2", "", "", ""})}
             Dim r = grid.NewRow()
-            r("FieldName") = n
-            r("PrimaryKey") = If(n = "CODE", 1, 0)
+            r("FieldName") = c(0)
+            r("FieldType") = c(1)
+            If c(2) <> "" Then r("FieldPrecision") = c(2)
+            If c(3) <> "" Then r("FieldScale") = c(3)
+            If c(4) <> "" Then r("FieldDefault") = c(4)
+            r("PrimaryKey") = If(c(0) = "ID", 1, 0)
             grid.Rows.Add(r)
         Next
+        ' The Script tab shows the statement that Ok runs: precision and scale, an unquoted number.
+        CType(Field(f, "TabControl1"), TabControl).SelectedIndex = 1
+        Assert.Equal("Create Table DT_NEW (ID NUMBER(6), " & vbLf & "PRICE NUMBER(8,2) Default 0, " & vbLf & "TITLE VARCHAR2(10), primary key (ID))", CType(Field(f, "rchBox"), RichTextBox).Text)
         Assert.Equal("", ClickOk(f))
         Assert.True(f.Updated)
-        Assert.Equal("CODE VARCHAR2 10,TITLE VARCHAR2 10", Columns("DT_NEW"))
+        Assert.Equal("ID NUMBER 22 6 0,PRICE NUMBER 22 8 2 0.00,TITLE VARCHAR2 10", Columns("DT_NEW"))
     End Sub
 
     <Fact>
@@ -129,13 +141,13 @@ Public Class DesignTests
         Dim r = grid.NewRow()
         r("FieldName") = "ID2"
         r("FieldType") = "NUMBER"
-        r("FieldPrecision") = 8
+        r("FieldPrecision") = 70
         grid.Rows.Add(r)
-        ' XlsColDataType knows no NUMBER, so the precision lands in the length slot: NUMBER().
+        ' NUMBER(70) is past the largest precision the database takes.
         Dim shown = ClickOk(f)
         Assert.Contains("Cannot update DT_BAD", shown)
         Assert.False(f.Updated)
-        Assert.Equal("ID NUMBER 22", Columns("DT_BAD"))
+        Assert.Equal("ID NUMBER 22 6 0", Columns("DT_BAD"))
     End Sub
 
     <Fact>
