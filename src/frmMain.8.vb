@@ -133,6 +133,8 @@ Partial Public Class frmMain
         DataGrid1.CaptionText = strName
         ApplyGridOptions(ds.Tables(strName))
         DataGrid1.SetDataBinding(ds, strName)
+        ' a read-only grid takes no new row: Mono's grid would otherwise edit row 0 of an empty one
+        CType(CType(BindingContext(ds, strName), CurrencyManager).List, DataView).AllowNew = AppSettings.BOOLAllowEdit
         DataGrid1.Visible = True
         pnlNavigate.Visible = True
         ShowPosition()

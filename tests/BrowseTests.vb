@@ -6,7 +6,7 @@ Public Class BrowseTests
     Private Const Schema As String =
         "DROP VIEW IF EXISTS V_BROWSE_NEW;" & vbLf & "DELETE FROM SYS$TYPE_SOURCE;" & vbLf & "DROP VIEW IF EXISTS V_BAD;" & vbLf & "DROP SEQUENCE IF EXISTS SEQ_DEL;" & vbLf &
         "DROP VIEW IF EXISTS EMP_SALES;" & vbLf & "DROP TABLE IF EXISTS EMP;" & vbLf & "DROP TABLE IF EXISTS DEPT;" & vbLf &
-        "DROP SEQUENCE IF EXISTS EMP_SEQ;" & vbLf &
+        "DROP SEQUENCE IF EXISTS EMP_SEQ;" & vbLf & "DROP TABLE IF EXISTS BONUS;" & vbLf & "CREATE TABLE BONUS (ENAME VARCHAR2(10));" & vbLf &
         "CREATE TABLE DEPT (DEPTNO NUMBER(2) PRIMARY KEY, DNAME VARCHAR2(14));" & vbLf &
         "INSERT INTO DEPT VALUES (10, 'ACCOUNTING');" & vbLf &
         "CREATE TABLE EMP (EMPNO NUMBER(4) PRIMARY KEY, ENAME VARCHAR2(10), SAL NUMBER(7,2));" & vbLf &
@@ -120,6 +120,18 @@ Public Class BrowseTests
             Assert.Equal(14, ds.Tables("EMP").Rows.Count)
             Assert.Equal("EMP", C(f, "DataGrid1").CaptionText)
             Assert.True(C(f, "DataGrid1").Visible)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub EmptyTableGridTakesTheFocus()
+        Dranelix.AppSettings.BOOLAllowEdit = False
+        Using f = Connected()
+            C(f, "tvwData").SelectedNode = Node(f, 1, "BONUS")
+            Assert.Equal("0 of 0", C(f, "lblNavigate").Text)
+            ' the user's click into the grid: it enters the grid, which has no row to edit
+            CType(C(f, "DataGrid1"), DataGrid).Select()
+            Assert.Same(C(f, "DataGrid1"), f.ActiveControl)
         End Using
     End Sub
 
