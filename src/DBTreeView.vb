@@ -1233,7 +1233,7 @@ Public Class DBTreeView
             'loop through all columns in dataTable
             If crw.Table.Columns(i).ColumnMapping <> MappingType.Hidden Then
 
-              a = InStr(crw(i).ToString, Lastfind)
+              a = IIf(rMatchCapital, InStr(crw(i).ToString, Lastfind), InStr(LCase(crw(i).ToString), LCase(Lastfind)))
               If a > 0 Then
                 SearchFound = True
                 ReDim Preserve FindStrings(FindStrings.GetUpperBound(0) + 1)

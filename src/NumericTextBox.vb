@@ -183,6 +183,14 @@ Partial Public Class NumericTextBox
 
     End Sub
 
+    ''' <summary>
+    ''' Keeps the text before each key, which a key that breaks the maximum puts back.
+    ''' </summary>
+    Protected Overrides Sub OnKeyDown(ByVal e As System.Windows.Forms.KeyEventArgs)
+        _Text = Text
+        MyBase.OnKeyDown(e)
+    End Sub
+
     Protected Overrides Sub OnKeyUp(ByVal e As System.Windows.Forms.KeyEventArgs)
         keyEvent(Me, e)
     End Sub
@@ -200,10 +208,11 @@ Partial Public Class NumericTextBox
             End If
             If MaxValue <> 0 Then
                 Dim d1 As Double = CDbl(IIf(_delimiterChar = ".", Text, Replace(Text, _delimiterChar, ".")))
-                ' Unlike the min check, exceeding the max while typing also puts back the text
-                ' the box had on entry.
+                ' Unlike the min check, a key that exceeds the max is refused: the text before it
+                ' is put back and typing goes on at its end.
                 If d1 > MaxValue Then
-                    Text = _PrevText
+                    Text = _Text
+                    SelectionStart = Text.Length
                     showError(CStr(IIf(ErrMessageMaxValue = "", "Max value is " & CStr(MaxValue), ErrMessageMaxValue)))
                 End If
             End If

@@ -144,12 +144,19 @@ Public Class ControlsTests
             Assert.Equal("Sand", tv.DataSet.Tables("chapter").Rows(1)("name"))
             Assert.Equal("Sand", Root(tv).Nodes(0).Nodes(3).Nodes(0).Text)
 
+            ' Match Case off finds a child row's value in any case.
             tv.DbTree.SelectedNode = Root(tv)
             WhenShown(Of Dranelix.frmFind)(Sub(d)
-                                               Find(d, "cbxFind").Text = "Sand"
+                                               Find(d, "cbxFind").Text = "sand"
+                                               CType(Find(d, "chbMatch"), CheckBox).Checked = False
                                                CType(Find(d, "btnFind"), Button).PerformClick()
                                            End Sub)
+            ' a "not found" message would wait for the user: it is closed
+            Dim closer As New Timer With {.Interval = 100}
+            AddHandler closer.Tick, Sub() Application.OpenForms.Cast(Of Form)().Where(Function(w) w.GetType().Name = "MessageBoxForm").ToList().ForEach(Sub(w) w.Close())
+            closer.Start()
             ClickMenu(tv, "Find")
+            closer.Stop()
             Assert.Equal("Sand", tv.DbTree.SelectedNode.Text)
         End Using
     End Sub

@@ -165,9 +165,13 @@ Public Class DesignTests
         ed.Text = "5"
         CallPrivate(ed, "OnLostFocus", EventArgs.Empty)
         Assert.Equal("50", ed.Text)
-        ' Typing past the maximum puts back the text the box had on entry, not an empty box.
-        ed.Text = "500"
+        ' A key that takes the value past the maximum is refused: the text before that key stays
+        ' (not the text on entry) and typing goes on at its end.
+        ed.Text = "99"
+        CallPrivate(ed, "OnKeyDown", New KeyEventArgs(Keys.D0))
+        ed.Text = "990"
         CallPrivate(ed, "OnKeyUp", New KeyEventArgs(Keys.D0))
-        Assert.Equal("50", ed.Text)
+        Assert.Equal("99", ed.Text)
+        Assert.Equal(2, ed.SelectionStart)
     End Sub
 End Class
