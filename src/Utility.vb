@@ -306,8 +306,6 @@ Partial Public Class DataGridPrint
 
     Public Sub New(ByVal pdoc As System.Drawing.Printing.PrintDocument, ByVal dgrid As DataGrid, ByVal bBlackWhite As Boolean)
         pd = pdoc
-        ' Mono's preview leaves its preview controller on the document: a later Print would preview again.
-        If pd.PrintController.IsPreview Then pd.PrintController = New System.Drawing.Printing.StandardPrintController
         dg = New Grid(dgrid, bBlackWhite)
         m_Title = dg.CaptionText
         FirstPage = True

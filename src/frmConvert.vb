@@ -224,9 +224,9 @@ Partial Public Class frmConvert
                         XML2Mdb(True)
                 End Select
             End If
-            ' Closing only after the file is written; any exception skips this and leaves the form
-            ' open.
-            Me.Close()
+            ' Closing only after the file is written, as the save dialog ends (under Mono a Close
+            ' while it is open is ignored); any exception skips this and leaves the form open.
+            DialogResult = DialogResult.OK
         Catch ex
 
         End Try

@@ -277,6 +277,10 @@ Partial Public Class frmMain
                         _dataGridPrinter = New DataGridPrint(PrintDocument1, dg, .bBlackWhite)
                         _dataGridPrinter.PrintTitle = .bTitle
                         _dataGridPrinter.Title = .Title
+                        ' Each print or preview starts from a printer's controller: Mono's print and
+                        ' preview dialogs leave theirs on the document, and its preview puts its own
+                        ' only on a document that holds neither.
+                        PrintDocument1.PrintController = New System.Drawing.Printing.StandardPrintController
                         Select Case .Result
                             Case 1 'Print
                                 If PrintDialog1.ShowDialog() = System.Windows.Forms.DialogResult.OK Then

@@ -13,8 +13,9 @@ Public Class ConvertTests
     End Function
 
     ' Shows a main window whose grid holds SCOTT.EMP (with a ROWID column) as browsing fills it, clicks
-    ' Convert, picks list item `item` in frmConvert and confirms `file` as the save dialog does; in the
-    ' Access format dialog it clicks `accessButton`.
+    ' Convert, picks list item `item` in frmConvert, clicks its Ok and Save in the save dialog that opens
+    ' in the folder of `file`; in the Access format dialog it clicks `accessButton`. The Convert dialog
+    ' must then close by itself.
     Private Shared Sub ConvertGrid(ByVal item As Integer, ByVal file As String, Optional ByVal accessButton As String = "btnOk")
         Dim ds As New DataSet("SCOTT.EMP")
         Dim t As DataTable = ds.Tables.Add("EMP")
@@ -41,14 +42,20 @@ Public Class ConvertTests
                                            ElseIf TypeOf frm Is Dranelix.frmConvert AndAlso frm.Tag Is Nothing Then
                                                frm.Tag = "driven"
                                                Member(frm, "ListView1").Items(item).Selected = True
-                                               Member(frm, "dlgSave").FileName = file
-                                               frm.BeginInvoke(New MethodInvoker(Sub() frm.GetType().GetMethod("dlgSave_FileOk", Flags).Invoke(frm, New Object() {Nothing, New ComponentModel.CancelEventArgs})))
+                                               Member(frm, "dlgSave").InitialDirectory = IO.Path.GetDirectoryName(file)
+                                               frm.BeginInvoke(New MethodInvoker(Sub() Member(frm, "btnOk").PerformClick()))
+                                           ElseIf frm.GetType().Name = "DialogForm" AndAlso frm.Tag Is Nothing Then
+                                               ' Mono's save dialog
+                                               frm.Tag = "driven"
+                                               Dim save As Button = frm.Controls.OfType(Of Button)().First(Function(b) b.Text.Replace("&", "") = "Save")
+                                               frm.BeginInvoke(New MethodInvoker(Sub() save.PerformClick()))
                                            End If
                                        Next
                                    End Sub
             drive.Start()
             f.GetType().GetMethod("ConvertGrid", Flags).Invoke(f, New Object() {Nothing, EventArgs.Empty})
             drive.Stop()
+            Assert.True(ticks <= 50, "the Convert dialog stayed open")
         End Using
     End Sub
 
@@ -84,7 +91,7 @@ Public Class ConvertTests
 
     <Fact>
     Public Sub CancelledAccessFormatWritesNoDatabase()
-        Dim file As String = IO.Path.Combine(IO.Path.GetTempPath(), "SCOTT_EMP_cancel.mdb")
+        Dim file As String = IO.Path.Combine(IO.Path.GetTempPath(), "SCOTT_EMP.mdb")
         ConvertGrid(3, file, "btnCancel")
         Assert.False(IO.File.Exists(file))
     End Sub

@@ -30,19 +30,39 @@ Public Class PrintTests
         End Using
     End Function
 
+    ' A button of a dialog, however deep it lies.
+    Private Shared Function ButtonOf(ByVal c As Control, ByVal text As String) As Button
+        For Each child As Control In c.Controls
+            If TypeOf child Is Button AndAlso child.Text = text Then Return child
+            Dim b As Button = ButtonOf(child, text)
+            If b IsNot Nothing Then Return b
+        Next
+        Return Nothing
+    End Function
+
     <Fact>
-    Public Sub PreviewOfSixtyRowsThroughMainWindowHasSeveralPagesEachTime()
+    Public Sub PrintThenPreviewTwiceShowsTheGridsPagesEachTime()
         Using f As New Dranelix.frmMain
-            Dim flags As BindingFlags = BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public
-            Dim grid As DataGrid = CType(GetType(Dranelix.frmMain).GetField("_DataGrid1", flags).GetValue(f), DataGrid)
+            Dim grid As DataGrid = CType(GetType(Dranelix.frmMain).GetField("_DataGrid1", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(f), DataGrid)
             grid.DataSource = MakeGrid(60).DataSource
-            Dim pd As PrintDocument = CType(GetType(Dranelix.frmMain).GetField("_PrintDocument1", flags).GetValue(f), PrintDocument)
-            GetType(Dranelix.frmMain).GetField("_dataGridPrinter", flags).SetValue(f, New Dranelix.DataGridPrint(pd, grid, False))
+            grid.Visible = True
+            f.Show()
+            ' Print to the PDF printer (the print dialog's OK), as Ctrl+P and Print do
+            OnDialog("frmPrint", Sub(d) CType(d, Dranelix.frmPrint).btnPrint.PerformClick())
+            OnDialog("DialogForm", Sub(d) ButtonOf(d, "OK").PerformClick())
+            RunPrivate(f, "PrintGrid", Nothing, EventArgs.Empty)
             For run As Integer = 1 To 2
-                Dim preview As New PreviewPrintController
-                pd.PrintController = preview
-                pd.Print()
-                Assert.Equal(2, preview.GetPreviewPageInfo().Length)
+                Dim pages As Integer = -1
+                OnDialog("frmPrint", Sub(d) CType(d, Dranelix.frmPrint).btnPreview.PerformClick())
+                OnDialog("PrintPreviewDialog", Sub(d)
+                                                   ' the pages that the preview's painting draws
+                                                   Dim ctl As PrintPreviewControl = CType(d, PrintPreviewDialog).PrintPreviewControl
+                                                   RunPrivate(ctl, "GeneratePreview")
+                                                   pages = CType(GetType(PrintPreviewControl).GetField("page_infos", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(ctl), PreviewPageInfo()).Length
+                                                   d.Close()
+                                               End Sub)
+                RunPrivate(f, "PrintGrid", Nothing, EventArgs.Empty)
+                Assert.Equal(2, pages)
             Next
         End Using
     End Sub
