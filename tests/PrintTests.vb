@@ -30,16 +30,6 @@ Public Class PrintTests
         End Using
     End Function
 
-    ' A button of a dialog, however deep it lies.
-    Private Shared Function ButtonOf(ByVal c As Control, ByVal text As String) As Button
-        For Each child As Control In c.Controls
-            If TypeOf child Is Button AndAlso child.Text = text Then Return child
-            Dim b As Button = ButtonOf(child, text)
-            If b IsNot Nothing Then Return b
-        Next
-        Return Nothing
-    End Function
-
     <Fact>
     Public Sub PrintThenPreviewTwiceShowsTheGridsPagesEachTime()
         Using f As New Dranelix.frmMain
@@ -49,7 +39,7 @@ Public Class PrintTests
             f.Show()
             ' Print to the PDF printer (the print dialog's OK), as Ctrl+P and Print do
             OnDialog("frmPrint", Sub(d) CType(d, Dranelix.frmPrint).btnPrint.PerformClick())
-            OnDialog("DialogForm", Sub(d) ButtonOf(d, "OK").PerformClick())
+            OnDialog("DialogForm", Sub(d) d.Controls.OfType(Of Button)().First(Function(b) b.Text = "OK").PerformClick())
             RunPrivate(f, "PrintGrid", Nothing, EventArgs.Empty)
             For run As Integer = 1 To 2
                 Dim pages As Integer = -1
