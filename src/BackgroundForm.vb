@@ -9,7 +9,7 @@ Public Class BackgroundForm
 
     Protected Overrides Sub OnPaint(ByVal e As System.Windows.Forms.PaintEventArgs)
         Dim RelColor As Color = Color.FromKnownColor(KnownColor.ControlText)
-        If KnownColor.InactiveCaption.Equals(Color.Black) Then
+        If Color.FromKnownColor(KnownColor.InactiveCaption).ToArgb() = Color.Black.ToArgb() Then
             RelColor = Color.White
         End If
 
@@ -38,5 +38,6 @@ Public Class BackgroundForm
                     SystemInformation.CaptionButtonSize.Height)
             End If
         Next
+        pen1.Dispose()
     End Sub
 End Class

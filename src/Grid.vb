@@ -245,8 +245,8 @@ Public Class Grid
 
 	''' <summary>
 	''' Builds one text column style per data-table column and replaces the grid's existing table
-	''' styles with it. Any exception is swallowed. If it happens after the styles are cleared, the
-	''' grid is left without the new style.
+	''' styles with it. An exception goes on to the caller; if it happens after the styles are
+	''' cleared, the grid is left without the new style.
 	''' </summary>
 	Private Sub FormatGrid(ByVal grid As System.Windows.Forms.DataGrid, ByVal tbl As System.Data.DataTable)
 		Dim myGraph As Graphics
@@ -277,6 +277,7 @@ Public Class Grid
 			Next i
 			grid.TableStyles.Add(tStyle)
 		Catch ex As Exception
+			Throw
 		Finally
 			myGraph.Dispose()
 		End Try

@@ -104,8 +104,8 @@ Partial Public Class frmConvert
     End Function
 
     Private Sub dlgSave_FileOk(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles dlgSave.FileOk
-        ' btnOk stays disabled from here. Only the table-creation failure paths re-enable it, and
-        ' a successful export closes the form.
+        ' btnOk stays disabled from here. A failure re-enables it (the table-creation paths and any
+        ' error that reaches the end, which is shown), and a successful export closes the form.
         btnOk.Enabled = False
         Dim x As Integer
         Dim xRow As DataRowView
@@ -225,16 +225,18 @@ Partial Public Class frmConvert
                 End Select
             End If
             ' Closing only after the file is written, as the save dialog ends (under Mono a Close
-            ' while it is open is ignored); any exception skips this and leaves the form open.
+            ' while it is open is ignored); any exception skips this, is shown and leaves the form
+            ' open.
             DialogResult = DialogResult.OK
         Catch ex
-
+            MessageBox.Show(ex.Message, "Convert to", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            btnOk.Enabled = True
         End Try
     End Sub
 
     Private Sub FillMdbFromXML2Dataset(ByVal mdbCon As OleDb.OleDbConnection)
         Dim fld As DataColumn
-        Dim fldName, dtt, sqlCmd, strIns As String
+        Dim fldName, dtt, sqlCmd, strIns, strSuffix As String
         Dim strtyp As Integer
         Dim r As DataRow
         Dim mdbCmd As OleDb.OleDbCommand
@@ -252,6 +254,7 @@ Partial Public Class frmConvert
                 If oDT.ParentRelations.Count = 0 Then
 
                     strIns = "Insert into " & Asci2StrStripped(oDT.TableName, True) & " ("
+                    strSuffix = ""
                     sqlCmd = "Create table " & Asci2StrStripped(oDT.TableName, True) & " ("
                     For Each fld In oDT.Columns
 
@@ -297,6 +300,7 @@ Partial Public Class frmConvert
                             ' If the CREATE statement is rejected, the table and every column get
                             ' a trailing underscore, e.g. Table_Orders_ and Date_. strIns is
                             ' rebuilt the same way so the row inserts target the renamed table.
+                            strSuffix = "_"
                             strIns = "Insert into " & Asci2StrStripped(oDT.TableName, True) & "_ ("
                             sqlCmd = "Create table " & Asci2StrStripped(oDT.TableName, True) & "_ ("
                             For Each fld In oDT.Columns
@@ -371,7 +375,7 @@ Partial Public Class frmConvert
 
                         End Try
                     Next
-                    CreateChildrenMDB(oDT, mdbCon)
+                    CreateChildrenMDB(oDT, mdbCon, strSuffix)
 
                 End If
             Next
@@ -380,9 +384,9 @@ Partial Public Class frmConvert
         End Try
     End Sub
 
-    Private Sub CreateChildrenMDB(ByVal pTable As DataTable, ByVal mdbCon As OleDb.OleDbConnection)
+    Private Sub CreateChildrenMDB(ByVal pTable As DataTable, ByVal mdbCon As OleDb.OleDbConnection, ByVal strParentSuffix As String)
         Dim fld As DataColumn
-        Dim fldName, dtt, sqlCmd, strIns As String
+        Dim fldName, dtt, sqlCmd, strIns, strSuffix As String
         Dim strtyp As Integer
         Dim r As DataRow
         Dim rel As DataRelation
@@ -394,6 +398,7 @@ Partial Public Class frmConvert
                 oDT = rel.ChildTable
 
                 strIns = "Insert into " & Asci2StrStripped(oDT.TableName, True) & " ("
+                strSuffix = ""
                 sqlCmd = "Create table " & Asci2StrStripped(oDT.TableName, True) & " ("
                 For Each fld In oDT.Columns
 
@@ -430,6 +435,7 @@ Partial Public Class frmConvert
                     ' try again
 
                     Try
+                        strSuffix = "_"
                         strIns = "Insert into " & Asci2StrStripped(oDT.TableName, True) & "_ ("
                         sqlCmd = "Create table " & Asci2StrStripped(oDT.TableName, True) & "_ ("
                         For Each fld In oDT.Columns
@@ -470,15 +476,16 @@ Partial Public Class frmConvert
                 End Try
 
                 ' Add the the foreign key constraints
-                sqlCmd = "ALTER TABLE " & Asci2StrStripped(oDT.TableName, True) & _
+                sqlCmd = "ALTER TABLE " & Asci2StrStripped(oDT.TableName, True) & strSuffix & _
                     " ADD CONSTRAINT " & rel.RelationName & " FOREIGN KEY (" & _
-                    rel.ChildColumns(0).ColumnName & ") REFERENCES " & _
-                    Asci2StrStripped(rel.ParentTable.TableName, True) & " (" & _
-                    rel.ParentColumns(0).ColumnName & ")"
+                    Asci2StrStripped(rel.ChildColumns(0).ColumnName, False) & strSuffix & ") REFERENCES " & _
+                    Asci2StrStripped(rel.ParentTable.TableName, True) & strParentSuffix & " (" & _
+                    Asci2StrStripped(rel.ParentColumns(0).ColumnName, False) & strParentSuffix & ")"
 
-                ' Only the first column pair of the relation is linked, and the relation and
-                ' column names are used without Asci2StrStripped. If adding the key fails, the
-                ' connection is closed and this level returns without a message.
+                ' Only the first column pair of the relation is linked. Tables and columns are
+                ' named as they were created (strSuffix, and the parent's strParentSuffix, is the
+                ' underscore of the second try); the relation name is used as it is. If adding the
+                ' key fails, the connection is closed and this level returns without a message.
                 Try
                     mdbCmd = New OleDb.OleDbCommand(sqlCmd, mdbCon)
                     mdbCmd.ExecuteNonQuery()
@@ -516,7 +523,7 @@ Partial Public Class frmConvert
                 Next
                 ' Recursing only after this table's rows are in lets grandchildren reference rows
                 ' that already exist.
-                CreateChildrenMDB(oDT, mdbCon)
+                CreateChildrenMDB(oDT, mdbCon, strSuffix)
             Next
         Catch ex As Exception
 

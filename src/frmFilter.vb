@@ -76,6 +76,7 @@ Partial Public Class frmFilter
 
             getfltr()
 
+            fltrstr.Dispose()
             fltrstr = Nothing
         Catch ex As Exception
         End Try
@@ -91,6 +92,7 @@ Partial Public Class frmFilter
             tblXtra.Rows(0).Item(nm) = fltdate.Xpresn
 
             getfltr()
+            fltdate.Dispose()
             fltdate = Nothing
         Catch ex As Exception
         End Try
@@ -108,6 +110,7 @@ Partial Public Class frmFilter
             tblXtra.Rows(0).Item(col_combo.MappingName) = fltrnum.Xpresn
 
             getfltr()
+            fltrnum.Dispose()
             fltrnum = Nothing
         Catch ex As Exception
         End Try
@@ -185,10 +188,10 @@ Partial Public Class frmFilter
                     ' "String".
                     colDatType = frm.XlsColDataType(Mid(dtDat.Rows(0)(col).GetType.ToString, 8))
 
-                    ' Below 2 is quoted as text, 2 as a month/day/year date, 3 and above 5 as an
-                    ' unquoted number.
+                    ' Below 2 is quoted as text (a quote in it doubled), 2 as a month/day/year
+                    ' date, 3 and above 5 as an unquoted number.
                     If colDatType < 2 Then
-                        fltrstr = fltrstr & "'" & Replace(dtDat.Rows(0)(col), "'", Chr(34)) & "'"
+                        fltrstr = fltrstr & "'" & Replace(dtDat.Rows(0)(col), "'", "''") & "'"
                     ElseIf colDatType = 2 Then
                         Dim dft As Date = dtDat.Rows(0)(col)
                         fltrstr = fltrstr & "'" & dft.Month.ToString & "/" & dft.Day.ToString & "/" & dft.Year.ToString & "'"

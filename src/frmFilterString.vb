@@ -18,8 +18,8 @@ Partial Public Class frmFilterString
             ' Expects "# <op>^|^'<value>'"; e.g. "# contains^|^'abc'" has the delimiter at 11, so
             ' Mid(x, 3, 8) gives "contains".
             ComboBox1.Text = Mid(Xpresn, 3, InStr(Xpresn, "^|^") - 3)
-            ' Removes every single quote, including any typed inside the value.
-            TextBox1.Text = Replace(Mid(Xpresn, InStr(Xpresn, "^|^") + 3), "'", "")
+            ' Drops the enclosing quotes and turns each doubled quote back into the one typed.
+            TextBox1.Text = Replace(Mid(Xpresn, InStr(Xpresn, "^|^") + 4, Len(Xpresn) - InStr(Xpresn, "^|^") - 4), "''", "'")
         End If
     End Sub
 
@@ -38,8 +38,9 @@ Partial Public Class frmFilterString
                     Xpresn = ""
                     If ComboBox1.Text <> "" Then
                         If TextBox1.Text <> "" Then
-                            ' Must keep the format parsed in frmFilterString_Load.
-                            Xpresn = "# " & ComboBox1.Text & "^|^'" & TextBox1.Text & "'"
+                            ' Must keep the format parsed in frmFilterString_Load; a quote in
+                            ' the value is doubled, as a filter's text takes it.
+                            Xpresn = "# " & ComboBox1.Text & "^|^'" & Replace(TextBox1.Text, "'", "''") & "'"
                         End If
                     End If
                     Me.Close()

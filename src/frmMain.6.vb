@@ -187,18 +187,18 @@ Partial Public Class frmMain
         ''and make it selected
 
         Dim strTxt As String
-        ' IIf evaluates both branches, so both Mid calls run whatever the prefix is, and a label
-        ' without " - " raises an exception from the negative length. For "New Table - X", " - "
-        ' is at 10, so Mid(text, 4, 6) gives " Table", trimmed to "Table".
-        strTxt = Trim(IIf(Mid(Me.lblScript.Text, 1, 4) = "New ", Mid(Me.lblScript.Text, 4, InStr(Me.lblScript.Text, " - ") - 4), Mid(Me.lblScript.Text, 1, InStr(Me.lblScript.Text, " - "))))
+        ' If evaluates only the branch it takes, so the "New " branch's length (negative for a
+        ' label without " - ") is not computed for other labels, and such a label gives "". For
+        ' "New Table - X", " - " is at 10, so Mid(text, 4, 6) gives " Table", trimmed to "Table".
+        strTxt = Trim(If(Mid(Me.lblScript.Text, 1, 4) = "New ", Mid(Me.lblScript.Text, 4, InStr(Me.lblScript.Text, " - ") - 4), Mid(Me.lblScript.Text, 1, InStr(Me.lblScript.Text, " - "))))
         NavigateBrowse(False, strTxt)
     End Sub
 
     ''' <summary>
     ''' Path segments are separated by "\", and the first segment is never compared because it
     ''' always maps to the root node. "A\B\C" selects the root, then its child "B", then that node's
-    ''' child "C". Empty text leaves the selection unchanged, and any exception stops the walk where
-    ''' it is.
+    ''' child "C". Empty text leaves the selection unchanged, and a segment that names no child or
+    ''' any exception stops the walk where it is.
     ''' </summary>
     Private Sub SelectNodeByPath(ByVal tree As System.Windows.Forms.TreeView, ByVal txt As String)
 
@@ -223,6 +223,7 @@ Partial Public Class frmMain
                             Exit For
                         End If
                     Next
+                    If curNode Is Nothing OrElse curNode.Text <> Mid(txt, 1, InStr(txt, "\") - 1) Then Exit Sub
                     tree.SelectedNode = curNode
                 End If
                 txt = Mid(txt, InStr(txt, "\") + 1)
@@ -235,7 +236,7 @@ Partial Public Class frmMain
                         Exit For
                     End If
                 Next
-                tree.SelectedNode = curNode
+                If curNode IsNot Nothing AndAlso curNode.Text = txt Then tree.SelectedNode = curNode
             End If
         Catch ex As Exception
 
@@ -263,8 +264,8 @@ Partial Public Class frmMain
         Dim myPrintForm As Dranelix.frmPrint
         Try
             dg = New System.Windows.Forms.DataGrid
-            ' Only a visible grid is printed, and exceptions from the dialogs or from printing are
-            ' swallowed.
+            ' Only a visible grid is printed, and an exception from the dialogs or from printing is
+            ' shown.
             If DataGrid1.Visible = True Then
                 dg = DataGrid1
                 myPrintForm = New Dranelix.frmPrint
@@ -298,7 +299,7 @@ Partial Public Class frmMain
                 Me.btnPrint.Image = imagingVariables.StringImage(imagingVariables.gifPrint)
             End If
         Catch ex As Exception
-
+            MessageBox.Show(ex.Message, "Dranelix", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 

@@ -25,8 +25,9 @@ Partial Public Class frmNewTable
     End Sub
 
     Private Sub rtxBox_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles rtxBox.KeyDown
-        ' These shortcuts work only while the script box has focus.
-        If e.KeyCode = Keys.Enter Then btnOk.PerformClick()
+        ' These shortcuts work only while the script box has focus. Enter starts a new line of the
+        ' script, so Ctrl+Enter is OK.
+        If e.KeyCode = Keys.Enter And e.Control Then btnOk.PerformClick()
         If e.KeyCode = Keys.Escape Then btnCancel.PerformClick()
         If e.KeyCode = Keys.F1 Then btnHelp.PerformClick()
     End Sub

@@ -17,9 +17,16 @@ Public Class frmOpenDB
     Private Sub btnOk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOk.Click
         Dim Msg, ConnStr As String
 
-        ConnStr = "Provider=MSDAORA; Data Source=" & UCase(txbxConnStr.Text) & "; " & _
-                  "User ID=" & UCase(txbxUserName.Text) & "; " & _
-                  "Password=" & txbxPassword.Text & ";"
+        If rbSQLServer.Checked Then
+            ConnStr = "Provider=SQLOLEDB; Data Source=" & txbxConnStr.Text & "; " & _
+                      "Initial Catalog=" & CatalogBox.Text & "; " & _
+                      "User ID=" & txbxUserName.Text & "; " & _
+                      "Password=" & txbxPassword.Text & ";"
+        Else
+            ConnStr = "Provider=MSDAORA; Data Source=" & UCase(txbxConnStr.Text) & "; " & _
+                      "User ID=" & UCase(txbxUserName.Text) & "; " & _
+                      "Password=" & txbxPassword.Text & ";"
+        End If
         Msg = Label1.Text
         Label1.Text = "DATABASE OPENNING. PLEASE WAIT..."
         Label1.ForeColor = SystemColors.ActiveCaptionText
@@ -123,7 +130,7 @@ Public Class frmOpenDB
     End Sub
 
     Private Sub rbSQLServer_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles rbSQLServer.CheckedChanged
-        AppSettings.connFrom = 0
+        AppSettings.connFrom = CInt(IIf(rbSQLServer.Checked, 1, 0))
         CatalogBox.Enabled = rbSQLServer.Checked
         Label5.Enabled = rbSQLServer.Checked
         Label5.Text = "Initial Catalog"

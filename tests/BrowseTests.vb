@@ -95,19 +95,40 @@ Public Class BrowseTests
         End Using
     End Sub
 
-    <Fact>
-    Public Sub WrongPasswordShowsErrorAndKeepsDialogOpen()
+    ' A wrong password, and MS SQL Server (its provider, which this machine lacks, not Oracle's).
+    <Theory>
+    <InlineData(False, "WRONG", "ORA-01017")>
+    <InlineData(True, "TIGER", "'SQLOLEDB' provider")>
+    Public Sub RefusedConnectionShowsErrorAndKeepsDialogOpen(ByVal sqlServer As Boolean, ByVal password As String, ByVal message As String)
         CreateUser()
         Using d As New Dranelix.frmOpenDB
             d.Show()
+            d.rbOracle.Checked = Not sqlServer
+            d.rbSQLServer.Checked = sqlServer
             C(d, "txbxConnStr").Text = "ORCL"
+            C(d, "CatalogBox").Text = "master"
             C(d, "txbxUserName").Text = "SCOTT_BROWSE"
-            C(d, "txbxPassword").Text = "WRONG"
+            C(d, "txbxPassword").Text = password
             Dim seen = OnDialog("MessageBoxForm", Sub(m) m.Close())
             C(d, "btnOk").PerformClick()
             Assert.False(d.ReturnCode)
             Assert.True(d.Visible)
             Assert.StartsWith("Connection Error: ", seen.Single())
+            Assert.Contains(message, seen.Single())
+        End Using
+    End Sub
+
+    ' Enter in the script of a new table (off Oracle) starts a new line; Ctrl+Enter is OK.
+    <Fact>
+    Public Sub NewTableScriptTakesEnterAsANewLine()
+        Using d As New Dranelix.frmNewTable
+            d.Show()
+            Dim box As RichTextBox = C(d, "rtxBox")
+            RunPrivate(box, "OnKeyDown", New KeyEventArgs(Keys.Enter))
+            Assert.True(d.Visible)
+            Assert.False(d.frmReturn)
+            RunPrivate(box, "OnKeyDown", New KeyEventArgs(Keys.Enter Or Keys.Control))
+            Assert.True(d.frmReturn)
         End Using
     End Sub
 

@@ -15,20 +15,23 @@ Public Class ConvertTests
     ' Shows a main window whose grid holds SCOTT.EMP (with a ROWID column) as browsing fills it, clicks
     ' Convert, picks list item `item` in frmConvert, clicks its Ok and Save in the save dialog that opens
     ' in the folder of `file`; in the Access format dialog it clicks `accessButton`. The Convert dialog
-    ' must then close by itself.
-    Private Shared Sub ConvertGrid(ByVal item As Integer, ByVal file As String, Optional ByVal accessButton As String = "btnOk")
-        Dim ds As New DataSet("SCOTT.EMP")
-        Dim t As DataTable = ds.Tables.Add("EMP")
-        t.Columns.Add("EMPNO", GetType(Decimal))
-        t.Columns.Add("ENAME", GetType(String))
-        t.Columns.Add("ROWID", GetType(String))
-        t.Rows.Add(7369D, "SMITH", "AAAR1")
-        t.Rows.Add(7499D, "ALLEN", "AAAR2")
+    ' must then close by itself, unless it says it failed: the message, and whether its Ok can be
+    ' pressed again, go into `failed`.
+    Private Shared Sub ConvertGrid(ByVal item As Integer, ByVal file As String, Optional ByVal accessButton As String = "btnOk", Optional ByVal ds As DataSet = Nothing, Optional ByVal failed As List(Of String) = Nothing)
+        If ds Is Nothing Then
+            ds = New DataSet("SCOTT.EMP")
+            Dim t As DataTable = ds.Tables.Add("EMP")
+            t.Columns.Add("EMPNO", GetType(Decimal))
+            t.Columns.Add("ENAME", GetType(String))
+            t.Columns.Add("ROWID", GetType(String))
+            t.Rows.Add(7369D, "SMITH", "AAAR1")
+            t.Rows.Add(7499D, "ALLEN", "AAAR2")
+        End If
         If IO.File.Exists(file) Then IO.File.Delete(file)
         Using f As New Dranelix.frmMain
             f.Show()
             Dim dg As DataGrid = Member(f, "DataGrid1")
-            dg.SetDataBinding(ds, "EMP")
+            dg.SetDataBinding(ds, ds.Tables(0).TableName)
             dg.Visible = True
             Dim ticks As Integer
             Dim drive As New Timer With {.Interval = 200}
@@ -37,6 +40,12 @@ Public Class ConvertTests
                                        For Each frm As Form In Application.OpenForms.Cast(Of Form).ToArray()
                                            If ticks > 50 Then
                                                If Not frm Is f Then frm.Close()
+                                           ElseIf frm.GetType().Name = "MessageBoxForm" AndAlso failed IsNot Nothing Then
+                                               failed.Add(CStr(Member(frm, "msgbox_text")))
+                                               frm.Close()
+                                           ElseIf TypeOf frm Is Dranelix.frmConvert AndAlso failed IsNot Nothing AndAlso failed.Count = 1 AndAlso Not Application.OpenForms.Cast(Of Form).Any(Function(o) o.Visible AndAlso o.GetType().Name = "DialogForm") Then
+                                               failed.Add("Ok " & Member(frm, "btnOk").Enabled)
+                                               frm.Close()
                                            ElseIf TypeOf frm Is Dranelix.frmAccessFormats Then
                                                Member(frm, accessButton).PerformClick()
                                            ElseIf TypeOf frm Is Dranelix.frmConvert AndAlso frm.Tag Is Nothing Then
@@ -87,6 +96,41 @@ Public Class ConvertTests
             Assert.Equal(7499, CInt(rows.Rows(1)("EMPNO")))
             Assert.Equal("ALLEN", rows.Rows(1)("ENAME").ToString)
         End Using
+    End Sub
+
+    ' A child table whose names the Access file refuses (ORDER) is made as Table_LINES_ with ORDER_ and
+    ' ID_: its foreign key and rows follow it there.
+    <Fact>
+    Public Sub ChildTableWithRefusedNamesKeepsItsRows()
+        Dim file As String = IO.Path.Combine(IO.Path.GetTempPath(), "SCOTT_ORDERS.mdb")
+        Dim ds As New DataSet("SCOTT.ORDERS")
+        Dim p As DataTable = ds.Tables.Add("ORDERS")
+        p.Columns.Add("ID", GetType(Decimal))
+        p.Rows.Add(1D)
+        Dim c As DataTable = ds.Tables.Add("LINES")
+        c.Columns.Add("ID", GetType(Decimal))
+        c.Columns.Add("ORDER", GetType(String))
+        c.Rows.Add(1D, "first")
+        c.Rows.Add(1D, "second")
+        ds.Relations.Add("ORDERS_LINES", p.Columns("ID"), c.Columns("ID"))
+        ConvertGrid(3, file, , ds)
+        Dim jet As Type = GetType(Dranelix.frmMain).Assembly.GetType("System.Data.OleDb.OleDbConnection")
+        Using con As Common.DbConnection = Activator.CreateInstance(jet, "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & file)
+            con.Open()
+            Dim cmd As Common.DbCommand = con.CreateCommand()
+            cmd.CommandText = "SELECT COUNT(*) FROM Table_LINES_ WHERE ID_ = 1"
+            Assert.Equal(2, CInt(cmd.ExecuteScalar()))
+        End Using
+    End Sub
+
+    ' A folder that cannot be written (as root, /proc): the error shows and Ok can be pressed again.
+    <Fact>
+    Public Sub FailedExportSaysWhyAndOkWorksAgain()
+        Dim failed As New List(Of String)
+        ConvertGrid(0, "/proc/SCOTT_EMP.txt", , , failed)
+        Assert.Equal(2, failed.Count)
+        Assert.NotEqual("", failed(0))
+        Assert.Equal("Ok True", failed(1))
     End Sub
 
     <Fact>
