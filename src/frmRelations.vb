@@ -241,6 +241,7 @@ Public Class frmRelations
 
                     End If
                 Catch ex As Exception
+                    MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Warning)
                 End Try
             End If
         End If
@@ -337,6 +338,7 @@ Public Class frmRelations
                     objTv.Nodes(0).Nodes(2).Expand()
 
                 Catch ex As Exception
+                    MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Warning)
                 End Try
             End If
         End If
@@ -388,6 +390,7 @@ Public Class frmRelations
                         objTv.Nodes(0).Nodes(3).Expand()
                     End If
                 Catch ex As Exception
+                    MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Warning)
                 End Try
             End If
         End If
@@ -549,6 +552,7 @@ Public Class frmRelations
             Next
             j = Nothing
         Catch ex As Exception
+            MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Warning)
         End Try
         Try
             OleDbConnection1.Close()

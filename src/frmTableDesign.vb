@@ -309,8 +309,8 @@ Partial Public Class frmTableDesign
         Dim sInstr As String
         Dim p_oCommand As OleDb.OleDbCommand
         Dim p_oConnection As New OleDb.OleDbConnection(strConnect)
-        p_oConnection.Open()
         Try
+            p_oConnection.Open()
             If bCreateTable Then
                 If TabControl1.SelectedTab.Text = "Grid" Then
                     sInstr = SQLCreateTable()
@@ -361,7 +361,7 @@ Partial Public Class frmTableDesign
                         sInstr = sInstr _
                             & IIf(dr("FieldNullable") = 0, " Not Null", "") _
                             & IIf(dr("FieldDefault").ToString = String.Empty, "" _
-                            , " Default " & IIf(b_Number, "", "'") & dr("FieldDefault").ToString _
+                            , " Default " & IIf(b_Number, "", "'") & Replace(dr("FieldDefault").ToString, "'", "''") _
                             & IIf(b_Number, "", "'")) & ")"
                         p_oCommand = New OleDb.OleDbCommand(sInstr, p_oConnection)
                         p_oCommand.ExecuteNonQuery()
@@ -399,15 +399,15 @@ Partial Public Class frmTableDesign
                         dr(5).ToString <> drArr(0).Item("FieldScale").ToString Or _
                         dr(6).ToString <> drArr(0).Item("FieldNullable").ToString Or _
                         dr(7).ToString <> drArr(0).Item("FieldDefault").ToString Then
-                        tmpStr = "Alter Table " & TableName & " Modify (" & drArr(0).Item("FieldName").ToString & " "
+                        tmpStr = "Alter Table " & TableName & " Modify (" & dr("FieldName").ToString & " "
                         ' Default, nullability and type changes go out as separate MODIFY
-                        ' statements, each committed, so a failure in a later one leaves the
-                        ' earlier ones applied.
+                        ' statements on the column's current name (a rename comes last), each
+                        ' committed, so a failure in a later one leaves the earlier ones applied.
                         If dr(7).ToString <> drArr(0).Item("FieldDefault").ToString Then
                             b_Number = frmMainOwner.XlsColDataType(drArr(0).Item("FieldType").ToString) = frmMain.XlsDataTypeEnum.xlNumber
                             sInstr = tmpStr _
                                 & " Default " & IIf(b_Number, "", "'") _
-                                & IIf(drArr(0).Item("FieldDefault").ToString = String.Empty, "", drArr(0).Item("FieldDefault").ToString) _
+                                & IIf(drArr(0).Item("FieldDefault").ToString = String.Empty, IIf(b_Number, "Null", ""), Replace(drArr(0).Item("FieldDefault").ToString, "'", "''")) _
                                 & IIf(b_Number, "", "'") & ")"
                             p_oCommand = New OleDb.OleDbCommand(sInstr, p_oConnection)
                             p_oCommand.ExecuteNonQuery()
@@ -465,6 +465,10 @@ Partial Public Class frmTableDesign
                                     & IIf(drArr(0).Item("FieldScale").ToString <> String.Empty, "," & drArr(0).Item("FieldScale").ToString, "") _
                                     , drArr(0).Item("FieldLength").ToString) & ")"
                             End If
+                            ' The new column takes the edited default here, and Not Null once the
+                            ' values are copied.
+                            sInstr = sInstr & IIf(drArr(0).Item("FieldDefault").ToString = String.Empty, "" _
+                                , " Default " & IIf(b_Number, "", "'") & Replace(drArr(0).Item("FieldDefault").ToString, "'", "''") & IIf(b_Number, "", "'"))
                             p_oCommand = New OleDb.OleDbCommand(sInstr, p_oConnection)
                             p_oCommand.ExecuteNonQuery()
                             p_oCommand.Cancel()
@@ -473,6 +477,11 @@ Partial Public Class frmTableDesign
                             p_oCommand = New OleDb.OleDbCommand(sInstr, p_oConnection)
                             p_oCommand.ExecuteNonQuery()
                             p_oCommand.Cancel()
+                            If drArr(0).Item("FieldNullable") = 0 Then
+                                p_oCommand = New OleDb.OleDbCommand("Alter Table " & TableName & " Modify (" & drArr(0).Item("FieldName").ToString & " Not Null)", p_oConnection)
+                                p_oCommand.ExecuteNonQuery()
+                                p_oCommand.Cancel()
+                            End If
                             p_oCommand = New OleDb.OleDbCommand("COMMIT", p_oConnection)
                             p_oCommand.ExecuteNonQuery()
                             p_oCommand.Cancel()
@@ -600,10 +609,13 @@ Partial Public Class frmTableDesign
                                 ' values the Nullable check column and the " Not Null" tests use.
                                 p_oDataRow(6) = IIf(p_oStructRow(p_oDataColumn).ToString = "Y", 1, 0)
                             Case "DATA_DEFAULT"
-                                If p_oStructRow(p_oDataColumn).ToString <> String.Empty Then
-                                    ' Drops the first and last character of the stored default, so
-                                    ' a stored 'ABC' shows as ABC.
-                                    p_oDataRow(7) = Mid(p_oStructRow(p_oDataColumn).ToString, 2, p_oStructRow(p_oDataColumn).ToString.Length - 2)
+                                If p_oStructRow(p_oDataColumn).ToString.StartsWith("'") Then
+                                    ' Drops the quotes of a stored text default and undoubles the
+                                    ' quotes inside, so a stored 'ABC' shows as ABC and 'it''s' as it's.
+                                    p_oDataRow(7) = Replace(Mid(p_oStructRow(p_oDataColumn).ToString, 2, p_oStructRow(p_oDataColumn).ToString.Length - 2), "''", "'")
+                                Else
+                                    ' Any other default, such as the number 0.00, is kept whole.
+                                    p_oDataRow(7) = p_oStructRow(p_oDataColumn).ToString
                                 End If
                         End Select
                     End If
@@ -611,6 +623,9 @@ Partial Public Class frmTableDesign
                 tData.Rows.Add(p_oDataRow)
             Next
         Catch objException As Exception
+            ' Without its columns the design has no baseline to diff against, so it closes.
+            MessageBox.Show("Cannot open " & TableName & " Table Design interface" & vbLf & objException.Message, "Dranelix", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Close()
         End Try
         p_oConnection.Close()
     End Sub
@@ -703,6 +718,8 @@ Partial Public Class frmTableDesign
                 End If
             Next
         Catch objException As Exception
+            MessageBox.Show("Cannot check " & TableName & " Table fields" & vbLf & objException.Message, "Dranelix", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Return False
         End Try
         Return True
     End Function
@@ -720,7 +737,7 @@ Partial Public Class frmTableDesign
                     If dr("FieldLength").ToString <> String.Empty Or dr("FieldPrecision").ToString <> String.Empty Then
                         rstr = rstr & "(" & IIf(bNumber, dr("FieldPrecision").ToString & IIf(dr("FieldScale").ToString <> String.Empty, "," & dr("FieldScale").ToString, ""), dr("FieldLength").ToString) & ")"
                     End If
-                    rstr = rstr & IIf(dr("FieldNullable") = 0, " Not Null", "") & IIf(dr("FieldDefault").ToString = String.Empty, "", " Default " & IIf(bNumber, "", "'") & dr("FieldDefault").ToString & IIf(bNumber, "", "'")) & ", " & vbLf
+                    rstr = rstr & IIf(dr("FieldNullable") = 0, " Not Null", "") & IIf(dr("FieldDefault").ToString = String.Empty, "", " Default " & IIf(bNumber, "", "'") & Replace(dr("FieldDefault").ToString, "'", "''") & IIf(bNumber, "", "'")) & ", " & vbLf
 
                     ' A ticked Primary Key check column stores "1".
                     If dr("PrimaryKey").ToString = "1" And dr("FieldName").ToString <> String.Empty Then

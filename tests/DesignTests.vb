@@ -150,6 +150,69 @@ Public Class DesignTests
         Assert.Equal("ID NUMBER 22 6 0", Columns("DT_BAD"))
     End Sub
 
+    Private Shared Function Scalar(ByVal sql As String) As String
+        Using c = Open()
+            Dim cmd = c.CreateCommand()
+            cmd.CommandText = sql
+            Return Convert.ToString(cmd.ExecuteScalar())
+        End Using
+    End Function
+
+    <Fact>
+    Public Sub DefaultsLoadWholeAndRenameKeepsTheOtherChanges()
+        Exec("DROP TABLE DT_REN")
+        Exec("CREATE TABLE DT_REN (ID NUMBER(6) DEFAULT 5, PRICE NUMBER(8,2) DEFAULT 0, NAME VARCHAR2(10) DEFAULT 'ABC')")
+        Exec("INSERT INTO DT_REN (ID, NAME) VALUES (1, 'SMITH')")
+        Dim f = OpenDesign("DT_REN", False)
+        Dim grid As DataTable = Field(f, "tDataUpdt")
+        ' A number's default stays whole, a text default loses its quotes.
+        Assert.Equal("ID=5,PRICE=0.00,NAME=ABC", String.Join(",", grid.Rows.Cast(Of DataRow).Select(Function(r) r("FieldName").ToString & "=" & r("FieldDefault").ToString)))
+        ' Rename NAME to TITLE and change its length, default and nullability in one Update.
+        Dim r0 = grid.Select("FieldName='NAME'")(0)
+        r0("FieldName") = "TITLE"
+        r0("FieldLength") = 30
+        r0("FieldDefault") = "it's"
+        r0("FieldNullable") = 0
+        grid.Select("FieldName='PRICE'")(0)("FieldDefault") = DBNull.Value
+        Assert.Equal("", ClickOk(f))
+        Assert.Equal("ID NUMBER 22 6 0 5,PRICE NUMBER 22 8 2,TITLE VARCHAR2 30 'it''s'", Columns("DT_REN"))
+        Assert.Equal("N", Scalar("select nullable from user_tab_columns where table_name='DT_REN' and column_name='TITLE'"))
+        Assert.Equal("SMITH", Scalar("select TITLE from DT_REN"))
+    End Sub
+
+    <Fact>
+    Public Sub EmptyFieldNameStopsTheUpdate()
+        Exec("DROP TABLE DT_CHK")
+        Exec("CREATE TABLE DT_CHK (ID NUMBER(6))")
+        Dim f = OpenDesign("DT_CHK", False)
+        Dim grid As DataTable = Field(f, "tDataUpdt")
+        For Each name As Object In {"A", DBNull.Value}
+            Dim r = grid.NewRow()
+            r("FieldName") = name
+            grid.Rows.Add(r)
+        Next
+        Assert.NotEqual("", ClickOk(f))
+        Assert.False(f.Updated)
+        Assert.Equal("ID NUMBER 22 6 0", Columns("DT_CHK"))
+    End Sub
+
+    <Fact>
+    Public Sub FailedConnectionIsReported()
+        ' On opening, the design says so and closes.
+        Dim f As New Dranelix.frmTableDesign
+        f.TableName = "DT_ITEMS"
+        f.strConnect = Conn().Replace("TIGER", "WRONG")
+        Dim shown = OnDialog("MessageBoxForm", Sub(d) d.Close())
+        f.Show(New Dranelix.frmMain)
+        Application.DoEvents()
+        Assert.Contains("Cannot open DT_ITEMS Table Design", String.Join("|", shown))
+        Assert.False(f.Visible)
+        ' On Ok, it says so too.
+        Dim g = OpenDesign("DT_ITEMS", False)
+        g.strConnect = f.strConnect
+        Assert.Contains("Cannot update DT_ITEMS", ClickOk(g))
+    End Sub
+
     <Fact>
     Public Sub NumericBoxKeepsGoodInputAndRefusesBad()
         Dim nb As New Dranelix.NumericBox
