@@ -288,7 +288,7 @@ Public Class DataGridComboBox
                 .ShowDialog()
 
                 'On user exit from the DG, Return a value for the current row of the dictionary
-                If ChildFields(0) <> "" Then
+                If ChildFields IsNot Nothing AndAlso ChildFields(0) <> "" Then
 
                     Dim Curr As DataView
                     Dim CurrentViewManager As DataViewManager
@@ -336,14 +336,16 @@ Public Class DataGridComboBox
                             End Try
 
                             ' Every row in the table receives the values from the grid's current
-                            ' master row, not only the rows that changed.
+                            ' master row, not only the rows that changed. That row is taken from
+                            ' the grid's own list, which may be sorted or filtered, so its position
+                            ' in the table can differ from the grid's row number.
                             For Each drx In _Recordset.Rows
 
                                 ' At most 256 pairs are read, and the loop stops at the first
-                                ' empty child name.
-                                For i = 0 To 255
+                                ' empty child name or at the end of the array.
+                                For i = 0 To Math.Min(255, ChildFields.Length - 1)
                                     If ChildFields(i) <> "" Then
-                                        drx(ChildFields(i)) = dtx.Rows(dgx.CurrentRowIndex).Item(MasterFields(i))
+                                        drx(ChildFields(i)) = CType(dgx.BindingContext(dgx.DataSource, dgx.DataMember).Current, DataRowView).Row.Item(MasterFields(i))
                                     Else
                                         Exit For
                                     End If
@@ -429,6 +431,11 @@ Public Class DataGridComboBox
                 End If
 
                 gr.FillPath(_ArrowBrush, GP)
+                ' All four are made anew at each paint, so each is released here.
+                _ArrowBrush.Dispose()
+                GP.Dispose()
+                p.Dispose()
+                gr.Dispose()
             End If 'If m.Msg = &HF Then
         End If 'If Me.BorderStyle <> BorderStyle.Fixed3D Then
 

@@ -379,8 +379,9 @@ Partial Public Class DataGridComboBoxColumn
                     Else
                         Try
                             ' When display and value members are the same column, the typed text
-                            ' itself is the value.
-                            .SelectedValue = .Text
+                            ' itself is the value, read as the column's type so that it matches a
+                            ' number or date in the list.
+                            .SelectedValue = Convert.ChangeType(.Text, ResultsTable.Columns(.ValueMember).DataType)
                         Catch exc As Exception                            ' e.g. catch crash if assigning a null value to an integer field, etc.
                             .SelectedValue = Convert.DBNull
                         End Try
@@ -537,9 +538,10 @@ Partial Public Class DataGridComboBoxColumn
     End Function
 
     ''' <summary>
-    ''' Returns a line count, not pixels. The count is one more than the number of
-    ''' RangeSweep.LineBreakText occurrences found from the second character on; for example, "A", a
-    ''' break, then "B" gives 2.
+    ''' Returns the line count times the combo's preferred height, plus the 4-pixel row padding. The
+    ''' count is one more than the number of RangeSweep.LineBreakText occurrences found from the
+    ''' second character on; for example, "A", a break, then "B" gives 2, so 2 * 21 + 4 = 46. An empty
+    ''' text, or a LineBreakText that reads Nothing, gives one line.
     ''' </summary>
     Protected Overrides Function GetPreferredHeight(ByVal g As Graphics, ByVal Value As Object) As Integer
         Dim preferredHeight As Integer = 0
@@ -556,10 +558,10 @@ Partial Public Class DataGridComboBoxColumn
         End With
 
         Do Until preferredHeight = -1
-            preferredHeight = formattedString.Text.IndexOf(RangeSweep.LineBreakText, preferredHeight + 1)
+            If RangeSweep.LineBreakText Is Nothing OrElse preferredHeight + 1 > formattedString.Text.Length Then preferredHeight = -1 Else preferredHeight = formattedString.Text.IndexOf(RangeSweep.LineBreakText, preferredHeight + 1)
             lines = lines + 1
         Loop
-        Return lines
+        Return lines * combo.PreferredHeight + RowHeightPadding
     End Function
 
     ''' <summary>
@@ -622,6 +624,8 @@ Partial Public Class DataGridComboBoxColumn
             Dim BackBrush As Brush = New SolidBrush(Me.DataGridTableStyle.SelectionBackColor)
             Dim ForeBrush As Brush = New SolidBrush(Me.DataGridTableStyle.SelectionForeColor)
             Me.Paint(g, Bounds, ColumnText, BackBrush, ForeBrush, AlignToRight)
+            BackBrush.Dispose()
+            ForeBrush.Dispose()
         Else
             Dim cformatTypeForeC As Boolean = False
             Try
@@ -639,6 +643,8 @@ Partial Public Class DataGridComboBoxColumn
             ' This call resolves to the private overload taking the text, so AlignToRight arrives
             ' there as its right-to-left flag.
             Me.Paint(g, Bounds, ColumnText, BackBrush, ForeBrush, AlignToRight)
+            BackBrush.Dispose()
+            ForeBrush.Dispose()
         End If            ' If Source.Position = RowNum And grid.IsSelected(RowNum) Then
     End Sub
 
@@ -684,7 +690,8 @@ Partial Public Class DataGridComboBoxColumn
                         gridTable = viewManager.DataSet.Tables(grid.DataMember.ToString())
                     End Try
                 End Try
-                filterCell = New StringCellStyle(ValueMemberCell.Text & "=" & ColumnText)
+                ' A text code is quoted, its own single quotes doubled, so that it reads as a value.
+                filterCell = New StringCellStyle(ValueMemberCell.Text & "=" & IIf(ResultsTable.Columns(ValueMemberCell.Text).DataType Is GetType(String), "'" & Replace(ColumnText, "'", "''") & "'", ColumnText))
                 partCell.BackColor3 = .BackColor
                 partCell.ForeColor3 = .ForeColor
                 partCell.Enabled = True
@@ -967,6 +974,8 @@ Partial Public Class DataGridComboBoxColumn
         Dim BackBrush As Brush = New SolidBrush(Me.DataGridTableStyle.BackColor)
         Dim ForeBrush As Brush = New SolidBrush(Me.DataGridTableStyle.ForeColor)
         Me.Paint(g, Bounds, Text, BackBrush, ForeBrush, cformatTypeForeC)
+        BackBrush.Dispose()
+        ForeBrush.Dispose()
     End Sub
 
     ''' <summary>

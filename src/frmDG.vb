@@ -123,7 +123,7 @@ Public Class frmDG
                                     ' With allDictionaryColumns = 2 and a non-empty first entry,
                                     ' the columns named in ChildFields are hidden. Any other value
                                     ' above 0 shows every column.
-                                    If Me.allDictionaryColumns = 2 And Not Me.ChildFields(0) = "" Then
+                                    If Me.allDictionaryColumns = 2 AndAlso Me.ChildFields IsNot Nothing AndAlso Not Me.ChildFields(0) = "" Then
                                         'Between allDictionaryColumns =1 and allDictionaryColumns =2
                                         For c As Integer = 0 To Me.ChildFields.Length - 1
                                             ' An empty entry ends the list, so names after it are
@@ -285,6 +285,7 @@ Public Class frmDG
                 .CurrentRowIndex = Me.StartRow
             End With
         Catch ex As Exception
+            MessageBox.Show(ex.Message, "Dranelix", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
 
     End Sub
