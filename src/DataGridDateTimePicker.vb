@@ -246,6 +246,8 @@ Public Class DataGridDateTimePicker
 
         ' Do the actual painting
         Paint(g, Bounds, Message, BackBrush, ForeBrush, AlignToRight)
+        BackBrush.Dispose()
+        ForeBrush.Dispose()
     End Sub
 
 
@@ -367,7 +369,9 @@ Public Class DataGridDateTimePicker
                       ByVal AlignToRight As Boolean)
 
         ' Uses only the table style's colours, with no selection or alternating-row handling.
-        Paint(g, bounds, Value, New SolidBrush(DataGridTableStyle.BackColor), New SolidBrush(DataGridTableStyle.ForeColor), AlignToRight)
+        Using BackBrush As New SolidBrush(DataGridTableStyle.BackColor), ForeBrush As New SolidBrush(DataGridTableStyle.ForeColor)
+            Paint(g, bounds, Value, BackBrush, ForeBrush, AlignToRight)
+        End Using
 
     End Sub
 
@@ -413,6 +417,7 @@ Public Class DataGridDateTimePicker
         ' Readjust the Size to accommodate the Margins
         rectint.Offset(0, _ButtonMargin)
         rectint.Height -= _ButtonMargin
+        rectfloat = rectint
 
 
         ' Draw the Foreground
@@ -748,7 +753,7 @@ Public Class DataGridDateTimePicker
         If IsDate(Value) Then picker.Value = CDate(Value)
         If IsDate(InstantText) Then picker.Value = CDate(InstantText)
         picker.Bounds = New Rectangle(Bounds.X + _TextMargin, Bounds.Y + _ButtonMargin, Bounds.Width - _TextMargin * 2, Bounds.Height - _ButtonMargin)
-        picker.Enabled = Not [ReadOnly]
+        picker.Enabled = Not ([ReadOnly] Or Me.ReadOnly Or DataGridTableStyle.ReadOnly)
         _IsEditing = False
         picker.Visible = CellIsVisible
         If CellIsVisible Then

@@ -278,6 +278,8 @@ Partial Public Class DataGridLabelColumn
                      GetLabel(SystemInformation.UserName).Foreground)), Color))
 
         PaintText(g, Bounds, Text, backBrush, ForeBrush, AlignToRight)
+        backBrush.Dispose()
+        ForeBrush.Dispose()
     End Sub
 
     ''' <summary>

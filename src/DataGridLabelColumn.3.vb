@@ -107,6 +107,8 @@ Partial Public Class DataGridLabelColumn
                   GetLabel(SystemInformation.UserName).Foreground), Color))
 
         PaintText(g, Bounds, Text, backBrush, ForeBrush, AlignedRight)
+        backBrush.Dispose()
+        ForeBrush.Dispose()
     End Sub
 
 
@@ -156,6 +158,7 @@ Partial Public Class DataGridLabelColumn
         ' Center vetically
         bounds1.Offset(0, PaddingY)
         bounds1.Height -= PaddingY
+        layout = bounds1
 
         g.DrawString(Text, DataGridTableStyle.DataGrid.Font, ForeBrush, layout, textFormat)
         ' The StringFormat is disposed here; the brushes belong to the caller.

@@ -15,9 +15,13 @@ Public Class DataGridMemoColumn
         ' Only visible cells open the dialog; ShowDialog blocks until it closes.
         If CellIsVisible And Rownum <> intShownRow Then
             intShownRow = Rownum
+            ' A read-only column or table style shows the text but keeps it, as a read-only grid does.
+            [ReadOnly] = [ReadOnly] Or Me.ReadOnly Or Me.DataGridTableStyle.ReadOnly
             Dim memoEditForm As frmMemoTxtBox = New frmMemoTxtBox
+            ' a main form of its own, built only for its icon and disposed with the dialog
+            Dim iconForm As New frmMain
             With memoEditForm
-                .Icon = New frmMain().Icon
+                .Icon = iconForm.Icon
                 titleMemo = Me.HeaderText
                 .Text = titleMemo
                 .rchtbMemo.ReadOnly = [ReadOnly]
@@ -31,6 +35,7 @@ Public Class DataGridMemoColumn
 
                 .Dispose()
                 memoEditForm = Nothing
+                iconForm.Dispose()
 
                 Dim newVal As Object = newMemo
 
@@ -111,6 +116,8 @@ Public Class DataGridMemoColumn
         Dim ForeBrush As System.Drawing.Brush = New System.Drawing.SolidBrush(Me.DataGridTableStyle.ForeColor)
 
         Paint(g, Bounds, txt, BackBrush, ForeBrush, alignToRight)
+        BackBrush.Dispose()
+        ForeBrush.Dispose()
     End Sub
 
     Private Overloads Sub Paint(ByVal g As System.Drawing.Graphics, ByVal Bounds As System.Drawing.Rectangle, ByVal txt As String, ByVal BackBrush As System.Drawing.Brush, ByVal ForeBrush As System.Drawing.Brush, ByVal alignToRight As Boolean)

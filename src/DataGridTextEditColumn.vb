@@ -401,8 +401,9 @@ Public Class DataGridTextEditColumn
         Do While CBool(enterChar <> -1)
             ' The search starts one past the last match, and the first pass runs even with no
             ' match. enterCnt therefore ends at one more than the number of LineBreak matches
-            ' found, which is the line count.
-            enterChar = fish_info.Text.IndexOf(Localization.RangeSweep.LineBreak, enterChar + 1)
+            ' found, which is the line count. An empty text, or a LineBreak that reads Nothing,
+            ' ends the search at once: one line.
+            enterChar = If(Localization.RangeSweep.LineBreak Is Nothing OrElse enterChar >= fish_info.Text.Length, -1, fish_info.Text.IndexOf(Localization.RangeSweep.LineBreak, enterChar + 1))
             enterCnt = enterCnt + 1
         Loop
 
@@ -457,7 +458,9 @@ Public Class DataGridTextEditColumn
         ' selection colours only when it is both the current position and selected. Otherwise
         ' a BackColor or ForeColor left at Color.Empty falls back to the table colours, and
         ' the back colour also alternates.
-        Paint(g, Bounds, fishValue, New SolidBrush(CType(IIf(Source.Position = RowNum And dataGridTextEdit.IsSelected(RowNum), DataGridTableStyle.SelectionBackColor, IIf(InitializeStyleNumerical(SystemInformation.UserName).BackColor.Equals(Color.Empty), IIf(fishAltRow, DataGridTableStyle.AlternatingBackColor, DataGridTableStyle.BackColor), InitializeStyleNumerical(SystemInformation.UserName).BackColor)), Color)), New SolidBrush(CType(IIf(Source.Position = RowNum And dataGridTextEdit.IsSelected(RowNum), DataGridTableStyle.SelectionForeColor, IIf(InitializeStyleNumerical(SystemInformation.UserName).ForeColor.Equals(Color.Empty), DataGridTableStyle.ForeColor, InitializeStyleNumerical(SystemInformation.UserName).ForeColor)), Color)), AlignToRight)
+        Using BackBrush As Brush = New SolidBrush(CType(IIf(Source.Position = RowNum And dataGridTextEdit.IsSelected(RowNum), DataGridTableStyle.SelectionBackColor, IIf(InitializeStyleNumerical(SystemInformation.UserName).BackColor.Equals(Color.Empty), IIf(fishAltRow, DataGridTableStyle.AlternatingBackColor, DataGridTableStyle.BackColor), InitializeStyleNumerical(SystemInformation.UserName).BackColor)), Color)), ForeBrush As Brush = New SolidBrush(CType(IIf(Source.Position = RowNum And dataGridTextEdit.IsSelected(RowNum), DataGridTableStyle.SelectionForeColor, IIf(InitializeStyleNumerical(SystemInformation.UserName).ForeColor.Equals(Color.Empty), DataGridTableStyle.ForeColor, InitializeStyleNumerical(SystemInformation.UserName).ForeColor)), Color))
+            Paint(g, Bounds, fishValue, BackBrush, ForeBrush, AlignToRight)
+        End Using
     End Sub
 
     ' Paints the value in the text box. 
@@ -594,6 +597,8 @@ Public Class DataGridTextEditColumn
         End If
 
         Paint(g, Bounds, fishValue, usedBrush, usedForeBrush, AlignToRight)
+        usedBrush.Dispose()
+        usedForeBrush.Dispose()
     End Sub
     ' Paints the fishValue in the rectangle bounds. BackColor of bounds is painted with backBrush, and ForeColor with foreBrush.
     Private Overloads Sub Paint(ByVal g As Graphics, ByVal Bounds As Rectangle, ByVal fishValue As String, ByVal BackBrush As Brush, ByVal foreBrush As Brush, ByVal AlignToRight As Boolean)
@@ -619,6 +624,7 @@ Public Class DataGridTextEditColumn
         g.FillRectangle(BackBrush, Bounds)
         Bounds.Offset(0, yMargin)
         Bounds.Height = Bounds.Height - yMargin
+        myRectF = Bounds
 
         g.DrawString(fishValue, CType(Me.DataGridTableStyle.DataGrid, Control).Font, foreBrush, myRectF, format)
         format.Dispose()
@@ -699,7 +705,7 @@ Public Class DataGridTextEditColumn
         cellText = oldValue.Text
         txtBox.Bounds = New Rectangle(Bounds.X + xMargin, Bounds.Y + yMargin, Bounds.Width - xMargin * 2, Bounds.Height - yMargin)
         txtBox.Text = CStr(IIf(InstantText Is Nothing, cellText, InstantText))
-        txtBox.ReadOnly = [ReadOnly]
+        txtBox.ReadOnly = [ReadOnly] Or Me.ReadOnly Or DataGridTableStyle.ReadOnly
         txtBox.Visible = CellIsVisible
         If CellIsVisible Then
             txtBox.BringToFront()

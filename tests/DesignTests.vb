@@ -174,4 +174,23 @@ Public Class DesignTests
         Assert.Equal("99", ed.Text)
         Assert.Equal(2, ed.SelectionStart)
     End Sub
+
+    ' ---- Column styles (issue 23): the design grid's text columns measure their rows ----
+    <Fact>
+    Public Sub TextEditColumnMeasuresEmptyAndFilledCells()
+        Exec("DROP TABLE DT_HEIGHT")
+        Exec("CREATE TABLE DT_HEIGHT (ID NUMBER(6) DEFAULT 0, NAME VARCHAR2(10))")
+        Dim f = OpenDesign("DT_HEIGHT", False)
+        Dim grid As DataGrid = Field(f, "DataGrid1")
+        Dim col As Dranelix.DataGridTextEditColumn = grid.TableStyles(0).GridColumnStyles("FieldDefault")
+        Dim preferred = col.GetType().GetMethod("GetPreferredHeight", BindingFlags.NonPublic Or BindingFlags.Instance)
+        Using g As Graphics = grid.CreateGraphics()
+            ' as the grid asks when it sizes a row: the default of ID, then NAME's (none, shown as "")
+            For intRow As Integer = 0 To 1
+                Assert.Equal(col.txtBox.Font.Height + 1, preferred.Invoke(col, {g, grid(intRow, 6)}))
+            Next
+        End Using
+        Assert.Equal("", grid(1, 6).ToString())
+        f.Close()
+    End Sub
 End Class

@@ -226,4 +226,38 @@ Public Class OptionsTests
         End Using
     End Sub
 
+    ' ---- Column styles (issue 23): a column the caller makes read-only lets no edit through ----
+    <Fact>
+    Public Sub ReadOnlyDateAndMemoColumnsKeepTheirValues()
+        Defaults()
+        Using f = Shown("EMP")
+            Dim col As Dranelix.DataGridDateTimePicker = Styles(f)("HIREDATE")
+            col.ReadOnly = True
+            Grid(f).CurrentCell = New DataGridCell(0, Styles(f).IndexOf(col))
+            Application.DoEvents()
+            Assert.True(col.picker.Visible)
+            Assert.False(col.picker.Enabled)
+        End Using
+        Using f = Shown("NOTES")
+            Dim col As Dranelix.DataGridMemoColumn = Styles(f)("REMARK")
+            col.ReadOnly = True
+            Dim bEditable As Boolean = True
+            Dim seen = OnDialog("frmMemoTxtBox", Sub(d)
+                                                     Dim box As RichTextBox = d.Controls.Find("rchtbMemo", True)(0)
+                                                     bEditable = Not box.ReadOnly
+                                                     box.Text = "Edited in the memo window"
+                                                     d.Close()
+                                                 End Sub)
+            Dim g As DataGrid = Grid(f)
+            g.CurrentCell = New DataGridCell(0, Styles(f).IndexOf(col))
+            Application.DoEvents()
+            g.CurrentCell = New DataGridCell(1, 1)
+            Application.DoEvents()
+            Assert.Equal("REMARK: ", seen.Single())
+            Assert.False(bEditable)
+            Assert.Equal("A long text", Rows(f).Rows(0)("REMARK"))
+            Assert.Equal("A long text", Query("SELECT REMARK FROM NOTES WHERE ID = 1").Rows(0)(0))
+        End Using
+    End Sub
+
 End Class
