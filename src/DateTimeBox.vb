@@ -42,8 +42,8 @@ Public Class DateTimeBox
      System.EventArgs) Handles TimeInput.KeyDown
         Try
             If pendingKey <> "" Then
-                ' Assumes the direct parent is a DataGrid; otherwise the cast fails, the Catch
-                ' discards it, and pendingKey stays set.
+                ' Assumes the direct parent is a DataGrid; otherwise the cast fails and the Catch
+                ' drops the move.
                 Dim grid As System.Windows.Forms.DataGrid = Me.Parent
                 Dim cell As System.Windows.Forms.DataGridCell = grid.CurrentCell
                 Dim row As Integer = grid.CurrentRowIndex
@@ -79,6 +79,7 @@ Public Class DateTimeBox
             End If
         Catch ex As System.Exception
             Dim caught As System.Exception = ex
+            pendingKey = ""
         End Try
 Done:
     End Sub

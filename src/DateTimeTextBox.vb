@@ -86,7 +86,8 @@ Public Class DateTimeTextBox
         End Set
     End Property
     ''' <summary>
-    ''' Empty means the default, set on the first key press: "/" for dates and ":" for times.
+    ''' Empty means the default, set on the first key press or key-up: "/" for dates and ":" for
+    ''' times.
     ''' </summary>
     Private sSeparatorChar As String
     Public Property DelimiterChar() As String
@@ -181,14 +182,15 @@ Public Class DateTimeTextBox
     ''' </summary>
     Protected Overrides Sub OnGotFocus(ByVal e As EventArgs)
         selStart = MyBase.Text
+        MyBase.OnGotFocus(e)
     End Sub
     ''' <summary>
     ''' On leaving, restores the text saved at focus when the entry is incomplete or out of range.
     ''' </summary>
     Protected Overrides Sub OnLostFocus(ByVal e As EventArgs)
         Dim MoveMonth, moveYear, monthTemp As Integer
-        ' Any conversion that throws ends the checks through the Catch, and the text stays as
-        ' typed.
+        ' Any conversion that throws ends the checks through the Catch, which restores the text
+        ' unless the box is empty.
         Try
             ' And binds tighter than Or. A non-empty partial entry is always restored; an empty
             ' one only when notEmptyOnly is set. Text at or above the full length goes on to the
@@ -258,11 +260,14 @@ Public Class DateTimeTextBox
                 End If
             End If
         Catch ex As Exception
+            If MyBase.Text.Length > 0 Then MyBase.Text = selStart
+        Finally
+            MyBase.OnLostFocus(e)
         End Try
     End Sub
     Protected Overrides Sub OnKeyUp(ByVal e As KeyEventArgs)
         controlKeyUp(Me, e)
-
+        MyBase.OnKeyUp(e)
     End Sub
     ''' <summary>
     ''' Once the text reaches full length, this forces separators into their fixed places and shows
@@ -272,6 +277,9 @@ Public Class DateTimeTextBox
         Dim MoveMonth, movePoint, MoveTotalLength As Integer
 
         forNavigation = False
+        ' A key-up can come before any key press (the Tab that brought the focus in), so the
+        ' default separator is set here too.
+        If sSeparatorChar = "" Then sSeparatorChar = IIf(eStencil = Stencils.HHMM12 Or eStencil = Stencils.HHMM24 Or eStencil = Stencils.HHMMSS12 Or eStencil = Stencils.HHMMSS24, ":", "/")
         Try
             If MyBase.Text.Length = txtTextLength Then
                 ToolTip_TextBox.SetToolTip(Me, "")
@@ -390,6 +398,7 @@ Public Class DateTimeTextBox
             End If
         Catch ex As Exception
         End Try
+        MyBase.OnKeyPress(e)
     End Sub
 
     ''' <summary>

@@ -20,8 +20,9 @@ Partial Public Class NumericBox
     Protected Overrides Function ProcessKeyPreview(ByRef m As System.Windows.Forms.Message) As Boolean
         Try
             ' Navigation keys are acted on only while forNavigation is already True. It is set
-            ' below after each preview and cleared by the editor's key-up handling.
-            If Editor.forNavigation Then
+            ' below after each preview and cleared by the editor's key-up handling, so each
+            ' press is read once, from its key-up (WM_KEYUP); a typed character is not a key.
+            If Editor.forNavigation And m.Msg = &H101 Then
                 Dim dg As System.Windows.Forms.DataGrid
                 Dim dc As System.Windows.Forms.DataGridCell
                 ' WParam carries the virtual-key code, so it is compared directly against Keys

@@ -132,6 +132,7 @@ Partial Public Class NumericTextBox
     ''' </summary>
     Protected Overrides Sub OnGotFocus(ByVal e As System.EventArgs)
         _PrevText = Text
+        MyBase.OnGotFocus(e)
     End Sub
 
 
@@ -142,17 +143,18 @@ Partial Public Class NumericTextBox
     Protected Overrides Sub OnLostFocus(ByVal e As System.EventArgs)
         Try
             If MinValue <> 0 Then
-                ' The configured delimiter is replaced by "." before conversion. Text that
-                ' cannot be converted throws, which skips the remaining rules and keeps the
-                ' text.
-                Dim d As Double = CDbl(IIf(_delimiterChar = ".", Text, Replace(Text, _delimiterChar, ".")))
+                ' The configured delimiter is replaced by "." before conversion, which reads "."
+                ' as the decimal mark whatever the culture. Text that cannot be converted throws,
+                ' which skips the remaining rules and keeps the text unless notEmptyOnly finds it
+                ' empty.
+                Dim d As Double = Double.Parse(CStr(IIf(_delimiterChar = ".", Text, Replace(Text, _delimiterChar, "."))), Globalization.CultureInfo.InvariantCulture)
                 If d < MinValue Then
                     Text = _PrevText
                     Return
                 End If
             End If
             If MaxValue <> 0 Then
-                Dim d1 As Double = CDbl(IIf(_delimiterChar = ".", Text, Replace(Text, _delimiterChar, ".")))
+                Dim d1 As Double = Double.Parse(CStr(IIf(_delimiterChar = ".", Text, Replace(Text, _delimiterChar, "."))), Globalization.CultureInfo.InvariantCulture)
                 If d1 > MaxValue Then
                     Text = _PrevText
                     Return
@@ -171,14 +173,17 @@ Partial Public Class NumericTextBox
                 End If
             End If
             If notEmptyOnly Then
-                ' A zero value counts as empty. Empty text makes CDbl throw, and the catch
-                ' swallows it, so empty text is not replaced here.
+                ' A zero value counts as empty. Empty text makes a conversion throw, and the
+                ' catch replaces it there.
                 If CDbl(Text) = 0 Then
                     Text = _PrevText
                     Return
                 End If
             End If
         Catch cex As System.Exception
+            If notEmptyOnly And Text.Trim = "" Then Text = _PrevText
+        Finally
+            MyBase.OnLostFocus(e)
         End Try
 
     End Sub
@@ -193,12 +198,13 @@ Partial Public Class NumericTextBox
 
     Protected Overrides Sub OnKeyUp(ByVal e As System.Windows.Forms.KeyEventArgs)
         keyEvent(Me, e)
+        MyBase.OnKeyUp(e)
     End Sub
 
     Private Sub keyEvent(ByVal sender As Object, ByVal e As System.EventArgs)
         Try
             If MinValue <> 0 Then
-                Dim d As Double = CDbl(IIf(_delimiterChar = ".", Text, Replace(Text, _delimiterChar, ".")))
+                Dim d As Double = Double.Parse(CStr(IIf(_delimiterChar = ".", Text, Replace(Text, _delimiterChar, "."))), Globalization.CultureInfo.InvariantCulture)
                 ' The min error waits until the text is as long as MinValue's string. With
                 ' MinValue 100, typing "5" or "50" shows nothing, but "050" does.
                 If d < MinValue And Len(Text) >= Len(CStr(MinValue)) Then
@@ -207,7 +213,7 @@ Partial Public Class NumericTextBox
                 End If
             End If
             If MaxValue <> 0 Then
-                Dim d1 As Double = CDbl(IIf(_delimiterChar = ".", Text, Replace(Text, _delimiterChar, ".")))
+                Dim d1 As Double = Double.Parse(CStr(IIf(_delimiterChar = ".", Text, Replace(Text, _delimiterChar, "."))), Globalization.CultureInfo.InvariantCulture)
                 ' Unlike the min check, a key that exceeds the max is refused: the text before it
                 ' is put back and typing goes on at its end.
                 If d1 > MaxValue Then

@@ -109,7 +109,7 @@ Public Class RSRichTextBox
         ' Set start position to 0 in the text box
         searchLocation = 0
         ' Check to ensure SearchText was provided
-        If SearchText Is Nothing Then
+        If SearchText = "" Then
             ' Leave method
         Else
             ' The first matching case wins, so the combined case must stay ahead of the single

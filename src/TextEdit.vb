@@ -30,7 +30,9 @@ Public Class TextEdit
 
     Protected Overrides Function ProcessKeyMessage(ByRef m As Windows.Forms.Message) As Boolean
         ' A key message's WParam carries the key code, kept here so the screen can read the
-        ' last key pressed.
+        ' last key pressed. The key then raises the box's key events; the parent's key preview
+        ' is skipped, as a grid's would take the caret keys from the text.
         PreProcessKey = m.WParam.ToInt32
+        Return ProcessKeyEventArgs(m)
     End Function
 End Class

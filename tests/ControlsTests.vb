@@ -216,6 +216,83 @@ Public Class ControlsTests
         End Using
     End Sub
 
+    ' Delivers a key as the message loop does: key-down, its character when it has one, key-up.
+    Private Shared Sub Press(ByVal c As Control, ByVal key As Keys, Optional ByVal ch As Char = ChrW(0))
+        Dim wndProc = GetType(Control).GetMethod("WndProc", BindingFlags.NonPublic Or BindingFlags.Instance)
+        wndProc.Invoke(c, {Message.Create(c.Handle, &H100, New IntPtr(key), IntPtr.Zero)})
+        If ch <> ChrW(0) Then wndProc.Invoke(c, {Message.Create(c.Handle, &H102, New IntPtr(AscW(ch)), IntPtr.Zero)})
+        wndProc.Invoke(c, {Message.Create(c.Handle, &H101, New IntPtr(key), IntPtr.Zero)})
+    End Sub
+
+    <Fact>
+    Public Sub TextEditPassesItsKeysToHandlers()
+        Using f As New Form
+            Dim te As New Dranelix.TextEdit With {.Multiline = False}
+            f.Controls.Add(te)
+            f.Show()
+            Dim seen As New List(Of String)
+            AddHandler te.KeyDown, Sub(s, e) seen.Add("down " & e.KeyCode.ToString)
+            AddHandler te.KeyPress, Sub(s, e) seen.Add("press " & e.KeyChar)
+            te.Focus()
+            Press(te, Keys.A, "a"c)
+            Assert.Equal({"down A", "press a"}, seen)
+            Assert.Equal("a", te.Text)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub DateTimeBoxKeepsAFullValueOnAKeyUpBeforeAnyKeyPress()
+        Using f As New Form
+            Dim dtb As New Dranelix.DateTimeBox
+            dtb.TimeInput.Stencil = Dranelix.DateTimeTextBox.Stencils.HHMM24
+            f.Controls.Add(dtb)
+            f.Show()
+            dtb.TimeInput.Text = "12:34"
+            ' The key-up of the Tab that brought the focus in.
+            GetType(Control).GetMethod("WndProc", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(dtb.TimeInput, {Message.Create(dtb.TimeInput.Handle, &H101, New IntPtr(Keys.Tab), IntPtr.Zero)})
+            Assert.Equal("12:34", dtb.TimeInput.Text)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub NumericTextBoxReadsItsDelimiterInACommaDecimalCulture()
+        Dim culture = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
+        Try
+            Using f As New Form
+                For Each delimiter As String In {",", "."}
+                    Dim box As New Dranelix.NumericTextBox With {.DelimiterChar = delimiter, .MaxValue = 100}
+                    f.Controls.Add(box)
+                    f.Show()
+                    box.Focus()
+                    For Each c As Char In "12" & delimiter & "5"
+                        Press(box, If(Char.IsDigit(c), CType(AscW(c), Keys), If(c = ","c, Keys.Oemcomma, Keys.OemPeriod)), c)
+                    Next
+                    ' 12.5 is below the maximum of 100, so the last digit stays.
+                    Assert.Equal("12" & delimiter & "5", box.Text)
+                Next
+            End Using
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = culture
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub NumericTextBoxNotEmptyOnlyPutsBackAClearedValue()
+        Using f As New Form
+            Dim box As New Dranelix.NumericTextBox With {.notEmptyOnly = True, .Text = "5"}
+            Dim other As New TextBox With {.Top = 40}
+            f.Controls.AddRange({box, other})
+            f.Show()
+            box.Focus()
+            Application.DoEvents()
+            box.Text = ""
+            other.Focus()
+            Application.DoEvents()
+            Assert.Equal("5", box.Text)
+        End Using
+    End Sub
+
     <Fact>
     Public Sub DataTableDistinctKeepsOneRowPerValue()
         Dim t As New DataTable
