@@ -26,7 +26,12 @@ Public Class frmConnections
         ' Keys read "connection : user", so "abc : sa" gives ConnStr "abc" and UserName "sa"; list
         ' positions must match id rows.
         UserName = Mid$(id(ListBox1.SelectedIndex, 0), InStr(id(ListBox1.SelectedIndex, 0), " : ") + 3).Trim
-        Password = id(ListBox1.SelectedIndex, 1)
+        Try
+            Password = System.Text.Encoding.UTF8.GetString(System.Security.Cryptography.ProtectedData.Unprotect(Convert.FromBase64String(id(ListBox1.SelectedIndex, 1)), Nothing, System.Security.Cryptography.DataProtectionScope.CurrentUser))
+        Catch ex As Exception
+            ' a password saved before they were encrypted
+            Password = id(ListBox1.SelectedIndex, 1)
+        End Try
         ConnStr = Mid$(id(ListBox1.SelectedIndex, 0), 1, InStr(id(ListBox1.SelectedIndex, 0), " : ")).Trim
         Me.Close()
     End Sub

@@ -48,7 +48,9 @@ Public Class frmOpenDB
                     DeleteSetting("Dranelix", "Connections", CStr(UCase(txbxConnStr.Text) & " : " & IIf(AppSettings.connFrom = 0, UCase(txbxUserName.Text), txbxUserName.Text)))
                 Catch ex As Exception
                 End Try
-                SaveSetting("Dranelix", "Connections", CStr(UCase(txbxConnStr.Text) & " : " & IIf(AppSettings.connFrom = 0, UCase(txbxUserName.Text), txbxUserName.Text)), txbxPassword.Text)
+                ' The password is kept encrypted for this user (frmConnections decrypts it).
+                SaveSetting("Dranelix", "Connections", CStr(UCase(txbxConnStr.Text) & " : " & IIf(AppSettings.connFrom = 0, UCase(txbxUserName.Text), txbxUserName.Text)), _
+                            Convert.ToBase64String(System.Security.Cryptography.ProtectedData.Protect(System.Text.Encoding.UTF8.GetBytes(txbxPassword.Text), Nothing, System.Security.Cryptography.DataProtectionScope.CurrentUser)))
             End If
         Catch ex As Exception
             Dim addMsg As String = ""

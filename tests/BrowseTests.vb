@@ -79,10 +79,20 @@ Public Class BrowseTests
                                       C(o, "txbxConnStr").Text = "orcl"
                                       C(o, "txbxUserName").Text = "scott_browse"
                                       C(o, "txbxPassword").Text = "TIGER"
+                                      C(o, "chbSaveInfo").Checked = True
                                       C(o, "btnOk").PerformClick()
                                   End Sub)
             C(f, "MenuItem30").PerformClick()
             Assert.Equal("SCOTT_BROWSE", Dranelix.AppSettings.gstrOraUser)
+            ' The saved password is not kept as typed, and the saved connections give it back.
+            Assert.NotEqual("TIGER", GetSetting("Dranelix", "Connections", "ORCL : SCOTT_BROWSE"))
+            Using x As New Dranelix.frmConnections
+                x.Show()
+                Dim l As ListBox = C(x, "ListBox1")
+                l.SelectedItem = "ORCL : SCOTT_BROWSE"
+                RunPrivate(x, "ListBox1_DoubleClick", l, EventArgs.Empty)
+                Assert.Equal("TIGER", x.Password)
+            End Using
             Dim groups = CType(C(f, "tvwData"), TreeView).Nodes(0).Nodes.Cast(Of TreeNode).Select(Function(n) n.Text).ToArray()
             Assert.Equal({"Users", "Tables", "Indexes", "Views", "Procedures", "Functions", "Packages", "Triggers", "Sequences", "Types"}, groups)
             Assert.Equal("Table", Node(f, 1, "EMP").Tag)
