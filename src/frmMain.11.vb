@@ -54,8 +54,8 @@ Partial Public Class frmMain
     ''' </summary>
     Private Function RowFilterOf(ByVal strCondition As String) As String
         strCondition = Replace(strCondition, "!=", "<>")
-        strCondition = System.Text.RegularExpressions.Regex.Replace(strCondition, " begins with '([^']*)'", " like '$1*'")
-        strCondition = System.Text.RegularExpressions.Regex.Replace(strCondition, " ends with '([^']*)'", " like '*$1'")
-        Return System.Text.RegularExpressions.Regex.Replace(strCondition, " contains '([^']*)'", " like '*$1*'")
+        strCondition = System.Text.RegularExpressions.Regex.Replace(strCondition, " begins with '((?:[^']|'')*)'", " like '$1*'")
+        strCondition = System.Text.RegularExpressions.Regex.Replace(strCondition, " ends with '((?:[^']|'')*)'", " like '*$1'")
+        Return System.Text.RegularExpressions.Regex.Replace(strCondition, " contains '((?:[^']|'')*)'", " like '*$1*'")
     End Function
 End Class
