@@ -43,6 +43,10 @@ Public Class DBTreeView
 
   Dim prevSelectedTreeNode As String
   ''' <summary>
+  ''' The node StartNodeEdit opened the edit box on; the commit writes to it.
+  ''' </summary>
+  Dim editNode As TreeNode
+  ''' <summary>
   ''' 0 when nothing has been copied, 1 for copied field text in xmlPasteText, 2 for a copied row in
   ''' xmlPasteDS.
   ''' </summary>
@@ -347,7 +351,7 @@ Public Class DBTreeView
 
     ' Or evaluates both sides, and a non-zero InStr position counts as True. The root and header
     ' nodes are never deleted.
-    If currNode Is DbTree.TopNode Or InStr(currNode.Tag, "!TopStrings!") Then Exit Sub
+    If currNode Is DbTree.Nodes(0) Or InStr(currNode.Tag, "!TopStrings!") Then Exit Sub
 
     Try
       If Mid(currNode.Tag, 1, 7) = "^TABLE!" Then
@@ -396,7 +400,7 @@ Public Class DBTreeView
     Dim drw As DataRow
     Dim dtb As DataTable
 
-    If currNode Is DbTree.TopNode Or InStr(currNode.Tag, "!TopStrings!") Then Exit Sub
+    If currNode Is DbTree.Nodes(0) Or InStr(currNode.Tag, "!TopStrings!") Then Exit Sub
 
     Try
       xmlPasteText = ""
@@ -484,7 +488,7 @@ Public Class DBTreeView
     If InStr(currNode.Tag, "!TopStrings!") Then Exit Sub
 
     Try
-      If Mid(currNode.Tag, 1, 7) = "^TABLE!" Or currNode Is DbTree.TopNode Then
+      If Mid(currNode.Tag, 1, 7) = "^TABLE!" Or currNode Is DbTree.Nodes(0) Then
         a = InStr(currNode.Tag, "^ROW!")
         If a > 0 And xmlNodeIndex = 2 Then
           table = Mid(currNode.Tag, 8, a - 8)
@@ -653,6 +657,7 @@ Public Class DBTreeView
       ' False.
       If eNode.GetNodeCount(True) = 0 Then
         prevSelectedTreeNode = eNode.Tag
+        editNode = eNode
         TextBoxLabel.Visible = True
         w = eNode.Bounds.Width + 10 : h = 50
         With TreeTextBox
@@ -733,33 +738,33 @@ Public Class DBTreeView
     If e.KeyCode = Keys.Escape Then
       TreeTextBox.Visible = False
       TextBoxLabel.Visible = False
+      ' Escape cancels the edit, so the next click on the tree must not commit it.
+      TreeTextBox.Modified = False
     End If
   End Sub
 
   ''' <summary>
   ''' Despite its name this handles DbTree.Click: an edit is committed when the tree is clicked, and
-  ''' is written to whichever node is selected at that moment.
+  ''' is written to the node it was started on, even when the click selected another node.
   ''' </summary>
   Private Sub treeTextBox_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles DbTree.Click
     Dim a, b, c, d, n, e1, f1, field As Integer
     Dim table As String
-    Dim sender1 As Object
 
     TextBoxLabel.Visible = False
     With TreeTextBox
       .Visible = False
       If .Modified Then
         Try
-          sender1 = CType(sender, TreeView)
-          a = InStr(sender1.SelectedNode.Tag, "^A!")
-          b = InStr(sender1.SelectedNode.Tag, "^B!")
-          c = InStr(sender1.SelectedNode.Tag, "^C!")
-          d = InStr(sender1.SelectedNode.Tag, "^D!")
-          table = Mid(sender1.SelectedNode.Tag, a + 3, b - a - 3)
+          a = InStr(editNode.Tag, "^A!")
+          b = InStr(editNode.Tag, "^B!")
+          c = InStr(editNode.Tag, "^C!")
+          d = InStr(editNode.Tag, "^D!")
+          table = Mid(editNode.Tag, a + 3, b - a - 3)
           ' Here field receives the ^B! row index and n the ^C! column index; for header nodes ^B!
           ' is the TopStrings index.
-          field = CInt(Mid(sender1.SelectedNode.Tag, b + 3, c - b - 3))
-          n = CInt(Mid(sender1.SelectedNode.Tag, c + 3, d - c - 3))
+          field = CInt(Mid(editNode.Tag, b + 3, c - b - 3))
+          n = CInt(Mid(editNode.Tag, c + 3, d - c - 3))
           If table = "!TopStrings!" Then
             e1 = InStr(TopStrings(field), "^1^")
             f1 = InStr(TopStrings(field), "^2^")
@@ -772,28 +777,32 @@ Public Class DBTreeView
               Catch ex As Exception
               End Try
             End While
-            DbTree.SelectedNode.Text = TreeTextBox.Text
+            editNode.Text = TreeTextBox.Text
 
-            If Mid(sender1.SelectedNode.Tag, 1, a - 1) = "DTD Reference" Then
+            If Mid(editNode.Tag, 1, a - 1) = "DTD Reference" Then
               ' Rebuilds the DOCTYPE from the new reference and the kept subset; the brackets are
               ' omitted when the subset is empty.
               TopStringsEdit(field, 0) = "<!DOCTYPE " & Mid(TopStrings(field), e1 + 3, f1 - e1 - 3) & " " & TreeTextBox.Text & IIf(TopStringsEdit(field, 2) <> "", " [" & TopStringsEdit(field, 2) & "]", "") & ">"
               TopStringsEdit(field, 1) = TreeTextBox.Text
-            ElseIf Mid(sender1.SelectedNode.Tag, 1, a - 1) = "DTD Declaration" Then
+              ' TopStrings takes each header edit too, so a rebuild of the tree keeps it.
+              TopStrings(field) = Mid(TopStrings(field), 1, g1 + 2) & TreeTextBox.Text
+            ElseIf Mid(editNode.Tag, 1, a - 1) = "DTD Declaration" Then
               TopStringsEdit(field, 0) = "<!DOCTYPE " & Mid(TopStrings(field), e1 + 3, f1 - e1 - 3) & " " & TopStringsEdit(field, 1) & IIf(TreeTextBox.Text <> "", " [" & TreeTextBox.Text & "]", "") & ">"
               TopStringsEdit(field, 2) = TreeTextBox.Text
+              TopStrings(field) = Mid(TopStrings(field), 1, f1 + 2) & TreeTextBox.Text & Mid(TopStrings(field), g1)
             Else
-              If Mid(sender1.SelectedNode.Tag, 1, a - 1) = "Comment" Then
+              If Mid(editNode.Tag, 1, a - 1) = "Comment" Then
                 TopStringsEdit(field, 0) = "<!--" & Mid(TopStrings(field), e1 + 3, f1 - e1 - 3) & " " & TreeTextBox.Text & "-->"
 
-              ElseIf Mid(sender1.SelectedNode.Tag, 1, a - 1) = "CDATA" Then
+              ElseIf Mid(editNode.Tag, 1, a - 1) = "CDATA" Then
                 TopStringsEdit(field, 0) = "<![" & Mid(TopStrings(field), e1 + 3, f1 - e1 - 3) & " [" & TreeTextBox.Text & "]]>"
               Else
                 TopStringsEdit(field, 0) = "<?" & Mid(TopStrings(field), e1 + 3, f1 - e1 - 3) & " " & TreeTextBox.Text & "?>"
               End If
+              TopStrings(field) = Mid(TopStrings(field), 1, f1 + 2) & TreeTextBox.Text & Mid(TopStrings(field), g1)
             End If
           Else
-            DbTree.SelectedNode.Text = TreeTextBox.Text
+            editNode.Text = TreeTextBox.Text
             mDataSet.Tables(table).Rows(field).Item(n) = TreeTextBox.Text
             mDataSet.AcceptChanges()
           End If
@@ -829,7 +838,7 @@ Public Class DBTreeView
               subMnu.Enabled = (DbTree.SelectedNode.GetNodeCount(True) = 0)
             Case "Insert"
               ' The header test reads prevSelectedTreeNode, the tag stored by DbTree_AfterSelect.
-              subMnu.Enabled = (Not DbTree.SelectedNode Is DbTree.TopNode) And InStr(prevSelectedTreeNode, "!TopStrings!") = 0
+              subMnu.Enabled = (Not DbTree.SelectedNode Is DbTree.Nodes(0)) And InStr(prevSelectedTreeNode, "!TopStrings!") = 0
               If subMnu.Enabled Then
                 For Each treeItem In subMnu.MenuItems
                   Select Case treeItem.Text
@@ -840,13 +849,13 @@ Public Class DBTreeView
                 Next
               End If
             Case "Cut"
-              subMnu.Enabled = (Not DbTree.SelectedNode Is DbTree.TopNode) And InStr(prevSelectedTreeNode, "!TopStrings!") = 0
+              subMnu.Enabled = (Not DbTree.SelectedNode Is DbTree.Nodes(0)) And InStr(prevSelectedTreeNode, "!TopStrings!") = 0
             Case "Copy"
-              subMnu.Enabled = (Not DbTree.SelectedNode Is DbTree.TopNode) And InStr(prevSelectedTreeNode, "!TopStrings!") = 0
+              subMnu.Enabled = (Not DbTree.SelectedNode Is DbTree.Nodes(0)) And InStr(prevSelectedTreeNode, "!TopStrings!") = 0
             Case "Paste"
               subMnu.Enabled = CanPaste(DbTree.SelectedNode)
             Case "Delete"
-              subMnu.Enabled = (Not DbTree.SelectedNode Is DbTree.TopNode) And InStr(prevSelectedTreeNode, "!TopStrings!") = 0
+              subMnu.Enabled = (Not DbTree.SelectedNode Is DbTree.Nodes(0)) And InStr(prevSelectedTreeNode, "!TopStrings!") = 0
             Case "Find"
               subMnu.Enabled = True
             Case "Find Next"
@@ -1135,7 +1144,7 @@ Public Class DBTreeView
               ' Lastsearch 1 replaces the current match and 2 replaces every match; any other
               ' value only selects it.
               If Lastsearch = 1 Then
-                trn.Text = Replace(trn.Text, Lastfind, Lastreplace)
+                trn.Text = Replace(trn.Text, Lastfind, Lastreplace, , , IIf(rMatchCapital, CompareMethod.Binary, CompareMethod.Text))
                 ftm = InStr(trn.Tag, "^A!")
                 mot = InStr(trn.Tag, "^B!")
                 col = InStr(trn.Tag, "^C!")
@@ -1157,7 +1166,7 @@ Public Class DBTreeView
                 While True
 
                   If IIf(rMatchCapital, trn.Tag = FindStrings(fromTop), LCase(trn.Tag) = LCase(FindStrings(fromTop))) Then
-                    trn.Text = Replace(trn.Text, Lastfind, Lastreplace)
+                    trn.Text = Replace(trn.Text, Lastfind, Lastreplace, , , IIf(rMatchCapital, CompareMethod.Binary, CompareMethod.Text))
                     ftm = InStr(trn.Tag, "^A!")
                     mot = InStr(trn.Tag, "^B!")
                     col = InStr(trn.Tag, "^C!")

@@ -193,7 +193,7 @@ Public Class frmFind
 
             If NewEntry <> String.Empty Then
                 ' A term already in the history is not added again, so the list keeps its order.
-                FoundEntry = InStr(HsFind, NewEntry & " ^" & Chr(28)) > 0
+                FoundEntry = InStr(" ^" & Chr(28) & HsFind, " ^" & Chr(28) & NewEntry & " ^" & Chr(28)) > 0
                 If Not FoundEntry Then
                     HsFind = NewEntry & " ^" & Chr(28) & HsFind
                     startEnter = 1
@@ -239,7 +239,7 @@ Public Class frmFind
             Dim startEnter As Integer
 
             If NewEntry <> String.Empty Then
-                FoundEntry = InStr(HsReplace, NewEntry & " ^" & Chr(28)) > 0
+                FoundEntry = InStr(" ^" & Chr(28) & HsReplace, " ^" & Chr(28) & NewEntry & " ^" & Chr(28)) > 0
                 If Not FoundEntry Then
                     HsReplace = NewEntry & " ^" & Chr(28) & HsReplace
                     startEnter = 1

@@ -161,6 +161,89 @@ Public Class ControlsTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub RowsInsertedAndPastedAfterADeleteLinkToTheirParent()
+        Using f As New Form
+            Dim tv = NewTree(f)
+            tv.DbTree.SelectedNode = Root(tv).Nodes(0)
+            ClickMenu(tv, "Delete")
+            ' Emma is now the first book and keeps its key 1: a chapter inserted after Highbury is hers.
+            tv.DbTree.SelectedNode = Root(tv).Nodes(0).Nodes(2)
+            WhenShown(Of Dranelix.frmPasteMsg)(Sub(d) CType(Find(d, "Button2"), Button).PerformClick())
+            ClickMenu(tv, "Insert", "Insert new Row")
+            Assert.Equal(4, Root(tv).Nodes(0).Nodes.Count)
+
+            ' Highbury pasted onto Emma is hers too.
+            tv.DbTree.SelectedNode = Root(tv).Nodes(0).Nodes(2)
+            ClickMenu(tv, "Copy")
+            tv.DbTree.SelectedNode = Root(tv).Nodes(0)
+            WhenShown(Of Dranelix.frmPasteMsg)(Sub(d) CType(Find(d, "Button2"), Button).PerformClick())
+            ClickMenu(tv, "Paste")
+            Assert.Equal(5, Root(tv).Nodes(0).Nodes.Count)
+
+            ' Emma pasted after herself takes a key of her own and brings her three chapters.
+            ClickMenu(tv, "Copy")
+            WhenShown(Of Dranelix.frmPasteMsg)(Sub(d) CType(Find(d, "Button2"), Button).PerformClick())
+            ClickMenu(tv, "Paste")
+            Assert.Equal(2, Root(tv).Nodes.Count)
+            Assert.Equal(5, Root(tv).Nodes(1).Nodes.Count)
+        End Using
+    End Sub
+
+    ' Edits a node in the edit box, presses the key if one is given, and ends the edit with a click on another
+    ' node, which selects that node first.
+    Private Shared Sub EditThenClick(ByVal tv As Dranelix.DBTreeView, ByVal node As TreeNode, ByVal text As String, ByVal other As TreeNode, Optional ByVal key As Keys = Keys.None)
+        tv.DbTree.SelectedNode = node
+        Assert.True(tv.StartNodeEdit(node))
+        Dim box = CType(tv.Controls("TreeTextBox"), RichTextBox)
+        box.Text = text
+        box.Modified = True
+        If key <> Keys.None Then GetType(Control).GetMethod("OnKeyDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(box, {New KeyEventArgs(key)})
+        tv.DbTree.SelectedNode = other
+        GetType(Control).GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(tv.DbTree, {EventArgs.Empty})
+    End Sub
+
+    <Fact>
+    Public Sub EditsGoToTheEditedNodeAndHeaderEditsOutliveARebuild()
+        Using f As New Form
+            Dim tv = NewTree(f)
+            tv.TopStrings = {"Comment^1^x^2^hello^3^"}
+            tv.DataSet = tv.DataSet
+            Dim book As TreeNode = Root(tv).Nodes(1)
+            EditThenClick(tv, book.Nodes(0), "Dune Messiah", book.Nodes(1))
+            Assert.Equal("Dune Messiah", tv.DataSet.Tables("book").Rows(0)("title"))
+            Assert.Equal("Herbert", tv.DataSet.Tables("book").Rows(0)("author"))
+            Assert.Equal("Herbert", book.Nodes(1).Text)
+
+            ' An edit cancelled with Escape is not written by the next click.
+            EditThenClick(tv, book.Nodes(1), "Austen", book.Nodes(1), Keys.Escape)
+            Assert.Equal("Herbert", tv.DataSet.Tables("book").Rows(0)("author"))
+
+            ' The comment keeps its edit when deleting a row rebuilds the tree.
+            EditThenClick(tv, Root(tv).Nodes(0), "bye", book.Nodes(0))
+            tv.DbTree.SelectedNode = Root(tv).Nodes(2)
+            ClickMenu(tv, "Delete")
+            Assert.Equal("bye", Root(tv).Nodes(0).Text)
+            Assert.Equal("<!--x bye-->", tv.TopStringsEdit(0, 0))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ReplaceWithoutMatchCaseReplacesTextInAnyCase()
+        Using f As New Form
+            Dim tv = NewTree(f)
+            WhenShown(Of Dranelix.frmFind)(Sub(d)
+                                               Find(d, "cbxFind").Text = "desert"
+                                               Find(d, "cbxReplace").Text = "Dunes"
+                                               CType(Find(d, "chbMatch"), CheckBox).Checked = False
+                                               CType(Find(d, "btnReplace"), Button).PerformClick()
+                                           End Sub)
+            ClickMenu(tv, "Replace")
+            Assert.Equal("Dunes", tv.DataSet.Tables("chapter").Rows(0)("name"))
+            Assert.Equal("Dunes", Root(tv).Nodes(0).Nodes(2).Nodes(0).Text)
+        End Using
+    End Sub
+
     ' Types into the box as the keyboard does: the box's key-press handling, the text box's insert, key-up.
     Private Shared Sub TypeInto(ByVal t As TextBox, ByVal text As String)
         Dim flags = BindingFlags.NonPublic Or BindingFlags.Instance
