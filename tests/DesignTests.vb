@@ -238,7 +238,7 @@ Public Class DesignTests
         Assert.Equal(2, ed.SelectionStart)
     End Sub
 
-    ' ---- Column styles (issue 23): the design grid's text columns measure their rows ----
+    ' The design grid's text columns measure their rows, an empty cell as one line.
     <Fact>
     Public Sub TextEditColumnMeasuresEmptyAndFilledCells()
         Exec("DROP TABLE DT_HEIGHT")

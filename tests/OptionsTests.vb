@@ -226,7 +226,7 @@ Public Class OptionsTests
         End Using
     End Sub
 
-    ' ---- Column styles (issue 23): a column the caller makes read-only lets no edit through ----
+    ' A column the caller makes read-only lets no edit through.
     <Fact>
     Public Sub ReadOnlyDateAndMemoColumnsKeepTheirValues()
         Defaults()
