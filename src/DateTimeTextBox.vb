@@ -26,7 +26,7 @@ Public Class DateTimeTextBox
     ''' <summary>
     ''' Holds text, not a caret position: the value restored on leaving with an invalid entry.
     ''' </summary>
-    Private selStart As String
+    Private sTextOnFocus As String
 
 #End Region
 
@@ -181,7 +181,7 @@ Public Class DateTimeTextBox
     ''' Saves the text so OnLostFocus can put it back.
     ''' </summary>
     Protected Overrides Sub OnGotFocus(ByVal e As EventArgs)
-        selStart = MyBase.Text
+        sTextOnFocus = MyBase.Text
         MyBase.OnGotFocus(e)
     End Sub
     ''' <summary>
@@ -196,7 +196,7 @@ Public Class DateTimeTextBox
             ' one only when notEmptyOnly is set. Text at or above the full length goes on to the
             ' range checks.
             If MyBase.Text.Length < txtTextLength And (MyBase.Text.Length > 0 Or bNotEmptyOnly And MyBase.Text.Length = 0) Then
-                MyBase.Text = selStart
+                MyBase.Text = sTextOnFocus
                 Exit Sub
 
             Else
@@ -205,16 +205,16 @@ Public Class DateTimeTextBox
                 If eStencil = Stencils.HHMM12 Or eStencil = Stencils.HHMM24 Or eStencil = Stencils.HHMMSS12 Or eStencil = Stencils.HHMMSS24 Then
                     ' Only values above the limit fail, so 12 and 24 themselves pass.
                     If CType(MyBase.Text.Substring(0, 2), Integer) > IIf(eStencil = Stencils.HHMM12 Or eStencil = Stencils.HHMMSS12, 12, 24) Then
-                        MyBase.Text = selStart
+                        MyBase.Text = sTextOnFocus
                         Exit Sub
                     ElseIf CType(MyBase.Text.Substring(3, 2), Integer) > 59 Then
-                        MyBase.Text = selStart
+                        MyBase.Text = sTextOnFocus
                         Exit Sub
                     End If
                 End If
                 If eStencil = Stencils.HHMMSS24 Or eStencil = Stencils.HHMMSS12 Then
                     If CType(MyBase.Text.Substring(6, 2), Integer) > 59 Then
-                        MyBase.Text = selStart
+                        MyBase.Text = sTextOnFocus
                         Exit Sub
                     End If
                 End If
@@ -223,18 +223,18 @@ Public Class DateTimeTextBox
                     ' for YYYYMMDD.
                     If eStencil = Stencils.MMDDYY Or eStencil = Stencils.MMDDYYYY Then
                         If CType(MyBase.Text.Substring(0, 2), Integer) > 12 Then
-                            MyBase.Text = selStart
+                            MyBase.Text = sTextOnFocus
                             Exit Sub
                         End If
                     ElseIf eStencil = Stencils.DDMMYY Or eStencil = Stencils.DDMMYYYY Then
                         If CType(MyBase.Text.Substring(3, 2), Integer) > 12 Then
-                            MyBase.Text = selStart
+                            MyBase.Text = sTextOnFocus
                             Exit Sub
                         End If
 
                     ElseIf eStencil = Stencils.YYYYMMDD Then
                         If CType(MyBase.Text.Substring(5, 2), Integer) > 12 Then
-                            MyBase.Text = selStart
+                            MyBase.Text = sTextOnFocus
                             Exit Sub
                         End If
                     End If
@@ -254,13 +254,13 @@ Public Class DateTimeTextBox
                         moveYear = CType(MyBase.Text.Substring(0, 4), Integer)
                     End If
                     If Not ValidMonthDay(monthTemp, MoveMonth, moveYear) Then
-                        MyBase.Text = selStart
+                        MyBase.Text = sTextOnFocus
                         Exit Sub
                     End If
                 End If
             End If
         Catch ex As Exception
-            If MyBase.Text.Length > 0 Then MyBase.Text = selStart
+            If MyBase.Text.Length > 0 Then MyBase.Text = sTextOnFocus
         Finally
             MyBase.OnLostFocus(e)
         End Try
