@@ -13,11 +13,11 @@ Public Class DateTimeTextBox
     ''' Only Index is read: the caret's position within the current segment, recomputed on each key
     ''' press.
     ''' </summary>
-    Private structSecondTextBox As SegmentState
+    Private structCaretInSegment As SegmentState
     ''' <summary>
     ''' Only Index is read: the number of separators before the caret.
     ''' </summary>
-    Private structSelectedFont As SegmentState
+    Private structSegment As SegmentState
     ''' <summary>
     ''' The full text length for the stencil; it stays 0 until InitializeStencil runs.
     ''' </summary>
@@ -432,25 +432,25 @@ Public Class DateTimeTextBox
         ' Index becomes the 1-based position the next character takes in the segment at the caret:
         ' the caret minus the index of the last separator before it. For "12:3" with the caret at
         ' 4 it is 4 - 2 = 2. With no separator yet, LastIndexOf gives -1, so an empty box gives 1.
-        structSecondTextBox.Index = MyBase.SelectionStart - MyBase.Text.Substring(0, MyBase.SelectionStart).LastIndexOf(sSeparatorChar)
+        structCaretInSegment.Index = MyBase.SelectionStart - MyBase.Text.Substring(0, MyBase.SelectionStart).LastIndexOf(sSeparatorChar)
 
-        structSelectedFont.Index = 0
-        structSelectedFont.Background = MyBase.BackColor
-        structSelectedFont.Foreground = MyBase.ForeColor
-        structSelectedFont.Visible = True
-        structSelectedFont.Length = txtLength
-        structSelectedFont.DelimiterIndex = dashPlace
-        structSelectedFont.Active = True
+        structSegment.Index = 0
+        structSegment.Background = MyBase.BackColor
+        structSegment.Foreground = MyBase.ForeColor
+        structSegment.Visible = True
+        structSegment.Length = txtLength
+        structSegment.DelimiterIndex = dashPlace
+        structSegment.Active = True
 
         Dim iTemp As String = Mid(MyBase.Text, 1, MyBase.SelectionStart)
         intCursor = 1
         intTheNumber = 0
-        ' Counts the separators before the caret, so structSelectedFont.Index is the zero-based
+        ' Counts the separators before the caret, so structSegment.Index is the zero-based
         ' segment being typed: 0 hours, 1 minutes, 2 seconds.
         Do
             intTheNumber = InStr(Mid(iTemp, intCursor), sSeparatorChar)
             If intTheNumber > 0 Then
-                structSelectedFont.Index += 1
+                structSegment.Index += 1
                 intCursor += intTheNumber
             Else
                 Exit Do
@@ -461,8 +461,8 @@ Public Class DateTimeTextBox
         ' stencils they flip AM/PM and must leave the text as it is.
         If MyBase.SelectedText = MyBase.Text And Not Char.IsLetter(String1.KeyChar) Then
             dashPlace = -1
-            structSecondTextBox.Index = 0
-            structSelectedFont.Index = 0
+            structCaretInSegment.Index = 0
+            structSegment.Index = 0
             MyBase.Text = ""
             txtLength = 0
         End If
@@ -475,7 +475,7 @@ Public Class DateTimeTextBox
                         ' On a full 12-hour entry, a digit typed at the second position of a later
                         ' segment flips AM/PM instead of being inserted. Every other digit is
                         ' dropped.
-                        If dashPlace > 1 And structSecondTextBox.Index = 2 And (eStencil = Stencils.HHMM12 Or eStencil = Stencils.HHMMSS12) Then
+                        If dashPlace > 1 And structCaretInSegment.Index = 2 And (eStencil = Stencils.HHMM12 Or eStencil = Stencils.HHMMSS12) Then
                             Dim dtP As DateTimeBox = CType(MyBase.Parent, DateTimeBox)
                             dtP.AMPM.Text = IIf(dtP.AMPM.Text = "AM", "PM", "AM")
                         End If
@@ -483,9 +483,9 @@ Public Class DateTimeTextBox
                         Exit Sub
                     End If
                     If MyBase.SelectionStart = txtLength Then
-                        If structSecondTextBox.Index = 3 And structSelectedFont.Index < 2 Then
+                        If structCaretInSegment.Index = 3 And structSegment.Index < 2 Then
                             If Not CType(String1.KeyChar, String) = sSeparatorChar Then
-                                structSelectedFont.Index += 1
+                                structSegment.Index += 1
                                 MyBase.AppendText(sSeparatorChar)
                             End If
                         End If
@@ -493,11 +493,11 @@ Public Class DateTimeTextBox
                         ' And binds tighter than Or. This covers the second digit of any segment,
                         ' or a first hour digit above 2. Such a lone hour digit cannot begin a
                         ' two-digit hour and is padded, so typing 5 in an empty box gives "05:".
-                        If structSecondTextBox.Index = 2 Or CType(String1.KeyChar.ToString, Integer) > 2 And structSelectedFont.Index = 0 Then
+                        If structCaretInSegment.Index = 2 Or CType(String1.KeyChar.ToString, Integer) > 2 And structSegment.Index = 0 Then
                             Dim txtDangle As String = IIf(dashPlace = -1, String1.KeyChar.ToString, (Text.Substring(dashPlace + 1)) + String1.KeyChar.ToString)
-                            If structSelectedFont.Index < 2 Then
+                            If structSegment.Index < 2 Then
                                 If MyBase.SelectionStart = txtLength Then
-                                    If structSecondTextBox.Index = 1 Then
+                                    If structCaretInSegment.Index = 1 Then
                                         MyBase.AppendText("0")
                                     End If
                                     MyBase.AppendText(String1.KeyChar.ToString)
@@ -521,7 +521,7 @@ Public Class DateTimeTextBox
                                         ' seconds stencils then get a trailing separator.
                                         If CType(Me.Text, Integer) > IIf(eStencil = Stencils.HHMMSS24 Or eStencil = Stencils.HHMM24, 25, 15) And intStopSeconds Then
                                             Me.Text = mask1String.Text.Insert(2, sSeparatorChar + "0")
-                                            structSelectedFont.Index += 1
+                                            structSegment.Index += 1
                                             If eStencil = Stencils.HHMMSS24 Or eStencil = Stencils.HHMMSS12 Then
                                                 MyBase.AppendText(sSeparatorChar)
                                             End If
@@ -529,13 +529,13 @@ Public Class DateTimeTextBox
                                             Me.Text = mask1String.Text.Insert(2, sSeparatorChar)
                                             MyBase.AppendText("")
                                         End If
-                                        structSelectedFont.Index += 1
+                                        structSegment.Index += 1
                                     Else
                                         Me.AppendText(sSeparatorChar)
-                                        structSelectedFont.Index += 1
+                                        structSegment.Index += 1
                                     End If
                                     String1.Handled = True
-                                ElseIf structSelectedFont.Index = 1 Then
+                                ElseIf structSegment.Index = 1 Then
                                     ' Minutes above 59 are split. On seconds stencils, "12:6"
                                     ' followed by 5 becomes "12:06:5". Otherwise seconds stencils
                                     ' just get the next separator, so "12:3" followed by 4 gives
@@ -552,7 +552,7 @@ Public Class DateTimeTextBox
                                     ElseIf eStencil = Stencils.HHMMSS24 Or eStencil = Stencils.HHMMSS12 Then
                                         MyBase.AppendText((sSeparatorChar))
                                     End If
-                                    structSelectedFont.Index += 1
+                                    structSegment.Index += 1
                                     String1.Handled = True
                                 End If
                             End If
@@ -561,22 +561,22 @@ Public Class DateTimeTextBox
                             ' In the minutes or seconds a first digit above 5 cannot start a valid
                             ' value, so it is padded. "12:" followed by 7 gives "12:07", plus a
                             ' separator when a seconds segment follows.
-                            If structSecondTextBox.Index = 1 And CType(String1.KeyChar.ToString, Integer) > 5 And structSelectedFont.Index < 3 Then
+                            If structCaretInSegment.Index = 1 And CType(String1.KeyChar.ToString, Integer) > 5 And structSegment.Index < 3 Then
 
-                                If structSecondTextBox.Index = 1 Then
+                                If structCaretInSegment.Index = 1 Then
                                     MyBase.AppendText("0")
                                 End If
                                 MyBase.AppendText(String1.KeyChar.ToString)
 
-                                If structSelectedFont.Index < 2 And (eStencil = Stencils.HHMMSS24 Or eStencil = Stencils.HHMMSS12) Or structSelectedFont.Index < 1 And (eStencil = Stencils.HHMM24 Or eStencil = Stencils.HHMM12) Then
+                                If structSegment.Index < 2 And (eStencil = Stencils.HHMMSS24 Or eStencil = Stencils.HHMMSS12) Or structSegment.Index < 1 And (eStencil = Stencils.HHMM24 Or eStencil = Stencils.HHMM12) Then
                                     MyBase.AppendText((sSeparatorChar))
                                 End If
-                                structSelectedFont.Index += 1
+                                structSegment.Index += 1
                                 String1.Handled = True
-                            ElseIf structSelectedFont.Index = 2 And (eStencil = Stencils.HHMM24 Or eStencil = Stencils.HHMM12) Then
+                            ElseIf structSegment.Index = 2 And (eStencil = Stencils.HHMM24 Or eStencil = Stencils.HHMM12) Then
                                 String1.Handled = True
                             Else
-                                If structSecondTextBox.Index > 2 Then
+                                If structCaretInSegment.Index > 2 Then
                                     String1.Handled = True
                                 End If
                             End If
@@ -587,10 +587,10 @@ Public Class DateTimeTextBox
                     ' followed by the separator gives "12:0:". Elsewhere the separator is left to
                     ' the TextBox.
                     Dim String2 As TextSnapshot = setTextProp(IIf(dashPlace = -1, Me.Text.Substring(dashPlace + 1), Me.Text))
-                    If structSecondTextBox.Index = 1 Then
+                    If structCaretInSegment.Index = 1 Then
                         Me.Text = String2.Text.Insert(dashPlace + 1, ("0"))
                         MyBase.AppendText((sSeparatorChar))
-                        structSelectedFont.Index += 1
+                        structSegment.Index += 1
                         String1.Handled = True
 
                     End If
@@ -602,17 +602,17 @@ Public Class DateTimeTextBox
             Else
                 String1.Handled = False
                 If txtLength - dashPlace = 1 Then
-                    structSelectedFont.Index -= 1
+                    structSegment.Index -= 1
                     If dashPlace > -1 Then
-                        structSecondTextBox.Index = 2
+                        structCaretInSegment.Index = 2
                     Else
-                        structSecondTextBox.Index -= 1
+                        structCaretInSegment.Index -= 1
                     End If
                 Else
                     If dashPlace > -1 Then
-                        structSecondTextBox.Index = txtLength - dashPlace - 1
+                        structCaretInSegment.Index = txtLength - dashPlace - 1
                     Else
-                        structSecondTextBox.Index = txtLength - 1
+                        structCaretInSegment.Index = txtLength - 1
                     End If
                 End If
             End If
@@ -635,15 +635,15 @@ Public Class DateTimeTextBox
         ' part before the caret.
         Dim dashPlace As Integer = MyBase.Text.LastIndexOf(sSeparatorChar)
 
-        structSecondTextBox.Index = MyBase.SelectionStart - Mid(MyBase.Text, 1, MyBase.SelectionStart).LastIndexOf(sSeparatorChar)
+        structCaretInSegment.Index = MyBase.SelectionStart - Mid(MyBase.Text, 1, MyBase.SelectionStart).LastIndexOf(sSeparatorChar)
 
-        structSelectedFont.Index = 0
-        structSelectedFont.Background = MyBase.BackColor
-        structSelectedFont.Foreground = MyBase.ForeColor
-        structSelectedFont.Visible = True
-        structSelectedFont.Length = txtLength
-        structSelectedFont.DelimiterIndex = dashPlace
-        structSelectedFont.Active = True
+        structSegment.Index = 0
+        structSegment.Background = MyBase.BackColor
+        structSegment.Foreground = MyBase.ForeColor
+        structSegment.Visible = True
+        structSegment.Length = txtLength
+        structSegment.DelimiterIndex = dashPlace
+        structSegment.Active = True
 
         Dim iTemp As String = Mid(MyBase.Text, 1, MyBase.SelectionStart)
         intCursor = 1
@@ -651,7 +651,7 @@ Public Class DateTimeTextBox
         Do
             intTheNumber = InStr(Mid(iTemp, intCursor), sSeparatorChar)
             If intTheNumber > 0 Then
-                structSelectedFont.Index += 1
+                structSegment.Index += 1
                 intCursor += intTheNumber
             Else
                 Exit Do
@@ -660,8 +660,8 @@ Public Class DateTimeTextBox
 
         If MyBase.SelectedText = MyBase.Text Then
             dashPlace = -1
-            structSecondTextBox.Index = 0
-            structSelectedFont.Index = 0
+            structCaretInSegment.Index = 0
+            structSegment.Index = 0
             MyBase.Text = ""
             txtLength = 0
         End If
@@ -676,24 +676,24 @@ Public Class DateTimeTextBox
 
                             ' And binds tighter than Or: the fifth character of the year, or the
                             ' third of the month, gets a separator first.
-                            If structSecondTextBox.Index = 5 And structSelectedFont.Index < 1 Or structSecondTextBox.Index = 3 And structSelectedFont.Index = 1 Then
+                            If structCaretInSegment.Index = 5 And structSegment.Index < 1 Or structCaretInSegment.Index = 3 And structSegment.Index = 1 Then
                                 If CType(String1.KeyChar, String) = sSeparatorChar Then
                                 Else
-                                    structSelectedFont.Index += 1
+                                    structSegment.Index += 1
                                     MyBase.AppendText(sSeparatorChar)
                                 End If
                             End If
                             ToolTip_TextBox.SetToolTip(Me, "")
                             ' This fires on the second digit of the month or day, or on a first
                             ' digit above 1 there.
-                            If (structSecondTextBox.Index = 2 Or CType(String1.KeyChar.ToString, Integer) > 1) And (structSelectedFont.Index = 1 Or structSelectedFont.Index = 2) Then
+                            If (structCaretInSegment.Index = 2 Or CType(String1.KeyChar.ToString, Integer) > 1) And (structSegment.Index = 1 Or structSegment.Index = 2) Then
                                 Dim txtDangle As String = IIf(dashPlace = -1, String1.KeyChar.ToString, (Text.Substring(dashPlace + 1)) + String1.KeyChar.ToString)
                                 ' A single month or day digit is padded, so "2024/" followed by 5
                                 ' gives "2024/05/".
-                                If (structSecondTextBox.Index = 1 Or structSecondTextBox.Index = 5) And structSelectedFont.Index < 2 Then
+                                If (structCaretInSegment.Index = 1 Or structCaretInSegment.Index = 5) And structSegment.Index < 2 Then
                                     MyBase.AppendText("0")
                                     MyBase.AppendText(String1.KeyChar.ToString)
-                                ElseIf structSecondTextBox.Index < 3 Then
+                                ElseIf structCaretInSegment.Index < 3 Then
                                     MyBase.AppendText(String1.KeyChar.ToString)
                                 End If
                                 If dashPlace < 0 Or dashPlace = 4 Then
@@ -705,55 +705,55 @@ Public Class DateTimeTextBox
                                         Dim mask1String As TextSnapshot = setTextProp(Me.Text.Insert(5, "0"))
                                         If CType(txtDangle.Substring(1, 1), Integer) > 3 Then
                                             Me.Text = mask1String.Text.Insert(7, (sSeparatorChar) + "0")
-                                            structSelectedFont.Index += 1
+                                            structSegment.Index += 1
                                             MyBase.AppendText("")
                                         Else
                                             Me.Text = mask1String.Text.Insert(7, (sSeparatorChar))
-                                            structSelectedFont.Index += 1
+                                            structSegment.Index += 1
                                             MyBase.AppendText("")
                                         End If
 
                                     Else
                                         MyBase.AppendText((sSeparatorChar))
-                                        structSelectedFont.Index += 1
+                                        structSegment.Index += 1
                                     End If
                                     String1.Handled = True
-                                ElseIf structSelectedFont.Index = 2 Then
+                                ElseIf structSegment.Index = 2 Then
                                     ' A first day digit above 3 is padded, so "2024/02/" followed
                                     ' by 5 gives "2024/02/05".
                                     If CType(Mid(txtDangle, 1, 1), Integer) > 3 Then
                                         Dim mask1String As TextSnapshot = setTextProp(Me.Text.Insert(8, "0"))
                                         Me.Text = mask1String.Text.Insert(8, "")
-                                        structSelectedFont.Index += 1
+                                        structSegment.Index += 1
                                     End If
                                     ' No year is passed, so 29 February is judged against the
                                     ' current year. Replace drops a separator caught in the two
                                     ' characters read as the month.
                                     If Not ValidMonthDay(CType(Replace(MyBase.Text.Substring(5, 2), (sSeparatorChar), ""), Integer), CType(txtDangle, Integer)) Then
                                         ToolTip_Message(IIf(ErrMessageRightDay = "", "Make sure this month has that day", ErrMessageRightDay))
-                                    ElseIf structSecondTextBox.Index = 2 Then
-                                        structSelectedFont.Index += 1
+                                    ElseIf structCaretInSegment.Index = 2 Then
+                                        structSegment.Index += 1
                                     End If
                                     String1.Handled = True
                                 Else
                                     MyBase.AppendText((sSeparatorChar))
-                                    structSelectedFont.Index += 1
+                                    structSegment.Index += 1
                                     String1.Handled = True
                                 End If
                             Else
-                                If structSecondTextBox.Index = 1 And CType(String1.KeyChar.ToString, Integer) > 1 And (structSelectedFont.Index = 1 Or structSelectedFont.Index = 2) Then
-                                    If structSecondTextBox.Index = 1 Then
+                                If structCaretInSegment.Index = 1 And CType(String1.KeyChar.ToString, Integer) > 1 And (structSegment.Index = 1 Or structSegment.Index = 2) Then
+                                    If structCaretInSegment.Index = 1 Then
                                         MyBase.AppendText("0")
                                     End If
                                     MyBase.AppendText(String1.KeyChar.ToString)
-                                    If structSelectedFont.Index < 2 Then
+                                    If structSegment.Index < 2 Then
                                         MyBase.AppendText((sSeparatorChar))
-                                        structSelectedFont.Index += 1
+                                        structSegment.Index += 1
                                     End If
                                     String1.Handled = True
-                                ElseIf structSecondTextBox.Index > 2 And (structSelectedFont.Index = 3) Then
+                                ElseIf structCaretInSegment.Index > 2 And (structSegment.Index = 3) Then
                                     String1.Handled = True
-                                ElseIf structSecondTextBox.Index = 1 And (structSelectedFont.Index = 3) Then
+                                ElseIf structCaretInSegment.Index = 1 And (structSegment.Index = 3) Then
                                     If CType(String1.KeyChar.ToString, Integer) > 3 Then
                                         MyBase.AppendText("0")
                                         MyBase.AppendText(String1.KeyChar.ToString)
@@ -761,19 +761,19 @@ Public Class DateTimeTextBox
                                     End If
                                 End If
                             End If
-                        ElseIf structSelectedFont.Index = 0 And structSecondTextBox.Index > 1 And structSecondTextBox.Index < 5 Then
+                        ElseIf structSegment.Index = 0 And structCaretInSegment.Index > 1 And structCaretInSegment.Index < 5 Then
                             Dim String2 As TextSnapshot = setTextProp(IIf(dashPlace = -1, Me.Text.Substring(dashPlace + 1), Me.Text))
-                            If structSecondTextBox.Index = 2 Then
+                            If structCaretInSegment.Index = 2 Then
                                 Me.Text = String2.Text.Insert(dashPlace + 1, "200")
-                            ElseIf structSecondTextBox.Index = 3 Then
+                            ElseIf structCaretInSegment.Index = 3 Then
                                 ' The 29 pivot matches the one ValidMonthDay applies to two-digit
                                 ' years.
                                 Me.Text = String2.Text.Insert(dashPlace + 1, IIf(CType(String2.Text, Integer) > 29, "19", "20"))
-                            ElseIf structSecondTextBox.Index = 4 Then
+                            ElseIf structCaretInSegment.Index = 4 Then
                                 Me.Text = String2.Text.Insert(dashPlace + 1, IIf(CType(String2.Text, Integer) > 300, "1", "2"))
                             End If
                             MyBase.AppendText((sSeparatorChar))
-                            structSelectedFont.Index += 1
+                            structSegment.Index += 1
                             String1.Handled = True
                         End If
                     End If
@@ -796,15 +796,15 @@ Public Class DateTimeTextBox
         Dim txtLength As Integer = MyBase.Text.Length
         Dim dashPlace As Integer = MyBase.Text.LastIndexOf(sSeparatorChar)
         Dim iTemp As String
-        structSecondTextBox.Index = MyBase.SelectionStart - Mid(MyBase.Text, 1, MyBase.SelectionStart).LastIndexOf(sSeparatorChar)
+        structCaretInSegment.Index = MyBase.SelectionStart - Mid(MyBase.Text, 1, MyBase.SelectionStart).LastIndexOf(sSeparatorChar)
 
-        structSelectedFont.Index = 0
-        structSelectedFont.Background = MyBase.BackColor
-        structSelectedFont.Foreground = MyBase.ForeColor
-        structSelectedFont.Visible = True
-        structSelectedFont.Length = txtLength
-        structSelectedFont.DelimiterIndex = dashPlace
-        structSelectedFont.Active = True
+        structSegment.Index = 0
+        structSegment.Background = MyBase.BackColor
+        structSegment.Foreground = MyBase.ForeColor
+        structSegment.Visible = True
+        structSegment.Length = txtLength
+        structSegment.DelimiterIndex = dashPlace
+        structSegment.Active = True
 
         iTemp = Mid(MyBase.Text, 1, MyBase.SelectionStart)
         intCursor = 1
@@ -812,7 +812,7 @@ Public Class DateTimeTextBox
         Do
             intTheNumber = InStr(Mid(iTemp, intCursor), sSeparatorChar)
             If intTheNumber > 0 Then
-                structSelectedFont.Index += 1
+                structSegment.Index += 1
                 intCursor += intTheNumber
             Else
                 Exit Do
@@ -821,8 +821,8 @@ Public Class DateTimeTextBox
 
         If MyBase.SelectedText = MyBase.Text Then
             dashPlace = -1
-            structSecondTextBox.Index = 0
-            structSelectedFont.Index = 0
+            structCaretInSegment.Index = 0
+            structSegment.Index = 0
             MyBase.Text = ""
             txtLength = 0
         End If
@@ -836,20 +836,20 @@ Public Class DateTimeTextBox
                         If Not CType(String1.KeyChar, String) = sSeparatorChar Then
                             ' The third character of the first or second segment gets a separator
                             ' first.
-                            If structSecondTextBox.Index = 3 And structSelectedFont.Index < 2 Then
+                            If structCaretInSegment.Index = 3 And structSegment.Index < 2 Then
                                 If CType(String1.KeyChar, String) = sSeparatorChar Then
                                 Else
-                                    structSelectedFont.Index += 1
+                                    structSegment.Index += 1
                                     MyBase.AppendText(sSeparatorChar)
                                 End If
                             End If
                             ToolTip_TextBox.SetToolTip(Me, "")
                             ' And binds tighter than Or. This covers the second digit of any
                             ' segment, or a first month digit above 1 on month-first stencils.
-                            If structSecondTextBox.Index = 2 Or CType(String1.KeyChar.ToString, Integer) > 1 And structSelectedFont.Index = 0 And (eStencil = Stencils.MMDDYY Or eStencil = Stencils.MMDDYYYY) Then
+                            If structCaretInSegment.Index = 2 Or CType(String1.KeyChar.ToString, Integer) > 1 And structSegment.Index = 0 And (eStencil = Stencils.MMDDYY Or eStencil = Stencils.MMDDYYYY) Then
                                 Dim txtDangle As String = IIf(dashPlace = -1, String1.KeyChar.ToString, Text.Substring(dashPlace + 1) + String1.KeyChar.ToString)
-                                If structSelectedFont.Index < 2 Then
-                                    If structSecondTextBox.Index = 1 Then
+                                If structSegment.Index < 2 Then
+                                    If structCaretInSegment.Index = 1 Then
                                         MyBase.AppendText("0")
                                     End If
                                     MyBase.AppendText(String1.KeyChar.ToString)
@@ -869,16 +869,16 @@ Public Class DateTimeTextBox
 
                                                 If CType(Me.Text, Integer) > 13 And checkMonthsHigh Then
                                                     Me.Text = mask1String.Text.Insert(2, (sSeparatorChar) + "0")
-                                                    structSelectedFont.Index += 1
+                                                    structSegment.Index += 1
                                                     MyBase.AppendText((sSeparatorChar))
                                                 Else
                                                     Me.Text = mask1String.Text.Insert(2, (sSeparatorChar))
                                                     MyBase.AppendText("")
                                                 End If
-                                                structSelectedFont.Index += 1
+                                                structSegment.Index += 1
                                             Else
                                                 MyBase.AppendText((sSeparatorChar))
-                                                structSelectedFont.Index += 1
+                                                structSegment.Index += 1
                                             End If
                                         ElseIf eStencil = Stencils.DDMMYY Or eStencil = Stencils.DDMMYYYY Then
                                             ' On day-first stencils a day above 31 is split, so
@@ -887,14 +887,14 @@ Public Class DateTimeTextBox
                                                 Dim mask1String As TextSnapshot = setTextProp(MyBase.Text.Insert(0, "0"))
                                                 Me.Text = mask1String.Text.Insert(2, (sSeparatorChar))
                                                 MyBase.AppendText("")
-                                                structSelectedFont.Index += 1
+                                                structSegment.Index += 1
                                             Else
                                                 MyBase.AppendText((sSeparatorChar))
-                                                structSelectedFont.Index += 1
+                                                structSegment.Index += 1
                                             End If
                                         End If
                                         String1.Handled = True
-                                    ElseIf structSelectedFont.Index = 1 Then
+                                    ElseIf structSegment.Index = 1 Then
                                         If eStencil = Stencils.MMDDYY Or eStencil = Stencils.MMDDYYYY Then
                                             ' With no year, 29 February is judged against the
                                             ' current year. When the check fails, the digit stays
@@ -903,7 +903,7 @@ Public Class DateTimeTextBox
                                                 ToolTip_Message(IIf(ErrMessageRightDay = "", "Make sure this month has that day", ErrMessageRightDay))
                                             Else
                                                 MyBase.AppendText((sSeparatorChar))
-                                                structSelectedFont.Index += 1
+                                                structSegment.Index += 1
                                             End If
                                         ElseIf eStencil = Stencils.DDMMYY Or eStencil = Stencils.DDMMYYYY Then
                                             ' A month above 12 is split, so "05/1" followed by 3
@@ -912,12 +912,12 @@ Public Class DateTimeTextBox
                                                 Dim mask1String As TextSnapshot = setTextProp(MyBase.Text.Insert(3, "0"))
                                                 Me.Text = mask1String.Text.Insert(5, (sSeparatorChar))
                                                 MyBase.AppendText("")
-                                                structSelectedFont.Index += 1
+                                                structSegment.Index += 1
                                             ElseIf Not ValidMonthDay(CType(txtDangle, Integer), CType(MyBase.Text.Substring(0, dashPlace), Integer)) Then
                                                 ToolTip_Message(IIf(ErrMessageRightDay = "", "Make sure this month has that day", ErrMessageRightDay))
                                             Else
                                                 MyBase.AppendText((sSeparatorChar))
-                                                structSelectedFont.Index += 1
+                                                structSegment.Index += 1
                                             End If
                                         End If
                                         String1.Handled = True
@@ -926,44 +926,44 @@ Public Class DateTimeTextBox
                             Else
                                 ' On month-first stencils a first day digit above 3 is padded and
                                 ' closed, so "02/" followed by 5 gives "02/05/".
-                                If structSecondTextBox.Index = 1 And CType(String1.KeyChar.ToString, Integer) > 3 And structSelectedFont.Index < 2 And (eStencil = Stencils.MMDDYY Or eStencil = Stencils.MMDDYYYY) Then
-                                    If structSecondTextBox.Index = 1 Then
+                                If structCaretInSegment.Index = 1 And CType(String1.KeyChar.ToString, Integer) > 3 And structSegment.Index < 2 And (eStencil = Stencils.MMDDYY Or eStencil = Stencils.MMDDYYYY) Then
+                                    If structCaretInSegment.Index = 1 Then
                                         MyBase.AppendText("0")
                                     End If
                                     MyBase.AppendText(String1.KeyChar.ToString)
                                     MyBase.AppendText((sSeparatorChar))
-                                    structSelectedFont.Index += 1
+                                    structSegment.Index += 1
                                     String1.Handled = True
-                                ElseIf structSecondTextBox.Index = 1 And CType(String1.KeyChar.ToString, Integer) > 3 And structSelectedFont.Index < 1 And (eStencil = Stencils.DDMMYY Or eStencil = Stencils.DDMMYYYY) Then
-                                    If structSecondTextBox.Index = 1 Then
+                                ElseIf structCaretInSegment.Index = 1 And CType(String1.KeyChar.ToString, Integer) > 3 And structSegment.Index < 1 And (eStencil = Stencils.DDMMYY Or eStencil = Stencils.DDMMYYYY) Then
+                                    If structCaretInSegment.Index = 1 Then
                                         MyBase.AppendText("0")
                                     End If
                                     MyBase.AppendText(String1.KeyChar.ToString)
                                     MyBase.AppendText((sSeparatorChar))
-                                    structSelectedFont.Index += 1
+                                    structSegment.Index += 1
                                     String1.Handled = True
-                                ElseIf structSecondTextBox.Index = 1 And CType(String1.KeyChar.ToString, Integer) > 1 And structSelectedFont.Index = 1 And (eStencil = Stencils.DDMMYY Or eStencil = Stencils.DDMMYYYY) Then
-                                    If structSecondTextBox.Index = 1 Then
+                                ElseIf structCaretInSegment.Index = 1 And CType(String1.KeyChar.ToString, Integer) > 1 And structSegment.Index = 1 And (eStencil = Stencils.DDMMYY Or eStencil = Stencils.DDMMYYYY) Then
+                                    If structCaretInSegment.Index = 1 Then
                                         MyBase.AppendText("0")
                                     End If
                                     MyBase.AppendText(String1.KeyChar.ToString)
                                     MyBase.AppendText((sSeparatorChar))
-                                    structSelectedFont.Index += 1
+                                    structSegment.Index += 1
                                     String1.Handled = True
                                 ElseIf eStencil = Stencils.DDMMYYYY Or eStencil = Stencils.MMDDYYYY Then
                                     ' A year starting above 2 only raises a hint; the digit is
                                     ' still accepted.
-                                    Dim yearAdjust As Boolean = structSecondTextBox.Index = 1 And structSelectedFont.Index = 2
+                                    Dim yearAdjust As Boolean = structCaretInSegment.Index = 1 And structSegment.Index = 2
                                     If yearAdjust And CType(String1.KeyChar.ToString, Integer) > 2 Then
                                         ToolTip_Message(IIf(ErrMessageYearsStart = "", "Years start with 1 or 2", ErrMessageYearsStart))
                                     End If
                                     ' A four-digit year takes at most four digits; two-digit years
                                     ' take at most two below.
-                                    If structSecondTextBox.Index > 4 Then
+                                    If structCaretInSegment.Index > 4 Then
                                         String1.Handled = True
                                     End If
                                 ElseIf eStencil = Stencils.DDMMYY Or eStencil = Stencils.MMDDYY Then
-                                    If structSecondTextBox.Index > 2 Then
+                                    If structCaretInSegment.Index > 2 Then
                                         String1.Handled = True
                                     End If
                                 End If
@@ -972,10 +972,10 @@ Public Class DateTimeTextBox
                             ' A separator at the start of a segment pads with 0, as for times, so
                             ' "05/" gives "05/0/".
                             Dim String2 As TextSnapshot = setTextProp(IIf(dashPlace = -1, Me.Text.Substring(dashPlace + 1), Me.Text))
-                            If structSecondTextBox.Index = 1 Then
+                            If structCaretInSegment.Index = 1 Then
                                 Me.Text = String2.Text.Insert(dashPlace + 1, ("0"))
                                 MyBase.AppendText((sSeparatorChar))
-                                structSelectedFont.Index += 1
+                                structSegment.Index += 1
                                 String1.Handled = True
                             End If
                         End If
@@ -987,17 +987,17 @@ Public Class DateTimeTextBox
             Else
                 String1.Handled = False
                 If txtLength - dashPlace = 1 Then
-                    structSelectedFont.Index -= 1
+                    structSegment.Index -= 1
                     If dashPlace > -1 Then
-                        structSecondTextBox.Index = 2
+                        structCaretInSegment.Index = 2
                     Else
-                        structSecondTextBox.Index -= 1
+                        structCaretInSegment.Index -= 1
                     End If
                 Else
                     If dashPlace > -1 Then
-                        structSecondTextBox.Index = txtLength - dashPlace - 1
+                        structCaretInSegment.Index = txtLength - dashPlace - 1
                     Else
-                        structSecondTextBox.Index = txtLength - 1
+                        structCaretInSegment.Index = txtLength - 1
                     End If
                 End If
             End If
