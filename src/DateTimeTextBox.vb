@@ -188,7 +188,7 @@ Public Class DateTimeTextBox
     ''' On leaving, restores the text saved at focus when the entry is incomplete or out of range.
     ''' </summary>
     Protected Overrides Sub OnLostFocus(ByVal e As EventArgs)
-        Dim MoveMonth, moveYear, monthTemp As Integer
+        Dim intDay, intYear, intMonth As Integer
         ' Any conversion that throws ends the checks through the Catch, which restores the text
         ' unless the box is empty.
         Try
@@ -238,22 +238,22 @@ Public Class DateTimeTextBox
                             Exit Sub
                         End If
                     End If
-                    ' monthTemp receives the month, MoveMonth the day and moveYear the year, in
-                    ' ValidMonthDay's order. Two-digit years are expanded there.
+                    ' The parts are read in ValidMonthDay's order: month, day, year. Two-digit
+                    ' years are expanded there.
                     If eStencil = Stencils.MMDDYY Or eStencil = Stencils.MMDDYYYY Then
-                        monthTemp = CType(MyBase.Text.Substring(0, 2), Integer)
-                        MoveMonth = CType(MyBase.Text.Substring(3, 2), Integer)
-                        moveYear = CType(MyBase.Text.Substring(6), Integer)
+                        intMonth = CType(MyBase.Text.Substring(0, 2), Integer)
+                        intDay = CType(MyBase.Text.Substring(3, 2), Integer)
+                        intYear = CType(MyBase.Text.Substring(6), Integer)
                     ElseIf eStencil = Stencils.DDMMYY Or eStencil = Stencils.DDMMYYYY Then
-                        monthTemp = CType(MyBase.Text.Substring(3, 2), Integer)
-                        MoveMonth = CType(MyBase.Text.Substring(0, 2), Integer)
-                        moveYear = CType(MyBase.Text.Substring(6), Integer)
+                        intMonth = CType(MyBase.Text.Substring(3, 2), Integer)
+                        intDay = CType(MyBase.Text.Substring(0, 2), Integer)
+                        intYear = CType(MyBase.Text.Substring(6), Integer)
                     ElseIf eStencil = Stencils.YYYYMMDD Then
-                        monthTemp = CType(MyBase.Text.Substring(5, 2), Integer)
-                        MoveMonth = CType(MyBase.Text.Substring(8, 2), Integer)
-                        moveYear = CType(MyBase.Text.Substring(0, 4), Integer)
+                        intMonth = CType(MyBase.Text.Substring(5, 2), Integer)
+                        intDay = CType(MyBase.Text.Substring(8, 2), Integer)
+                        intYear = CType(MyBase.Text.Substring(0, 4), Integer)
                     End If
-                    If Not ValidMonthDay(monthTemp, MoveMonth, moveYear) Then
+                    If Not ValidMonthDay(intMonth, intDay, intYear) Then
                         MyBase.Text = sTextOnFocus
                         Exit Sub
                     End If
@@ -274,7 +274,7 @@ Public Class DateTimeTextBox
     ''' hints for out-of-range parts. Unlike OnLostFocus, it never changes the values.
     ''' </summary>
     Private Sub controlKeyUp(ByVal sender As Object, ByVal e As EventArgs)
-        Dim MoveMonth, movePoint, MoveTotalLength As Integer
+        Dim intMonth, intDay, intYear As Integer
 
         forNavigation = False
         ' A key-up can come before any key press (the Tab that brought the focus in), so the
@@ -352,22 +352,20 @@ Public Class DateTimeTextBox
                         End If
                     End If
                     If eStencil = Stencils.MMDDYY Or eStencil = Stencils.MMDDYYYY Then
-                        ' MoveMonth takes the month, movePoint the day and MoveTotalLength the
-                        ' year.
-                        MoveMonth = CType(MyBase.Text.Substring(0, 2), Integer)
-                        movePoint = CType(MyBase.Text.Substring(3, 2), Integer)
-                        MoveTotalLength = CType(MyBase.Text.Substring(6), Integer)
+                        intMonth = CType(MyBase.Text.Substring(0, 2), Integer)
+                        intDay = CType(MyBase.Text.Substring(3, 2), Integer)
+                        intYear = CType(MyBase.Text.Substring(6), Integer)
                     ElseIf eStencil = Stencils.DDMMYY Or eStencil = Stencils.DDMMYYYY Then
-                        MoveMonth = CType(MyBase.Text.Substring(3, 2), Integer)
-                        movePoint = CType(MyBase.Text.Substring(0, 2), Integer)
-                        MoveTotalLength = CType(MyBase.Text.Substring(6), Integer)
+                        intMonth = CType(MyBase.Text.Substring(3, 2), Integer)
+                        intDay = CType(MyBase.Text.Substring(0, 2), Integer)
+                        intYear = CType(MyBase.Text.Substring(6), Integer)
                     ElseIf eStencil = Stencils.YYYYMMDD Then
-                        MoveMonth = CType(MyBase.Text.Substring(5, 2), Integer)
-                        movePoint = CType(MyBase.Text.Substring(8, 2), Integer)
-                        MoveTotalLength = CType(MyBase.Text.Substring(0, 4), Integer)
+                        intMonth = CType(MyBase.Text.Substring(5, 2), Integer)
+                        intDay = CType(MyBase.Text.Substring(8, 2), Integer)
+                        intYear = CType(MyBase.Text.Substring(0, 4), Integer)
                     End If
-                    If Not ValidMonthDay(MoveMonth, movePoint, MoveTotalLength) Then
-                        ToolTip_Message(IIf(ErrMessageRightDay = "", "Make sure this month has that day: " + CType(movePoint, String) + "!", ErrMessageRightDay))
+                    If Not ValidMonthDay(intMonth, intDay, intYear) Then
+                        ToolTip_Message(IIf(ErrMessageRightDay = "", "Make sure this month has that day: " + CType(intDay, String) + "!", ErrMessageRightDay))
                     End If
                 End If
             End If
