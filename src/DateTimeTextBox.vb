@@ -45,8 +45,8 @@ Public Class DateTimeTextBox
         Public Length As Integer
         Public DelimiterIndex As Integer
         Public Active As Boolean
-        Public Sub New(ByVal String1 As Integer)
-            Me.Index = String1
+        Public Sub New(ByVal iIndex As Integer)
+            Me.Index = iIndex
         End Sub
 
 
@@ -60,8 +60,8 @@ Public Class DateTimeTextBox
         Public Width As Integer
         Public Height As Integer
         Public Active As Boolean
-        Public Sub New(ByVal String1 As String)
-            Me.Text = String1
+        Public Sub New(ByVal sText As String)
+            Me.Text = sText
         End Sub
     End Structure
     Public Enum Stencils
@@ -402,11 +402,11 @@ Public Class DateTimeTextBox
     ''' <summary>
     ''' Callers here read back only Text.
     ''' </summary>
-    Private Function setTextProp(ByVal String1 As String) As TextSnapshot
+    Private Function setTextProp(ByVal sText As String) As TextSnapshot
         Dim structTextBox As TextSnapshot
-        structTextBox = New TextSnapshot(String1)
+        structTextBox = New TextSnapshot(sText)
         With structTextBox
-            .Text = String1
+            .Text = sText
             .Background = MyBase.BackColor
             .Foreground = MyBase.ForeColor
             .Visible = True
@@ -422,7 +422,7 @@ Public Class DateTimeTextBox
     ''' Handles one key for time stencils. Setting Handled stops the TextBox from inserting the key
     ''' itself, so text appended here takes its place.
     ''' </summary>
-    Private Sub HHMMSS_NumberOnly(ByVal String1 As KeyPressEventArgs)
+    Private Sub HHMMSS_NumberOnly(ByVal e As KeyPressEventArgs)
         Dim intCursor, intTheNumber As Integer
         Dim txtLength As Integer = MyBase.Text.Length
         Dim dashPlace As Integer = MyBase.Text.Substring(0, MyBase.SelectionStart).LastIndexOf(sSeparatorChar)
@@ -457,7 +457,7 @@ Public Class DateTimeTextBox
 
         ' Selecting all and typing starts a fresh entry. Letters are excluded because on 12-hour
         ' stencils they flip AM/PM and must leave the text as it is.
-        If MyBase.SelectedText = MyBase.Text And Not Char.IsLetter(String1.KeyChar) Then
+        If MyBase.SelectedText = MyBase.Text And Not Char.IsLetter(e.KeyChar) Then
             dashPlace = -1
             structCaretInSegment.Index = 0
             structSegment.Index = 0
@@ -465,9 +465,9 @@ Public Class DateTimeTextBox
             txtLength = 0
         End If
 
-        If Char.IsDigit(String1.KeyChar) Or CType(String1.KeyChar, String) = sSeparatorChar Or String1.KeyChar = ChrW(8) Then
-            If Not String1.KeyChar = ChrW(8) Then
-                If Not CType(String1.KeyChar, String) = sSeparatorChar Then
+        If Char.IsDigit(e.KeyChar) Or CType(e.KeyChar, String) = sSeparatorChar Or e.KeyChar = ChrW(8) Then
+            If Not e.KeyChar = ChrW(8) Then
+                If Not CType(e.KeyChar, String) = sSeparatorChar Then
                     If txtLength >= txtTextLength And Not MyBase.SelectedText = MyBase.Text Then
 
                         ' On a full 12-hour entry, a digit typed at the second position of a later
@@ -477,12 +477,12 @@ Public Class DateTimeTextBox
                             Dim dtP As DateTimeBox = CType(MyBase.Parent, DateTimeBox)
                             dtP.AMPM.Text = IIf(dtP.AMPM.Text = "AM", "PM", "AM")
                         End If
-                        String1.Handled = True
+                        e.Handled = True
                         Exit Sub
                     End If
                     If MyBase.SelectionStart = txtLength Then
                         If structCaretInSegment.Index = 3 And structSegment.Index < 2 Then
-                            If Not CType(String1.KeyChar, String) = sSeparatorChar Then
+                            If Not CType(e.KeyChar, String) = sSeparatorChar Then
                                 structSegment.Index += 1
                                 MyBase.AppendText(sSeparatorChar)
                             End If
@@ -491,14 +491,14 @@ Public Class DateTimeTextBox
                         ' And binds tighter than Or. This covers the second digit of any segment,
                         ' or a first hour digit above 2. Such a lone hour digit cannot begin a
                         ' two-digit hour and is padded, so typing 5 in an empty box gives "05:".
-                        If structCaretInSegment.Index = 2 Or CType(String1.KeyChar.ToString, Integer) > 2 And structSegment.Index = 0 Then
-                            Dim txtDangle As String = IIf(dashPlace = -1, String1.KeyChar.ToString, (Text.Substring(dashPlace + 1)) + String1.KeyChar.ToString)
+                        If structCaretInSegment.Index = 2 Or CType(e.KeyChar.ToString, Integer) > 2 And structSegment.Index = 0 Then
+                            Dim txtDangle As String = IIf(dashPlace = -1, e.KeyChar.ToString, (Text.Substring(dashPlace + 1)) + e.KeyChar.ToString)
                             If structSegment.Index < 2 Then
                                 If MyBase.SelectionStart = txtLength Then
                                     If structCaretInSegment.Index = 1 Then
                                         MyBase.AppendText("0")
                                     End If
-                                    MyBase.AppendText(String1.KeyChar.ToString)
+                                    MyBase.AppendText(e.KeyChar.ToString)
                                 End If
                                 If dashPlace < 0 And Me.Text.Length < 3 Then
                                     ' A two-digit hour above the limit, or a first digit that
@@ -532,7 +532,7 @@ Public Class DateTimeTextBox
                                         Me.AppendText(sSeparatorChar)
                                         structSegment.Index += 1
                                     End If
-                                    String1.Handled = True
+                                    e.Handled = True
                                 ElseIf structSegment.Index = 1 Then
                                     ' Minutes above 59 are split. On seconds stencils, "12:6"
                                     ' followed by 5 becomes "12:06:5". Otherwise seconds stencils
@@ -551,7 +551,7 @@ Public Class DateTimeTextBox
                                         MyBase.AppendText((sSeparatorChar))
                                     End If
                                     structSegment.Index += 1
-                                    String1.Handled = True
+                                    e.Handled = True
                                 End If
                             End If
 
@@ -559,23 +559,23 @@ Public Class DateTimeTextBox
                             ' In the minutes or seconds a first digit above 5 cannot start a valid
                             ' value, so it is padded. "12:" followed by 7 gives "12:07", plus a
                             ' separator when a seconds segment follows.
-                            If structCaretInSegment.Index = 1 And CType(String1.KeyChar.ToString, Integer) > 5 And structSegment.Index < 3 Then
+                            If structCaretInSegment.Index = 1 And CType(e.KeyChar.ToString, Integer) > 5 And structSegment.Index < 3 Then
 
                                 If structCaretInSegment.Index = 1 Then
                                     MyBase.AppendText("0")
                                 End If
-                                MyBase.AppendText(String1.KeyChar.ToString)
+                                MyBase.AppendText(e.KeyChar.ToString)
 
                                 If structSegment.Index < 2 And (eStencil = Stencils.HHMMSS24 Or eStencil = Stencils.HHMMSS12) Or structSegment.Index < 1 And (eStencil = Stencils.HHMM24 Or eStencil = Stencils.HHMM12) Then
                                     MyBase.AppendText((sSeparatorChar))
                                 End If
                                 structSegment.Index += 1
-                                String1.Handled = True
+                                e.Handled = True
                             ElseIf structSegment.Index = 2 And (eStencil = Stencils.HHMM24 Or eStencil = Stencils.HHMM12) Then
-                                String1.Handled = True
+                                e.Handled = True
                             Else
                                 If structCaretInSegment.Index > 2 Then
-                                    String1.Handled = True
+                                    e.Handled = True
                                 End If
                             End If
                         End If
@@ -584,21 +584,21 @@ Public Class DateTimeTextBox
                     ' A separator typed at the start of a segment fills in a 0 first, so "12:"
                     ' followed by the separator gives "12:0:". Elsewhere the separator is left to
                     ' the TextBox.
-                    Dim String2 As TextSnapshot = setTextProp(IIf(dashPlace = -1, Me.Text.Substring(dashPlace + 1), Me.Text))
+                    Dim structText As TextSnapshot = setTextProp(IIf(dashPlace = -1, Me.Text.Substring(dashPlace + 1), Me.Text))
                     If structCaretInSegment.Index = 1 Then
-                        Me.Text = String2.Text.Insert(dashPlace + 1, ("0"))
+                        Me.Text = structText.Text.Insert(dashPlace + 1, ("0"))
                         MyBase.AppendText((sSeparatorChar))
                         structSegment.Index += 1
-                        String1.Handled = True
+                        e.Handled = True
 
                     End If
                 End If
                 If MyBase.SelectionStart >= txtTextLength Then
-                    String1.Handled = True
+                    e.Handled = True
                 End If
 
             Else
-                String1.Handled = False
+                e.Handled = False
                 If txtLength - dashPlace = 1 Then
                     structSegment.Index -= 1
                     If dashPlace > -1 Then
@@ -614,19 +614,19 @@ Public Class DateTimeTextBox
                     End If
                 End If
             End If
-        ElseIf Not Char.IsDigit(String1.KeyChar) And (eStencil = Stencils.HHMM12 Or eStencil = Stencils.HHMMSS12) Then
+        ElseIf Not Char.IsDigit(e.KeyChar) And (eStencil = Stencils.HHMM12 Or eStencil = Stencils.HHMMSS12) Then
             Dim dtP As DateTimeBox = CType(MyBase.Parent, DateTimeBox)
             dtP.AMPM.Text = IIf(dtP.AMPM.Text = "AM", "PM", "AM")
-            String1.Handled = True
+            e.Handled = True
         Else
-            String1.Handled = True
+            e.Handled = True
             ToolTip_Message(IIf(ErrMessageNumericOnly = "", "Please enter numbers and '" + sSeparatorChar + "' only", ErrMessageNumericOnly))
         End If
     End Sub
     ''' <summary>
     ''' Handles one key for YYYYMMDD; the segments are year, month and day.
     ''' </summary>
-    Private Sub YYYYMMDD_NumberOnly(ByVal String1 As KeyPressEventArgs)
+    Private Sub YYYYMMDD_NumberOnly(ByVal e As KeyPressEventArgs)
         Dim intCursor, intTheNumber As Integer
         Dim txtLength As Integer = MyBase.Text.Length
         ' Unlike the time handler, this takes the last separator in the whole text, not only the
@@ -664,18 +664,18 @@ Public Class DateTimeTextBox
             txtLength = 0
         End If
 
-        If Char.IsDigit(String1.KeyChar) Or CType(String1.KeyChar, String) = sSeparatorChar Or String1.KeyChar = ChrW(8) Then
-            If Not String1.KeyChar = ChrW(8) Then
+        If Char.IsDigit(e.KeyChar) Or CType(e.KeyChar, String) = sSeparatorChar Or e.KeyChar = ChrW(8) Then
+            If Not e.KeyChar = ChrW(8) Then
                 If txtLength >= txtTextLength And Not MyBase.SelectedText = MyBase.Text Then
-                    String1.Handled = True
+                    e.Handled = True
                 Else
                     If MyBase.SelectionStart = txtLength Then
-                        If Not CType(String1.KeyChar, String) = sSeparatorChar Then
+                        If Not CType(e.KeyChar, String) = sSeparatorChar Then
 
                             ' And binds tighter than Or: the fifth character of the year, or the
                             ' third of the month, gets a separator first.
                             If structCaretInSegment.Index = 5 And structSegment.Index < 1 Or structCaretInSegment.Index = 3 And structSegment.Index = 1 Then
-                                If CType(String1.KeyChar, String) = sSeparatorChar Then
+                                If CType(e.KeyChar, String) = sSeparatorChar Then
                                 Else
                                     structSegment.Index += 1
                                     MyBase.AppendText(sSeparatorChar)
@@ -684,15 +684,15 @@ Public Class DateTimeTextBox
                             ToolTip_TextBox.SetToolTip(Me, "")
                             ' This fires on the second digit of the month or day, or on a first
                             ' digit above 1 there.
-                            If (structCaretInSegment.Index = 2 Or CType(String1.KeyChar.ToString, Integer) > 1) And (structSegment.Index = 1 Or structSegment.Index = 2) Then
-                                Dim txtDangle As String = IIf(dashPlace = -1, String1.KeyChar.ToString, (Text.Substring(dashPlace + 1)) + String1.KeyChar.ToString)
+                            If (structCaretInSegment.Index = 2 Or CType(e.KeyChar.ToString, Integer) > 1) And (structSegment.Index = 1 Or structSegment.Index = 2) Then
+                                Dim txtDangle As String = IIf(dashPlace = -1, e.KeyChar.ToString, (Text.Substring(dashPlace + 1)) + e.KeyChar.ToString)
                                 ' A single month or day digit is padded, so "2024/" followed by 5
                                 ' gives "2024/05/".
                                 If (structCaretInSegment.Index = 1 Or structCaretInSegment.Index = 5) And structSegment.Index < 2 Then
                                     MyBase.AppendText("0")
-                                    MyBase.AppendText(String1.KeyChar.ToString)
+                                    MyBase.AppendText(e.KeyChar.ToString)
                                 ElseIf structCaretInSegment.Index < 3 Then
-                                    MyBase.AppendText(String1.KeyChar.ToString)
+                                    MyBase.AppendText(e.KeyChar.ToString)
                                 End If
                                 If dashPlace < 0 Or dashPlace = 4 Then
                                     ' A month above 12 is split so its second digit begins the
@@ -715,7 +715,7 @@ Public Class DateTimeTextBox
                                         MyBase.AppendText((sSeparatorChar))
                                         structSegment.Index += 1
                                     End If
-                                    String1.Handled = True
+                                    e.Handled = True
                                 ElseIf structSegment.Index = 2 Then
                                     ' A first day digit above 3 is padded, so "2024/02/" followed
                                     ' by 5 gives "2024/02/05".
@@ -732,56 +732,56 @@ Public Class DateTimeTextBox
                                     ElseIf structCaretInSegment.Index = 2 Then
                                         structSegment.Index += 1
                                     End If
-                                    String1.Handled = True
+                                    e.Handled = True
                                 Else
                                     MyBase.AppendText((sSeparatorChar))
                                     structSegment.Index += 1
-                                    String1.Handled = True
+                                    e.Handled = True
                                 End If
                             Else
-                                If structCaretInSegment.Index = 1 And CType(String1.KeyChar.ToString, Integer) > 1 And (structSegment.Index = 1 Or structSegment.Index = 2) Then
+                                If structCaretInSegment.Index = 1 And CType(e.KeyChar.ToString, Integer) > 1 And (structSegment.Index = 1 Or structSegment.Index = 2) Then
                                     If structCaretInSegment.Index = 1 Then
                                         MyBase.AppendText("0")
                                     End If
-                                    MyBase.AppendText(String1.KeyChar.ToString)
+                                    MyBase.AppendText(e.KeyChar.ToString)
                                     If structSegment.Index < 2 Then
                                         MyBase.AppendText((sSeparatorChar))
                                         structSegment.Index += 1
                                     End If
-                                    String1.Handled = True
+                                    e.Handled = True
                                 ElseIf structCaretInSegment.Index > 2 And (structSegment.Index = 3) Then
-                                    String1.Handled = True
+                                    e.Handled = True
                                 ElseIf structCaretInSegment.Index = 1 And (structSegment.Index = 3) Then
-                                    If CType(String1.KeyChar.ToString, Integer) > 3 Then
+                                    If CType(e.KeyChar.ToString, Integer) > 3 Then
                                         MyBase.AppendText("0")
-                                        MyBase.AppendText(String1.KeyChar.ToString)
-                                        String1.Handled = True
+                                        MyBase.AppendText(e.KeyChar.ToString)
+                                        e.Handled = True
                                     End If
                                 End If
                             End If
                         ElseIf structSegment.Index = 0 And structCaretInSegment.Index > 1 And structCaretInSegment.Index < 5 Then
-                            Dim String2 As TextSnapshot = setTextProp(IIf(dashPlace = -1, Me.Text.Substring(dashPlace + 1), Me.Text))
+                            Dim structText As TextSnapshot = setTextProp(IIf(dashPlace = -1, Me.Text.Substring(dashPlace + 1), Me.Text))
                             If structCaretInSegment.Index = 2 Then
-                                Me.Text = String2.Text.Insert(dashPlace + 1, "200")
+                                Me.Text = structText.Text.Insert(dashPlace + 1, "200")
                             ElseIf structCaretInSegment.Index = 3 Then
                                 ' The 29 pivot matches the one ValidMonthDay applies to two-digit
                                 ' years.
-                                Me.Text = String2.Text.Insert(dashPlace + 1, IIf(CType(String2.Text, Integer) > 29, "19", "20"))
+                                Me.Text = structText.Text.Insert(dashPlace + 1, IIf(CType(structText.Text, Integer) > 29, "19", "20"))
                             ElseIf structCaretInSegment.Index = 4 Then
-                                Me.Text = String2.Text.Insert(dashPlace + 1, IIf(CType(String2.Text, Integer) > 300, "1", "2"))
+                                Me.Text = structText.Text.Insert(dashPlace + 1, IIf(CType(structText.Text, Integer) > 300, "1", "2"))
                             End If
                             MyBase.AppendText((sSeparatorChar))
                             structSegment.Index += 1
-                            String1.Handled = True
+                            e.Handled = True
                         End If
                     End If
                     If MyBase.SelectionStart >= txtTextLength Then
-                        String1.Handled = True
+                        e.Handled = True
                     End If
                 End If
             End If
         Else
-            String1.Handled = True
+            e.Handled = True
             ToolTip_Message(IIf(ErrMessageNumericOnly = "", "Please enter numbers and '" + sSeparatorChar + "' only", ErrMessageNumericOnly))
         End If
 
@@ -789,7 +789,7 @@ Public Class DateTimeTextBox
     ''' <summary>
     ''' Handles one key for day-first and month-first dates.
     ''' </summary>
-    Private Sub DDMMYY_NumberOnly(ByVal String1 As KeyPressEventArgs)
+    Private Sub DDMMYY_NumberOnly(ByVal e As KeyPressEventArgs)
         Dim intCursor, intTheNumber As Integer
         Dim txtLength As Integer = MyBase.Text.Length
         Dim dashPlace As Integer = MyBase.Text.LastIndexOf(sSeparatorChar)
@@ -825,17 +825,17 @@ Public Class DateTimeTextBox
             txtLength = 0
         End If
 
-        If Char.IsDigit(String1.KeyChar) Or CType(String1.KeyChar, String) = sSeparatorChar Or String1.KeyChar = ChrW(8) Then
-            If Not String1.KeyChar = ChrW(8) Then
+        If Char.IsDigit(e.KeyChar) Or CType(e.KeyChar, String) = sSeparatorChar Or e.KeyChar = ChrW(8) Then
+            If Not e.KeyChar = ChrW(8) Then
                 If txtLength >= txtTextLength And Not MyBase.SelectedText = Text Then
-                    String1.Handled = True
+                    e.Handled = True
                 Else
                     If MyBase.SelectionStart = txtLength Then
-                        If Not CType(String1.KeyChar, String) = sSeparatorChar Then
+                        If Not CType(e.KeyChar, String) = sSeparatorChar Then
                             ' The third character of the first or second segment gets a separator
                             ' first.
                             If structCaretInSegment.Index = 3 And structSegment.Index < 2 Then
-                                If CType(String1.KeyChar, String) = sSeparatorChar Then
+                                If CType(e.KeyChar, String) = sSeparatorChar Then
                                 Else
                                     structSegment.Index += 1
                                     MyBase.AppendText(sSeparatorChar)
@@ -844,13 +844,13 @@ Public Class DateTimeTextBox
                             ToolTip_TextBox.SetToolTip(Me, "")
                             ' And binds tighter than Or. This covers the second digit of any
                             ' segment, or a first month digit above 1 on month-first stencils.
-                            If structCaretInSegment.Index = 2 Or CType(String1.KeyChar.ToString, Integer) > 1 And structSegment.Index = 0 And (eStencil = Stencils.MMDDYY Or eStencil = Stencils.MMDDYYYY) Then
-                                Dim txtDangle As String = IIf(dashPlace = -1, String1.KeyChar.ToString, Text.Substring(dashPlace + 1) + String1.KeyChar.ToString)
+                            If structCaretInSegment.Index = 2 Or CType(e.KeyChar.ToString, Integer) > 1 And structSegment.Index = 0 And (eStencil = Stencils.MMDDYY Or eStencil = Stencils.MMDDYYYY) Then
+                                Dim txtDangle As String = IIf(dashPlace = -1, e.KeyChar.ToString, Text.Substring(dashPlace + 1) + e.KeyChar.ToString)
                                 If structSegment.Index < 2 Then
                                     If structCaretInSegment.Index = 1 Then
                                         MyBase.AppendText("0")
                                     End If
-                                    MyBase.AppendText(String1.KeyChar.ToString)
+                                    MyBase.AppendText(e.KeyChar.ToString)
                                     ' First segment. On month-first stencils "2" gives "02/", "1"
                                     ' then 3 gives "01/3", and "1" then 5 gives "01/05/", since 5
                                     ' cannot start a day.
@@ -891,7 +891,7 @@ Public Class DateTimeTextBox
                                                 structSegment.Index += 1
                                             End If
                                         End If
-                                        String1.Handled = True
+                                        e.Handled = True
                                     ElseIf structSegment.Index = 1 Then
                                         If eStencil = Stencils.MMDDYY Or eStencil = Stencils.MMDDYYYY Then
                                             ' With no year, 29 February is judged against the
@@ -918,72 +918,72 @@ Public Class DateTimeTextBox
                                                 structSegment.Index += 1
                                             End If
                                         End If
-                                        String1.Handled = True
+                                        e.Handled = True
                                     End If
                                 End If
                             Else
                                 ' On month-first stencils a first day digit above 3 is padded and
                                 ' closed, so "02/" followed by 5 gives "02/05/".
-                                If structCaretInSegment.Index = 1 And CType(String1.KeyChar.ToString, Integer) > 3 And structSegment.Index < 2 And (eStencil = Stencils.MMDDYY Or eStencil = Stencils.MMDDYYYY) Then
+                                If structCaretInSegment.Index = 1 And CType(e.KeyChar.ToString, Integer) > 3 And structSegment.Index < 2 And (eStencil = Stencils.MMDDYY Or eStencil = Stencils.MMDDYYYY) Then
                                     If structCaretInSegment.Index = 1 Then
                                         MyBase.AppendText("0")
                                     End If
-                                    MyBase.AppendText(String1.KeyChar.ToString)
+                                    MyBase.AppendText(e.KeyChar.ToString)
                                     MyBase.AppendText((sSeparatorChar))
                                     structSegment.Index += 1
-                                    String1.Handled = True
-                                ElseIf structCaretInSegment.Index = 1 And CType(String1.KeyChar.ToString, Integer) > 3 And structSegment.Index < 1 And (eStencil = Stencils.DDMMYY Or eStencil = Stencils.DDMMYYYY) Then
+                                    e.Handled = True
+                                ElseIf structCaretInSegment.Index = 1 And CType(e.KeyChar.ToString, Integer) > 3 And structSegment.Index < 1 And (eStencil = Stencils.DDMMYY Or eStencil = Stencils.DDMMYYYY) Then
                                     If structCaretInSegment.Index = 1 Then
                                         MyBase.AppendText("0")
                                     End If
-                                    MyBase.AppendText(String1.KeyChar.ToString)
+                                    MyBase.AppendText(e.KeyChar.ToString)
                                     MyBase.AppendText((sSeparatorChar))
                                     structSegment.Index += 1
-                                    String1.Handled = True
-                                ElseIf structCaretInSegment.Index = 1 And CType(String1.KeyChar.ToString, Integer) > 1 And structSegment.Index = 1 And (eStencil = Stencils.DDMMYY Or eStencil = Stencils.DDMMYYYY) Then
+                                    e.Handled = True
+                                ElseIf structCaretInSegment.Index = 1 And CType(e.KeyChar.ToString, Integer) > 1 And structSegment.Index = 1 And (eStencil = Stencils.DDMMYY Or eStencil = Stencils.DDMMYYYY) Then
                                     If structCaretInSegment.Index = 1 Then
                                         MyBase.AppendText("0")
                                     End If
-                                    MyBase.AppendText(String1.KeyChar.ToString)
+                                    MyBase.AppendText(e.KeyChar.ToString)
                                     MyBase.AppendText((sSeparatorChar))
                                     structSegment.Index += 1
-                                    String1.Handled = True
+                                    e.Handled = True
                                 ElseIf eStencil = Stencils.DDMMYYYY Or eStencil = Stencils.MMDDYYYY Then
                                     ' A year starting above 2 only raises a hint; the digit is
                                     ' still accepted.
                                     Dim yearAdjust As Boolean = structCaretInSegment.Index = 1 And structSegment.Index = 2
-                                    If yearAdjust And CType(String1.KeyChar.ToString, Integer) > 2 Then
+                                    If yearAdjust And CType(e.KeyChar.ToString, Integer) > 2 Then
                                         ToolTip_Message(IIf(ErrMessageYearsStart = "", "Years start with 1 or 2", ErrMessageYearsStart))
                                     End If
                                     ' A four-digit year takes at most four digits; two-digit years
                                     ' take at most two below.
                                     If structCaretInSegment.Index > 4 Then
-                                        String1.Handled = True
+                                        e.Handled = True
                                     End If
                                 ElseIf eStencil = Stencils.DDMMYY Or eStencil = Stencils.MMDDYY Then
                                     If structCaretInSegment.Index > 2 Then
-                                        String1.Handled = True
+                                        e.Handled = True
                                     End If
                                 End If
                             End If
                         Else
                             ' A separator at the start of a segment pads with 0, as for times, so
                             ' "05/" gives "05/0/".
-                            Dim String2 As TextSnapshot = setTextProp(IIf(dashPlace = -1, Me.Text.Substring(dashPlace + 1), Me.Text))
+                            Dim structText As TextSnapshot = setTextProp(IIf(dashPlace = -1, Me.Text.Substring(dashPlace + 1), Me.Text))
                             If structCaretInSegment.Index = 1 Then
-                                Me.Text = String2.Text.Insert(dashPlace + 1, ("0"))
+                                Me.Text = structText.Text.Insert(dashPlace + 1, ("0"))
                                 MyBase.AppendText((sSeparatorChar))
                                 structSegment.Index += 1
-                                String1.Handled = True
+                                e.Handled = True
                             End If
                         End If
                     End If
                     If MyBase.SelectionStart >= txtTextLength Then
-                        String1.Handled = True
+                        e.Handled = True
                     End If
                 End If
             Else
-                String1.Handled = False
+                e.Handled = False
                 If txtLength - dashPlace = 1 Then
                     structSegment.Index -= 1
                     If dashPlace > -1 Then
@@ -1000,7 +1000,7 @@ Public Class DateTimeTextBox
                 End If
             End If
         Else
-            String1.Handled = True
+            e.Handled = True
             ToolTip_Message(IIf(ErrMessageNumericOnly = "", "Please enter numbers and '" + sSeparatorChar + "' only", ErrMessageNumericOnly))
         End If
     End Sub
