@@ -403,9 +403,9 @@ Public Class DateTimeTextBox
     ''' Callers here read back only Text.
     ''' </summary>
     Private Function setTextProp(ByVal sText As String) As TextSnapshot
-        Dim structTextBox As TextSnapshot
-        structTextBox = New TextSnapshot(sText)
-        With structTextBox
+        Dim structSnapshot As TextSnapshot
+        structSnapshot = New TextSnapshot(sText)
+        With structSnapshot
             .Text = sText
             .Background = MyBase.BackColor
             .Foreground = MyBase.ForeColor
@@ -414,7 +414,7 @@ Public Class DateTimeTextBox
             .Height = Me.Height
             .Active = True
         End With
-        setTextProp = structTextBox
+        setTextProp = structSnapshot
     End Function
 
 
@@ -423,7 +423,7 @@ Public Class DateTimeTextBox
     ''' itself, so text appended here takes its place.
     ''' </summary>
     Private Sub HHMMSS_NumberOnly(ByVal e As KeyPressEventArgs)
-        Dim intCursor, intTheNumber As Integer
+        Dim intCursor, intSeparatorPos As Integer
         Dim txtLength As Integer = MyBase.Text.Length
         Dim dashPlace As Integer = MyBase.Text.Substring(0, MyBase.SelectionStart).LastIndexOf(sSeparatorChar)
 
@@ -440,16 +440,16 @@ Public Class DateTimeTextBox
         structSegment.DelimiterIndex = dashPlace
         structSegment.Active = True
 
-        Dim iTemp As String = Mid(MyBase.Text, 1, MyBase.SelectionStart)
+        Dim sBeforeCaret As String = Mid(MyBase.Text, 1, MyBase.SelectionStart)
         intCursor = 1
-        intTheNumber = 0
+        intSeparatorPos = 0
         ' Counts the separators before the caret, so structSegment.Index is the zero-based
         ' segment being typed: 0 hours, 1 minutes, 2 seconds.
         Do
-            intTheNumber = InStr(Mid(iTemp, intCursor), sSeparatorChar)
-            If intTheNumber > 0 Then
+            intSeparatorPos = InStr(Mid(sBeforeCaret, intCursor), sSeparatorChar)
+            If intSeparatorPos > 0 Then
                 structSegment.Index += 1
-                intCursor += intTheNumber
+                intCursor += intSeparatorPos
             Else
                 Exit Do
             End If
@@ -505,26 +505,26 @@ Public Class DateTimeTextBox
                                     ' cannot start one, is split so its second digit begins the
                                     ' minutes. On 12-hour stencils "13" becomes "01:3".
                                     If (CType(Me.Text, Integer) > IIf(eStencil = Stencils.HHMMSS24 Or eStencil = Stencils.HHMM24, 24, 12) Or CType(MyBase.Text.Substring(0, 1), Integer) > IIf(eStencil = Stencils.HHMMSS24 Or eStencil = Stencils.HHMM24, 2, 1)) And Me.Text.Length < 3 Then
-                                        Dim mask1String As TextSnapshot = setTextProp(Me.Text.Insert(0, "0"))
-                                        Dim intStopSeconds As Boolean
+                                        Dim structPadded As TextSnapshot = setTextProp(Me.Text.Insert(0, "0"))
+                                        Dim bSecondDigitHigh As Boolean
                                         Try
-                                            intStopSeconds = CType(MyBase.Text.Substring(1, 1), Integer) > 5
+                                            bSecondDigitHigh = CType(MyBase.Text.Substring(1, 1), Integer) > 5
                                         Catch ex As Exception
-                                            intStopSeconds = False
+                                            bSecondDigitHigh = False
                                         End Try
                                         ' When the number is also above 15 (12-hour) or 25
                                         ' (24-hour) and its second digit is above 5, that digit
                                         ' cannot start minutes either, so it gets a zero. 12-hour
                                         ' "17" becomes "01:07" and 24-hour "27" becomes "02:07";
                                         ' seconds stencils then get a trailing separator.
-                                        If CType(Me.Text, Integer) > IIf(eStencil = Stencils.HHMMSS24 Or eStencil = Stencils.HHMM24, 25, 15) And intStopSeconds Then
-                                            Me.Text = mask1String.Text.Insert(2, sSeparatorChar + "0")
+                                        If CType(Me.Text, Integer) > IIf(eStencil = Stencils.HHMMSS24 Or eStencil = Stencils.HHMM24, 25, 15) And bSecondDigitHigh Then
+                                            Me.Text = structPadded.Text.Insert(2, sSeparatorChar + "0")
                                             structSegment.Index += 1
                                             If eStencil = Stencils.HHMMSS24 Or eStencil = Stencils.HHMMSS12 Then
                                                 MyBase.AppendText(sSeparatorChar)
                                             End If
                                         Else
-                                            Me.Text = mask1String.Text.Insert(2, sSeparatorChar)
+                                            Me.Text = structPadded.Text.Insert(2, sSeparatorChar)
                                             MyBase.AppendText("")
                                         End If
                                         structSegment.Index += 1
@@ -539,11 +539,11 @@ Public Class DateTimeTextBox
                                     ' just get the next separator, so "12:3" followed by 4 gives
                                     ' "12:34:".
                                     If CType(txtDangle, Integer) > 59 Then
-                                        Dim mask1String As TextSnapshot = setTextProp((Me.Text).Insert(3, "0"))
+                                        Dim structPadded As TextSnapshot = setTextProp((Me.Text).Insert(3, "0"))
                                         If eStencil = Stencils.HHMMSS24 Or eStencil = Stencils.HHMMSS12 Then
-                                            Me.Text = mask1String.Text.Insert(5, (sSeparatorChar))
+                                            Me.Text = structPadded.Text.Insert(5, (sSeparatorChar))
                                         ElseIf eStencil = Stencils.HHMM24 Or eStencil = Stencils.HHMM12 Then
-                                            Me.Text = mask1String.Text.Insert(5, "")
+                                            Me.Text = structPadded.Text.Insert(5, "")
 
                                         End If
                                         MyBase.AppendText("")
@@ -627,7 +627,7 @@ Public Class DateTimeTextBox
     ''' Handles one key for YYYYMMDD; the segments are year, month and day.
     ''' </summary>
     Private Sub YYYYMMDD_NumberOnly(ByVal e As KeyPressEventArgs)
-        Dim intCursor, intTheNumber As Integer
+        Dim intCursor, intSeparatorPos As Integer
         Dim txtLength As Integer = MyBase.Text.Length
         ' Unlike the time handler, this takes the last separator in the whole text, not only the
         ' part before the caret.
@@ -643,14 +643,14 @@ Public Class DateTimeTextBox
         structSegment.DelimiterIndex = dashPlace
         structSegment.Active = True
 
-        Dim iTemp As String = Mid(MyBase.Text, 1, MyBase.SelectionStart)
+        Dim sBeforeCaret As String = Mid(MyBase.Text, 1, MyBase.SelectionStart)
         intCursor = 1
-        intTheNumber = 0
+        intSeparatorPos = 0
         Do
-            intTheNumber = InStr(Mid(iTemp, intCursor), sSeparatorChar)
-            If intTheNumber > 0 Then
+            intSeparatorPos = InStr(Mid(sBeforeCaret, intCursor), sSeparatorChar)
+            If intSeparatorPos > 0 Then
                 structSegment.Index += 1
-                intCursor += intTheNumber
+                intCursor += intSeparatorPos
             Else
                 Exit Do
             End If
@@ -700,13 +700,13 @@ Public Class DateTimeTextBox
                                     ' digit above 3 cannot start a day and is padded too, so 5
                                     ' gives "2024/01/05".
                                     If CType(txtDangle, Integer) > 12 Then
-                                        Dim mask1String As TextSnapshot = setTextProp(Me.Text.Insert(5, "0"))
+                                        Dim structPadded As TextSnapshot = setTextProp(Me.Text.Insert(5, "0"))
                                         If CType(txtDangle.Substring(1, 1), Integer) > 3 Then
-                                            Me.Text = mask1String.Text.Insert(7, (sSeparatorChar) + "0")
+                                            Me.Text = structPadded.Text.Insert(7, (sSeparatorChar) + "0")
                                             structSegment.Index += 1
                                             MyBase.AppendText("")
                                         Else
-                                            Me.Text = mask1String.Text.Insert(7, (sSeparatorChar))
+                                            Me.Text = structPadded.Text.Insert(7, (sSeparatorChar))
                                             structSegment.Index += 1
                                             MyBase.AppendText("")
                                         End If
@@ -720,8 +720,8 @@ Public Class DateTimeTextBox
                                     ' A first day digit above 3 is padded, so "2024/02/" followed
                                     ' by 5 gives "2024/02/05".
                                     If CType(Mid(txtDangle, 1, 1), Integer) > 3 Then
-                                        Dim mask1String As TextSnapshot = setTextProp(Me.Text.Insert(8, "0"))
-                                        Me.Text = mask1String.Text.Insert(8, "")
+                                        Dim structPadded As TextSnapshot = setTextProp(Me.Text.Insert(8, "0"))
+                                        Me.Text = structPadded.Text.Insert(8, "")
                                         structSegment.Index += 1
                                     End If
                                     ' No year is passed, so 29 February is judged against the
@@ -790,10 +790,10 @@ Public Class DateTimeTextBox
     ''' Handles one key for day-first and month-first dates.
     ''' </summary>
     Private Sub DDMMYY_NumberOnly(ByVal e As KeyPressEventArgs)
-        Dim intCursor, intTheNumber As Integer
+        Dim intCursor, intSeparatorPos As Integer
         Dim txtLength As Integer = MyBase.Text.Length
         Dim dashPlace As Integer = MyBase.Text.LastIndexOf(sSeparatorChar)
-        Dim iTemp As String
+        Dim sBeforeCaret As String
         structCaretInSegment.Index = MyBase.SelectionStart - Mid(MyBase.Text, 1, MyBase.SelectionStart).LastIndexOf(sSeparatorChar)
 
         structSegment.Index = 0
@@ -804,14 +804,14 @@ Public Class DateTimeTextBox
         structSegment.DelimiterIndex = dashPlace
         structSegment.Active = True
 
-        iTemp = Mid(MyBase.Text, 1, MyBase.SelectionStart)
+        sBeforeCaret = Mid(MyBase.Text, 1, MyBase.SelectionStart)
         intCursor = 1
-        intTheNumber = 0
+        intSeparatorPos = 0
         Do
-            intTheNumber = InStr(Mid(iTemp, intCursor), sSeparatorChar)
-            If intTheNumber > 0 Then
+            intSeparatorPos = InStr(Mid(sBeforeCaret, intCursor), sSeparatorChar)
+            If intSeparatorPos > 0 Then
                 structSegment.Index += 1
-                intCursor += intTheNumber
+                intCursor += intSeparatorPos
             Else
                 Exit Do
             End If
@@ -857,7 +857,7 @@ Public Class DateTimeTextBox
                                     If dashPlace < 0 And MyBase.Text.Length < 3 Then
                                         If eStencil = Stencils.MMDDYY Or eStencil = Stencils.MMDDYYYY Then
                                             If CType(Text, Integer) > 12 Or CType(Text.Substring(0, 1), Integer) > 1 Then
-                                                Dim mask1String As TextSnapshot = setTextProp(MyBase.Text.Insert(0, "0"))
+                                                Dim structPadded As TextSnapshot = setTextProp(MyBase.Text.Insert(0, "0"))
                                                 Dim checkMonthsHigh As Boolean
                                                 Try
                                                     checkMonthsHigh = CType(Text.Substring(1, 1), Integer) > 3
@@ -866,11 +866,11 @@ Public Class DateTimeTextBox
                                                 End Try
 
                                                 If CType(Me.Text, Integer) > 13 And checkMonthsHigh Then
-                                                    Me.Text = mask1String.Text.Insert(2, (sSeparatorChar) + "0")
+                                                    Me.Text = structPadded.Text.Insert(2, (sSeparatorChar) + "0")
                                                     structSegment.Index += 1
                                                     MyBase.AppendText((sSeparatorChar))
                                                 Else
-                                                    Me.Text = mask1String.Text.Insert(2, (sSeparatorChar))
+                                                    Me.Text = structPadded.Text.Insert(2, (sSeparatorChar))
                                                     MyBase.AppendText("")
                                                 End If
                                                 structSegment.Index += 1
@@ -882,8 +882,8 @@ Public Class DateTimeTextBox
                                             ' On day-first stencils a day above 31 is split, so
                                             ' "3" then 5 gives "03/5".
                                             If CType(Text, Integer) > 31 Or CType(Text.Substring(0, 1), Integer) > 3 Then
-                                                Dim mask1String As TextSnapshot = setTextProp(MyBase.Text.Insert(0, "0"))
-                                                Me.Text = mask1String.Text.Insert(2, (sSeparatorChar))
+                                                Dim structPadded As TextSnapshot = setTextProp(MyBase.Text.Insert(0, "0"))
+                                                Me.Text = structPadded.Text.Insert(2, (sSeparatorChar))
                                                 MyBase.AppendText("")
                                                 structSegment.Index += 1
                                             Else
@@ -907,8 +907,8 @@ Public Class DateTimeTextBox
                                             ' A month above 12 is split, so "05/1" followed by 3
                                             ' gives "05/01/3".
                                             If CType(txtDangle, Integer) > 12 Then
-                                                Dim mask1String As TextSnapshot = setTextProp(MyBase.Text.Insert(3, "0"))
-                                                Me.Text = mask1String.Text.Insert(5, (sSeparatorChar))
+                                                Dim structPadded As TextSnapshot = setTextProp(MyBase.Text.Insert(3, "0"))
+                                                Me.Text = structPadded.Text.Insert(5, (sSeparatorChar))
                                                 MyBase.AppendText("")
                                                 structSegment.Index += 1
                                             ElseIf Not ValidMonthDay(CType(txtDangle, Integer), CType(MyBase.Text.Substring(0, dashPlace), Integer)) Then
