@@ -465,8 +465,8 @@ Public Class DateTimeTextBox
             txtLength = 0
         End If
 
-        If Char.IsDigit(e.KeyChar) Or CType(e.KeyChar, String) = sSeparatorChar Or e.KeyChar = ChrW(8) Then
-            If Not e.KeyChar = ChrW(8) Then
+        If Char.IsDigit(e.KeyChar) Or CType(e.KeyChar, String) = sSeparatorChar Or e.KeyChar = ControlChars.Back Then
+            If Not e.KeyChar = ControlChars.Back Then
                 If Not CType(e.KeyChar, String) = sSeparatorChar Then
                     If txtLength >= txtTextLength And Not MyBase.SelectedText = MyBase.Text Then
 
@@ -664,8 +664,8 @@ Public Class DateTimeTextBox
             txtLength = 0
         End If
 
-        If Char.IsDigit(e.KeyChar) Or CType(e.KeyChar, String) = sSeparatorChar Or e.KeyChar = ChrW(8) Then
-            If Not e.KeyChar = ChrW(8) Then
+        If Char.IsDigit(e.KeyChar) Or CType(e.KeyChar, String) = sSeparatorChar Or e.KeyChar = ControlChars.Back Then
+            If Not e.KeyChar = ControlChars.Back Then
                 If txtLength >= txtTextLength And Not MyBase.SelectedText = MyBase.Text Then
                     e.Handled = True
                 Else
@@ -825,8 +825,8 @@ Public Class DateTimeTextBox
             txtLength = 0
         End If
 
-        If Char.IsDigit(e.KeyChar) Or CType(e.KeyChar, String) = sSeparatorChar Or e.KeyChar = ChrW(8) Then
-            If Not e.KeyChar = ChrW(8) Then
+        If Char.IsDigit(e.KeyChar) Or CType(e.KeyChar, String) = sSeparatorChar Or e.KeyChar = ControlChars.Back Then
+            If Not e.KeyChar = ControlChars.Back Then
                 If txtLength >= txtTextLength And Not MyBase.SelectedText = Text Then
                     e.Handled = True
                 Else
