@@ -78,7 +78,6 @@ Public Class DateTimeBox
                 pendingKey = ""
             End If
         Catch ex As System.Exception
-            Dim caught As System.Exception = ex
             pendingKey = ""
         End Try
 Done:
