@@ -29,7 +29,7 @@ Partial Public Class NumericBox
                 ' values.
                 Select Case m.WParam.ToInt32()
                     Case System.Windows.Forms.Keys.Enter
-                        Finalize(Me, System.EventArgs.Empty)
+                        MoveGridCell(Me, System.EventArgs.Empty)
                         dg = CType(Parent, System.Windows.Forms.DataGrid)
                         dc = dg.CurrentCell
                         ' ColumnNumber is zero-based. With 5 visible columns, column 4 is the
@@ -41,7 +41,7 @@ Partial Public Class NumericBox
                         End If
 
                     Case System.Windows.Forms.Keys.Escape
-                        Finalize(Me, System.EventArgs.Empty)
+                        MoveGridCell(Me, System.EventArgs.Empty)
                         sNavigate = IGNORE
 
                     Case System.Windows.Forms.Keys.PageUp
@@ -49,12 +49,12 @@ Partial Public Class NumericBox
                         ' Page Up records a move only when the current row is not the first
                         ' one.
                         If dg.CurrentRowIndex > 0 Then
-                            Finalize(Me, System.EventArgs.Empty)
+                            MoveGridCell(Me, System.EventArgs.Empty)
                             sNavigate = PGUP
                         End If
 
                     Case System.Windows.Forms.Keys.PageDown
-                        Finalize(Me, System.EventArgs.Empty)
+                        MoveGridCell(Me, System.EventArgs.Empty)
                         sNavigate = PGDN
 
                     Case System.Windows.Forms.Keys.End
@@ -68,7 +68,7 @@ Partial Public Class NumericBox
                             ' End leaves the cell only when the caret is already at the end
                             ' and the cell is not in the last visible column.
                             If dc.ColumnNumber + 1 <> dg.VisibleColumnCount And isOnEnd Then
-                                Finalize(Me, System.EventArgs.Empty)
+                                MoveGridCell(Me, System.EventArgs.Empty)
                                 sNavigate = [END]
                             End If
                         Else
@@ -81,7 +81,7 @@ Partial Public Class NumericBox
                             dc = dg.CurrentCell
                             Dim isOnStart As Boolean = Editor.SelectionStart = 0
                             If dc.ColumnNumber > 0 And isOnStart Then
-                                Finalize(Me, System.EventArgs.Empty)
+                                MoveGridCell(Me, System.EventArgs.Empty)
                                 sNavigate = HOME
                             End If
                         Else
@@ -94,7 +94,7 @@ Partial Public Class NumericBox
                             dg = CType(Parent, System.Windows.Forms.DataGrid)
                             dc = dg.CurrentCell
                             If dc.ColumnNumber > 0 And isOnStart Then
-                                Finalize(Me, System.EventArgs.Empty)
+                                MoveGridCell(Me, System.EventArgs.Empty)
                                 sNavigate = NAV_LEFT
                             End If
                             ' Any Left press while armed disarms the flag, whether or not a
@@ -107,7 +107,7 @@ Partial Public Class NumericBox
                     Case System.Windows.Forms.Keys.Up
                         dg = CType(Parent, System.Windows.Forms.DataGrid)
                         If dg.CurrentRowIndex > 0 Then
-                            Finalize(Me, System.EventArgs.Empty)
+                            MoveGridCell(Me, System.EventArgs.Empty)
                             sNavigate = UP
                         End If
 
@@ -117,7 +117,7 @@ Partial Public Class NumericBox
                         Dim isOnEnd As Boolean = Editor.SelectionStart + Editor.SelectionLength >= Editor.TextLength
                         If lastCursorIsOnStart Then
                             If isOnEnd Then
-                                Finalize(Me, System.EventArgs.Empty)
+                                MoveGridCell(Me, System.EventArgs.Empty)
                                 sNavigate = NAV_RIGHT
                             End If
                             lastCursorIsOnStart = False
@@ -126,7 +126,7 @@ Partial Public Class NumericBox
                         End If
 
                     Case System.Windows.Forms.Keys.Down
-                        Finalize(Me, System.EventArgs.Empty)
+                        MoveGridCell(Me, System.EventArgs.Empty)
                         sNavigate = DOWN
 
                 End Select
@@ -140,7 +140,7 @@ Partial Public Class NumericBox
         Return False
     End Function
 
-    Private Overloads Sub Finalize(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub MoveGridCell(ByVal sender As Object, ByVal e As System.EventArgs)
         ' Does nothing unless a move is pending.
         If sNavigate <> IGNORE Then
             Try
