@@ -11,7 +11,7 @@ Partial Public Class NumericBox
     Private Const [END] As String = "END"
 
     Private sNavigate As String = IGNORE
-    Private lastCursorIsOnStart As Boolean
+    Private lastCursorAtEdge As Boolean
 
     Public Sub New()
         InitializeComponent()
@@ -60,9 +60,9 @@ Partial Public Class NumericBox
                     Case System.Windows.Forms.Keys.End
                         Dim isOnEnd As Boolean = Editor.SelectionStart >= Editor.TextLength
                         ' Home, End, Left and Right use a two-press rule. The first press at
-                        ' the edge only arms lastCursorIsOnStart, and a later press at the
+                        ' the edge only arms lastCursorAtEdge, and a later press at the
                         ' edge records the move.
-                        If lastCursorIsOnStart Then
+                        If lastCursorAtEdge Then
                             dg = CType(Parent, System.Windows.Forms.DataGrid)
                             dc = dg.CurrentCell
                             ' End leaves the cell only when the caret is already at the end
@@ -72,11 +72,11 @@ Partial Public Class NumericBox
                                 sNavigate = [END]
                             End If
                         Else
-                            If isOnEnd Then lastCursorIsOnStart = True
+                            If isOnEnd Then lastCursorAtEdge = True
                         End If
 
                     Case System.Windows.Forms.Keys.Home
-                        If lastCursorIsOnStart Then
+                        If lastCursorAtEdge Then
                             dg = CType(Parent, System.Windows.Forms.DataGrid)
                             dc = dg.CurrentCell
                             Dim isOnStart As Boolean = Editor.SelectionStart = 0
@@ -85,12 +85,12 @@ Partial Public Class NumericBox
                                 sNavigate = HOME
                             End If
                         Else
-                            If Editor.SelectionStart = 0 Then lastCursorIsOnStart = True
+                            If Editor.SelectionStart = 0 Then lastCursorAtEdge = True
                         End If
 
                     Case System.Windows.Forms.Keys.Left
                         Dim isOnStart As Boolean = Editor.SelectionStart = 0
-                        If lastCursorIsOnStart Then
+                        If lastCursorAtEdge Then
                             dg = CType(Parent, System.Windows.Forms.DataGrid)
                             dc = dg.CurrentCell
                             If dc.ColumnNumber > 0 And isOnStart Then
@@ -99,9 +99,9 @@ Partial Public Class NumericBox
                             End If
                             ' Any Left press while armed disarms the flag, whether or not a
                             ' move was recorded.
-                            lastCursorIsOnStart = False
+                            lastCursorAtEdge = False
                         Else
-                            If isOnStart Then lastCursorIsOnStart = True
+                            If isOnStart Then lastCursorAtEdge = True
                         End If
 
                     Case System.Windows.Forms.Keys.Up
@@ -115,14 +115,14 @@ Partial Public Class NumericBox
                         ' The selection length counts here, so fully selected text is treated
                         ' as being at the end.
                         Dim isOnEnd As Boolean = Editor.SelectionStart + Editor.SelectionLength >= Editor.TextLength
-                        If lastCursorIsOnStart Then
+                        If lastCursorAtEdge Then
                             If isOnEnd Then
                                 MoveGridCell(Me, System.EventArgs.Empty)
                                 sNavigate = NAV_RIGHT
                             End If
-                            lastCursorIsOnStart = False
+                            lastCursorAtEdge = False
                         Else
-                            If isOnEnd Then lastCursorIsOnStart = True
+                            If isOnEnd Then lastCursorAtEdge = True
                         End If
 
                     Case System.Windows.Forms.Keys.Down
