@@ -177,7 +177,7 @@ Partial Public Class NumericBox
                 ' The other directions set the target cell directly and then redraw the grid.
                 dg.CurrentCell = New System.Windows.Forms.DataGridCell(iRow, iCol)
                 dg.Refresh()
-                sNavigate = ""
+                sNavigate = IGNORE
             Catch ex As System.Exception
             End Try
         End If
