@@ -109,7 +109,7 @@ Partial Public Class NumericTextBox
         End Sub
     End Structure
 
-    Private _Text As String
+    Private _TextBeforeKey As String
     Private _PrevText As String
 
     Private normalStyle As ErrorStyle
@@ -192,7 +192,7 @@ Partial Public Class NumericTextBox
     ''' Keeps the text before each key, which a key that breaks the maximum puts back.
     ''' </summary>
     Protected Overrides Sub OnKeyDown(ByVal e As System.Windows.Forms.KeyEventArgs)
-        _Text = Text
+        _TextBeforeKey = Text
         MyBase.OnKeyDown(e)
     End Sub
 
@@ -217,7 +217,7 @@ Partial Public Class NumericTextBox
                 ' Unlike the min check, a key that exceeds the max is refused: the text before it
                 ' is put back and typing goes on at its end.
                 If d1 > MaxValue Then
-                    Text = _Text
+                    Text = _TextBeforeKey
                     SelectionStart = Text.Length
                     showError(CStr(IIf(ErrMessageMaxValue = "", "Max value is " & CStr(MaxValue), ErrMessageMaxValue)))
                 End If
