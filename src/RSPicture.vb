@@ -7,7 +7,6 @@ Public Class RSPicture
     ''' Stores the key message's WParam, the key code, in PreProcessKey.
     ''' </summary>
     Protected Overrides Function ProcessKeyMessage(ByRef m As System.Windows.Forms.Message) As Boolean
-        Dim WPARAM As IntPtr = m.WParam
-        PreProcessKey = WPARAM.ToInt32()
+        PreProcessKey = m.WParam.ToInt32()
     End Function
 End Class
