@@ -31,8 +31,8 @@ Public Class RSRichTextBox
     Private Structure FormatRange
         Dim Hdc As IntPtr
         Dim HdcTarget As IntPtr
-        Dim PageRect As PrintRect
         Dim RenderRect As PrintRect
+        Dim PageRect As PrintRect
         Dim Range As TextRange
     End Structure
 
@@ -75,8 +75,8 @@ Public Class RSRichTextBox
         fmtRange.Range.LastChar = charTo
         fmtRange.HdcTarget = printerDc        'Use the same DC for measuring and rendering
         fmtRange.Hdc = printerDc              'Point at printer hDC
-        fmtRange.PageRect = rectToPrint       'Indicate the area on page to print
-        fmtRange.RenderRect = rectPage        'Indicate size of page
+        fmtRange.RenderRect = rectToPrint     'Indicate the area on page to print
+        fmtRange.PageRect = rectPage          'Indicate size of page
 
         Dim res As IntPtr = IntPtr.Zero
 
