@@ -117,7 +117,7 @@ Public Class RSRichTextBox
             Select Case True
                 ' Check whether both MatchCase AND the
                 ' WholeWords are set
-                Case CBool(MatchCase And WholeWords)
+                Case MatchCase And WholeWords
                     FindOptions = RichTextBoxFinds.MatchCase Or _
                         RichTextBoxFinds.WholeWord
                     ' Check whether the MatchCase flag is set
