@@ -41,7 +41,7 @@ Public Class RSRichTextBox
     ''' Margin and page bounds come in hundredths of an inch, while EM_FORMATRANGE wants twips, 1440
     ''' per inch, so one inch is 100 * 14.4 = 1440.
     ''' </summary>
-    Const AnInch As Double = 14.4
+    Const TwipsPerHundredthInch As Double = 14.4
     Private Const WM_USER As Integer = &H400
     Private Const EM_FORMATRANGE As Integer = WM_USER + 57
 
@@ -55,17 +55,17 @@ Public Class RSRichTextBox
 
         'Calculate the area to render and print
         Dim rectToPrint As PrintRect
-        rectToPrint.Top = e.MarginBounds.Top * AnInch
-        rectToPrint.Bottom = e.MarginBounds.Bottom * AnInch
-        rectToPrint.Left = e.MarginBounds.Left * AnInch
-        rectToPrint.Right = e.MarginBounds.Right * AnInch
+        rectToPrint.Top = e.MarginBounds.Top * TwipsPerHundredthInch
+        rectToPrint.Bottom = e.MarginBounds.Bottom * TwipsPerHundredthInch
+        rectToPrint.Left = e.MarginBounds.Left * TwipsPerHundredthInch
+        rectToPrint.Right = e.MarginBounds.Right * TwipsPerHundredthInch
 
         'Calculate the size of the page
         Dim rectPage As PrintRect
-        rectPage.Top = e.PageBounds.Top * AnInch
-        rectPage.Bottom = e.PageBounds.Bottom * AnInch
-        rectPage.Left = e.PageBounds.Left * AnInch
-        rectPage.Right = e.PageBounds.Right * AnInch
+        rectPage.Top = e.PageBounds.Top * TwipsPerHundredthInch
+        rectPage.Bottom = e.PageBounds.Bottom * TwipsPerHundredthInch
+        rectPage.Left = e.PageBounds.Left * TwipsPerHundredthInch
+        rectPage.Right = e.PageBounds.Right * TwipsPerHundredthInch
 
         ' The device context must be released before e.Graphics is used again.
         Dim printerDc As IntPtr = e.Graphics.GetHdc
