@@ -17,7 +17,7 @@ Partial Public Class DataGridLabelColumn
     ''' The state of the label when the edit began
     ''' </summary>
     ''' <remarks></remarks>
-    Private NL As TextState
+    Private EditStartState As TextState
 
     Private _prev As String
     ''' <summary>

@@ -76,21 +76,21 @@ Partial Public Class DataGridLabelColumn
     ''' <param name="userName">The name of the current user.</param>
     ''' <returns>The layout settings of the label.</returns>
     ''' <remarks></remarks>
-    Private Function GetLabel(ByVal userName As String) As LayoutInfo
+    Private Function GetLayoutInfo(ByVal userName As String) As LayoutInfo
         'Firstly
-        Dim htatr As New LayoutInfo
-        htatr.Extent = CInt((Date.DaysInMonth(Year(Now), Month(Now)) + _factor) * _factor)
+        Dim info As New LayoutInfo
+        info.Extent = CInt((Date.DaysInMonth(Year(Now), Month(Now)) + _factor) * _factor)
         Environment.GetFolderPath(Environment.SpecialFolder.Recent)
         ' Empty colours are copied as they are, so Paint and PaintText can detect them and use the
         ' table style's colours instead.
-        htatr.Background = _BackColor
-        htatr.Foreground = _ForeColor
-        htatr.IsVisible = True
+        info.Background = _BackColor
+        info.Foreground = _ForeColor
+        info.IsVisible = True
         ' Spacing carries the vertical padding and Margin the horizontal padding.
-        htatr.Spacing = PaddingY
-        htatr.Margin = PaddingX
-        htatr.IsActive = True
-        Return htatr
+        info.Spacing = PaddingY
+        info.Margin = PaddingX
+        info.IsActive = True
+        Return info
     End Function
 
 
@@ -126,7 +126,7 @@ Partial Public Class DataGridLabelColumn
 
 
             ' This snapshot is what RollbackLabelValue puts back when the edit is aborted.
-            NL.Text = .Text
+            EditStartState.Text = .Text
 
             If CellIsVisible Then 'rather than setting the textbox location, set the custom labels location
                 ' Insets the label inside the cell. For a cell at (10, 20) sized 100 x 18, with
@@ -179,7 +179,7 @@ Partial Public Class DataGridLabelColumn
     ''' <remarks></remarks>
     Protected Overrides Function GetMinimumHeight() As Integer
         'Padd the top and bottom
-        Return CType(Label, Control).Height + PaddingY
+        Return Label.Height + PaddingY
     End Function
 
 
@@ -249,7 +249,7 @@ Partial Public Class DataGridLabelColumn
 
         ' The label must be a child of a DataGrid for this cast to work; SetDataGridInColumn puts
         ' it there.
-        Dim G2 As DataGrid = CType(Label.Parent, DataGrid)
+        Dim parentGrid As DataGrid = CType(Label.Parent, DataGrid)
 
         Dim Alternate As Boolean = False
         Try
@@ -261,21 +261,21 @@ Partial Public Class DataGridLabelColumn
 
         'BackBrush Color, Selected When
         Dim backBrush As Brush = New SolidBrush( _
-        CType(IIf((Source.Position = RowNum) And G2.IsSelected(RowNum), _
+        CType(IIf((Source.Position = RowNum) And parentGrid.IsSelected(RowNum), _
                  DataGridTableStyle.SelectionBackColor, _
-                 IIf(GetLabel(SystemInformation.UserName).Background.Equals(Color.Empty), _
+                 IIf(GetLayoutInfo(SystemInformation.UserName).Background.Equals(Color.Empty), _
                      IIf(Alternate, _
                          DataGridTableStyle.AlternatingBackColor, _
                          DataGridTableStyle.BackColor), _
-                     GetLabel(SystemInformation.UserName).Background)), Color))
+                     GetLayoutInfo(SystemInformation.UserName).Background)), Color))
 
         'ForeColor Brush
         Dim ForeBrush As Brush = New SolidBrush(CType( _
-            IIf((Source.Position = RowNum) And G2.IsSelected(RowNum), _
+            IIf((Source.Position = RowNum) And parentGrid.IsSelected(RowNum), _
                  DataGridTableStyle.SelectionForeColor, _
-                 IIf(GetLabel(SystemInformation.UserName).Foreground.Equals(Color.Empty), _
+                 IIf(GetLayoutInfo(SystemInformation.UserName).Foreground.Equals(Color.Empty), _
                      DataGridTableStyle.ForeColor, _
-                     GetLabel(SystemInformation.UserName).Foreground)), Color))
+                     GetLayoutInfo(SystemInformation.UserName).Foreground)), Color))
 
         PaintText(g, Bounds, Text, backBrush, ForeBrush, AlignToRight)
         backBrush.Dispose()

@@ -78,7 +78,7 @@ Partial Public Class DataGridLabelColumn
     ''' <remarks></remarks>
     Private Sub RollbackLabelValue()
         ' Puts back the text captured in Edit before the cell value was loaded.
-        Label.Text = NL.Text
+        Label.Text = EditStartState.Text
     End Sub
 
     ''' <summary>
@@ -97,14 +97,14 @@ Partial Public Class DataGridLabelColumn
         ' This overload uses no selection or alternating colours. It uses only the column colour,
         ' or the table style's colour when that is Color.Empty.
         Dim backBrush As Brush = New SolidBrush( _
-        CType(IIf(GetLabel(SystemInformation.UserName).Background.Equals(Color.Empty), _
+        CType(IIf(GetLayoutInfo(SystemInformation.UserName).Background.Equals(Color.Empty), _
                   DataGridTableStyle.BackColor, _
-                  GetLabel(SystemInformation.UserName).Background), Color))
+                  GetLayoutInfo(SystemInformation.UserName).Background), Color))
 
         Dim ForeBrush As Brush = New SolidBrush( _
-        CType(IIf(GetLabel(SystemInformation.UserName).Foreground.Equals(Color.Empty), _
+        CType(IIf(GetLayoutInfo(SystemInformation.UserName).Foreground.Equals(Color.Empty), _
                   DataGridTableStyle.ForeColor, _
-                  GetLabel(SystemInformation.UserName).Foreground), Color))
+                  GetLayoutInfo(SystemInformation.UserName).Foreground), Color))
 
         PaintText(g, Bounds, Text, backBrush, ForeBrush, AlignedRight)
         backBrush.Dispose()

@@ -18,8 +18,8 @@ Partial Public Class DataGridLabelColumn
         ''' Only Extent is set. The colours default to Color.Empty, which the painting code treats
         ''' as unset.
         ''' </summary>
-        Sub New(ByVal String1 As Integer)
-            Extent = String1
+        Sub New(ByVal initialExtent As Integer)
+            Extent = initialExtent
         End Sub
 
         Public Extent As Integer
@@ -42,10 +42,10 @@ Partial Public Class DataGridLabelColumn
         ''' <summary>
         ''' Creates a new structure for Callback reference
         ''' </summary>
-        ''' <param name="String1">The string text of the Label on Create</param>
-        Public Sub New(ByVal String1 As String)
+        ''' <param name="labelText">The string text of the Label on Create</param>
+        Public Sub New(ByVal labelText As String)
             ' Only Text is set, and it is the one field read back when an edit is aborted.
-            Me.Text = String1
+            Me.Text = labelText
         End Sub
 
         Public Text As String
