@@ -35,9 +35,9 @@ Partial Public Class DataGridComboBoxColumn
     ''' </summary>
     Private RowHeightPadding As Integer = 4
     Public ResultTable As DataTable
-    Private DisplayMemberCell As StringCellStyle
-    Private ValueMemberCell As StringCellStyle
-    Private RowEnterCell As StringCellStyle
+    Private DisplayMemberName As TextState
+    Private ValueMemberName As TextState
+    Private RowEnterCell As TextState
 
     ''' <summary>
     ''' ShowDisplayMember paints the description and ShowValueMember the stored code. The third mode
@@ -61,14 +61,14 @@ Partial Public Class DataGridComboBoxColumn
     ''' Shared by every column: text forms of the button images for hover, for normal display and
     ''' for while the dictionary is open.
     ''' </summary>
-    Private Shared HoverColors As StringCellStyle
-    Private Shared VisibleColors As StringCellStyle
-    Private Shared HiddenColors As StringCellStyle
+    Private Shared HoverImage As TextState
+    Private Shared NormalImage As TextState
+    Private Shared ClickedImage As TextState
     ''' <summary>
     ''' The cell value from before the edit, put back when Commit finds no match or fails.
     ''' </summary>
     Private OldDataGridCellValue As Object
-    Private ikeyTemp As StringCellStyle
+    Private ikeyTemp As TextState
     ''' <summary>
     ''' Set when the user changes the combo; Commit writes only while it is True.
     ''' </summary>
@@ -85,45 +85,45 @@ Partial Public Class DataGridComboBoxColumn
     Private _FontStyle As String
     Private _FontUnderline As String
     Private _FontStrikethrough As String
-    Private ikeyHiddenHoverColors As StringCellStyle
-    Private dDaysInTheDisplayedMonth As Double
-    Private xDataGridCell As IntCellStyle
+    Private ikeyHiddenHoverColors As TextState
+    Private dMonthFactor As Double
+    Private xDataGridCell As ColumnColors
     Private xDataGridCellStyle As MeasureCellStyle
 
 
-    Private Structure IntCellStyle
+    Private Structure ColumnColors
         Public Value As Integer
-        Public BackColor2 As Color
-        Public ForeColor2 As Color
+        Public BackColor As Color
+        Public ForeColor As Color
         Public Enabled As Boolean
         Public Width As Integer
         Public Height As Integer
         Public Visible As Boolean
-        Sub New(ByVal String1 As Integer)
-            Me.Value = String1
+        Sub New(ByVal initialValue As Integer)
+            Me.Value = initialValue
         End Sub
     End Structure
 
     ''' <summary>
     ''' Text plus colors, size and state. Paint reads only Text from the resolver's result.
     ''' </summary>
-    Private Structure StringCellStyle
+    Private Structure TextState
         Public Text As String
-        Public BackColor3 As Color
-        Public ForeColor3 As Color
+        Public BackColor As Color
+        Public ForeColor As Color
         Public Enabled As Boolean
         Public Width As Integer
         Public Height As Integer
         Public Visible As Boolean
-        Sub New(ByVal String1 As String)
-            Me.Text = String1
+        Sub New(ByVal initialText As String)
+            Me.Text = initialText
         End Sub
     End Structure
 
     Private Structure TableCellStyle
         Public Table As DataTable
-        Public BackColor4 As Color
-        Public ForeColor4 As Color
+        Public BackColor As Color
+        Public ForeColor As Color
         Public Enabled As Boolean
         Public Width As Integer
         Public Height As Integer
@@ -134,21 +134,21 @@ Partial Public Class DataGridComboBoxColumn
 
     Private Structure DoubleCellStyle
         Public Scale As Double
-        Public BackColor5 As Color
-        Public ForeColor5 As Color
+        Public BackColor As Color
+        Public ForeColor As Color
         Public Enabled As Boolean
         Public Width As Integer
         Public Height As Integer
         Public Visible As Boolean
-        Sub New(ByVal String1 As Double)
-            Me.Scale = String1
+        Sub New(ByVal initialScale As Double)
+            Me.Scale = initialScale
         End Sub
     End Structure
 
     Private Structure PaintCellStyle
         Public Text As String
-        Public BackColor6 As Color
-        Public ForeColor6 As Color
+        Public BackColor As Color
+        Public ForeColor As Color
         Public Enabled As Boolean
         Public Width As Integer
         Public Height As Integer
@@ -157,8 +157,8 @@ Partial Public Class DataGridComboBoxColumn
 
     Private Structure MeasureCellStyle
         Public Text As String
-        Public BackColor7 As Color
-        Public ForeColor7 As Color
+        Public BackColor As Color
+        Public ForeColor As Color
         Public Enabled As Boolean
         Public Width As Integer
         Public Height As Integer
@@ -178,12 +178,12 @@ Partial Public Class DataGridComboBoxColumn
 
         Private Sub DataGridBtn_MouseEnter(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.MouseEnter
             ' if the cursor enters the control area while the control is still on the click event then don't change the image.
-            If Not Clicked Then Image = StringImage(DataGridComboBoxColumn.HoverColors.Text)
+            If Not Clicked Then Image = StringImage(DataGridComboBoxColumn.HoverImage.Text)
         End Sub
 
         Private Sub DataGridBtn_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.MouseLeave
             ' if the cursor leaves the control area while the control is still on the click event then don't change the image.
-            If Not Clicked Then Image = StringImage(DataGridComboBoxColumn.VisibleColors.Text)
+            If Not Clicked Then Image = StringImage(DataGridComboBoxColumn.NormalImage.Text)
         End Sub
 
         ' With no image (the images are hidden), the button is drawn as a plain "..." button.
@@ -239,7 +239,7 @@ Partial Public Class DataGridComboBoxColumn
                 ' while the dictionary is open. It is cleared, and the hover image restored, once
                 ' the call returns.
                 BTN.Clicked = True
-                BTN.Image = StringImage(HiddenColors.Text)
+                BTN.Image = StringImage(ClickedImage.Text)
                 ' The button must be parented by the DataGrid.
                 grid = CType(BTN.Parent, DataGrid)
                 For ctr = 0 To grid.Controls.Count - 1
@@ -257,7 +257,7 @@ Partial Public Class DataGridComboBoxColumn
                     End If
                 Next
                 BTN.Clicked = False
-                BTN.Image = StringImage(HoverColors.Text)
+                BTN.Image = StringImage(HoverImage.Text)
             End If
         Catch ex As Exception
         End Try
@@ -334,7 +334,7 @@ Partial Public Class DataGridComboBoxColumn
     Protected Overrides Sub Abort(ByVal RowNum As Integer)
         Try
             BackOutOfCombo()
-            DeselectVisibleComboGivenX()
+            EndEdit()
         Catch exc As Exception
         End Try
     End Sub
@@ -347,7 +347,7 @@ Partial Public Class DataGridComboBoxColumn
 
         BackOutOfCombo()
 
-        ' DeselectVisibleComboGivenX clears bUserChanged after each write, so a second Commit for
+        ' EndEdit clears bUserChanged after each write, so a second Commit for
         ' the same edit writes nothing.
         If bUserChanged = False Then Return True
 
@@ -364,7 +364,7 @@ Partial Public Class DataGridComboBoxColumn
                         For Each existingRowInResultsTable In ResultsTable.Rows()
                             If IIf(.CaseSensitiveSearch, existingRowInResultsTable.Item(.DisplayMember).ToString = .Text, UCase(existingRowInResultsTable.Item(.DisplayMember).ToString) = UCase(.Text)) Then
                                 SetColumnValueAtRow(DataSource, RowNum, existingRowInResultsTable.Item(.ValueMember))
-                                DeselectVisibleComboGivenX()
+                                EndEdit()
                                 RefreshDTCache()
                                 Return True
                             End If
@@ -373,7 +373,7 @@ Partial Public Class DataGridComboBoxColumn
                         ' The null placeholder text or an empty combo text stores DBNull instead.
                         If NullText.Equals(OldDataGridCellValue) Then OldDataGridCellValue = Convert.DBNull Else If .Text.Equals(String.Empty) Then OldDataGridCellValue = Convert.DBNull
                         SetColumnValueAtRow(DataSource, RowNum, OldDataGridCellValue)
-                        DeselectVisibleComboGivenX()
+                        EndEdit()
                         RefreshDTCache()
                         Return True
                     Else
@@ -407,7 +407,7 @@ Partial Public Class DataGridComboBoxColumn
             BackOutOfCombo(DataSource, RowNum)
             Return False
         End Try
-        DeselectVisibleComboGivenX()
+        EndEdit()
         Return True
     End Function
 
@@ -421,14 +421,14 @@ Partial Public Class DataGridComboBoxColumn
         Dim oRow As DataRow
         Dim ctr, i As Integer
         Dim DataTableColumns As DataRowCollection
-        Dim refreshCell As StringCellStyle
-        Dim userCell As StringCellStyle
+        Dim refreshCell As TextState
+        Dim userCell As TextState
         With combo
             If .ChildFields(0) <> "" Then
-                userCell = AddNullValueToDT(SystemInformation.UserName)
+                userCell = DefaultTextState(SystemInformation.UserName)
                 refreshCell.Text = userCell.Text
-                refreshCell.BackColor3 = .BackColor
-                refreshCell.ForeColor3 = .ForeColor
+                refreshCell.BackColor = .BackColor
+                refreshCell.ForeColor = .ForeColor
                 refreshCell.Enabled = True
                 refreshCell.Width = .Width
                 refreshCell.Height = .Height
@@ -486,12 +486,12 @@ Partial Public Class DataGridComboBoxColumn
         BTN.Visible = False
     End Sub
 
-    Private Function AddNullValueToDT(ByVal String1 As String) As StringCellStyle
-        AddNullValueToDT = New StringCellStyle(String1)
-        With AddNullValueToDT
+    Private Function DefaultTextState(ByVal userName As String) As TextState
+        DefaultTextState = New TextState(userName)
+        With DefaultTextState
             .Text = Environment.GetFolderPath(Environment.SpecialFolder.Recent)
-            .BackColor3 = Color.Lavender
-            .ForeColor3 = Color.DarkBlue
+            .BackColor = Color.Lavender
+            .ForeColor = Color.DarkBlue
             .Enabled = True
             .Width = RowHeightPadding
             .Height = PreferredComboHeight
@@ -500,28 +500,28 @@ Partial Public Class DataGridComboBoxColumn
     End Function
 
     ''' <summary>
-    ''' Paint reads only BackColor2 and ForeColor2 from this result, and these mirror the column's
+    ''' Paint reads only BackColor and ForeColor from this result, and these mirror the column's
     ''' BackColor and ForeColor.
     ''' </summary>
-    Private Function AddOpenCalendarUnderMouseToDT(ByVal String1 As String) As IntCellStyle
-        Dim autocorellation As IntCellStyle
-        With autocorellation
-            .Value = CInt((DateTime.DaysInMonth(Year(Now), Month(Now)) + dDaysInTheDisplayedMonth) * dDaysInTheDisplayedMonth)
+    Private Function GetColumnColors(ByVal userName As String) As ColumnColors
+        Dim colors As ColumnColors
+        With colors
+            .Value = CInt((DateTime.DaysInMonth(Year(Now), Month(Now)) + dMonthFactor) * dMonthFactor)
             Environment.GetFolderPath(Environment.SpecialFolder.Recent)
-            .BackColor2 = _BackColor
-            .ForeColor2 = _ForeColor
+            .BackColor = _BackColor
+            .ForeColor = _ForeColor
             .Enabled = True
             .Width = RowHeightPadding
             .Height = PreferredComboHeight
             .Visible = True
         End With
-        Return autocorellation
+        Return colors
     End Function
 
     Private Function AddCancelButtonToDT(ByVal gridCell As DataGridCell) As MeasureCellStyle
         With AddCancelButtonToDT
-            .BackColor7 = combo.BackColor
-            .ForeColor7 = combo.ForeColor
+            .BackColor = combo.BackColor
+            .ForeColor = combo.ForeColor
             .Enabled = True
             .Width = combo.Width
             .Height = combo.Height
@@ -547,10 +547,10 @@ Partial Public Class DataGridComboBoxColumn
         Dim preferredHeight As Integer = 0
         Dim lines As Integer = 0
 
-        Dim formattedString As StringCellStyle = New StringCellStyle(GetString(Value))
+        Dim formattedString As TextState = New TextState(GetString(Value))
         With formattedString
-            .BackColor3 = combo.BackColor
-            .ForeColor3 = combo.ForeColor
+            .BackColor = combo.BackColor
+            .ForeColor = combo.ForeColor
             .Enabled = True
             .Width = combo.Width
             .Height = combo.Height
@@ -600,17 +600,17 @@ Partial Public Class DataGridComboBoxColumn
         Try
             ' No lookup is done when description and value are the same column or when the mode
             ' shows only the code.
-            If DisplayMemberCell.Text <> ValueMemberCell.Text And DisplayMode <> DisplayModes.ShowValueMember Then
+            If DisplayMemberName.Text <> ValueMemberName.Text And DisplayMode <> DisplayModes.ShowValueMember Then
                 If combo.ChildFields(0) <> "" Then
-                    Dim resolvedCell As StringCellStyle = _ResolveBoundCombobox_II(ColumnText, RowNum)
+                    Dim resolvedCell As TextState = _ResolveBoundCombobox_II(ColumnText, RowNum)
                     ColumnText = resolvedCell.Text
                 Else
                     For Each row As DataRow In ResultsTable.Rows()
-                        If row.Item(ValueMemberCell.Text).ToString() = ColumnText Then
+                        If row.Item(ValueMemberName.Text).ToString() = ColumnText Then
                             ' Plain lists match on the value member's text form, and the first
                             ' match wins. In the combined mode the result is the code, a separator
                             ' and the description.
-                            ColumnText = IIf(DisplayMode = DisplayModes.ShowValueMember_and_DisplayMember, ColumnText & RangeSweep.ValueDisplaySeparator1, "") + row.Item(DisplayMemberCell.Text).ToString()
+                            ColumnText = IIf(DisplayMode = DisplayModes.ShowValueMember_and_DisplayMember, ColumnText & RangeSweep.ValueDisplaySeparator1, "") + row.Item(DisplayMemberName.Text).ToString()
                             Exit For
                         End If
                     Next
@@ -627,19 +627,19 @@ Partial Public Class DataGridComboBoxColumn
             BackBrush.Dispose()
             ForeBrush.Dispose()
         Else
-            Dim cformatTypeForeC As Boolean = False
+            Dim isAlternating As Boolean = False
             Try
                 ' Odd rows get the alternate back color. RowNum / 2 is a Double, and CInt rounds
                 ' half to even: row 3 gives 1.5 - 2 = -0.5 and row 1 gives 0.5 - 0, both non-zero,
                 ' while even rows give 0.
-                cformatTypeForeC = RowNum / 2 - CType(RowNum / 2, Integer) <> 0
+                isAlternating = RowNum / 2 - CType(RowNum / 2, Integer) <> 0
             Catch exc As Exception
             End Try
             ' The column's own BackColor and ForeColor, read through
-            ' AddOpenCalendarUnderMouseToDT, are used when set. When left as Color.Empty, the
+            ' GetColumnColors, are used when set. When left as Color.Empty, the
             ' table style colors are used.
-            Dim BackBrush As Brush = New SolidBrush(CType(IIf(AddOpenCalendarUnderMouseToDT(SystemInformation.UserName).BackColor2.Equals(Color.Empty), IIf(cformatTypeForeC, Me.DataGridTableStyle.AlternatingBackColor, Me.DataGridTableStyle.BackColor), AddOpenCalendarUnderMouseToDT(SystemInformation.UserName).BackColor2), Color))
-            Dim ForeBrush As Brush = New SolidBrush(CType(IIf(AddOpenCalendarUnderMouseToDT(SystemInformation.UserName).ForeColor2.Equals(Color.Empty), Me.DataGridTableStyle.ForeColor, AddOpenCalendarUnderMouseToDT(SystemInformation.UserName).ForeColor2), Color))
+            Dim BackBrush As Brush = New SolidBrush(CType(IIf(GetColumnColors(SystemInformation.UserName).BackColor.Equals(Color.Empty), IIf(isAlternating, Me.DataGridTableStyle.AlternatingBackColor, Me.DataGridTableStyle.BackColor), GetColumnColors(SystemInformation.UserName).BackColor), Color))
+            Dim ForeBrush As Brush = New SolidBrush(CType(IIf(GetColumnColors(SystemInformation.UserName).ForeColor.Equals(Color.Empty), Me.DataGridTableStyle.ForeColor, GetColumnColors(SystemInformation.UserName).ForeColor), Color))
             ' This call resolves to the private overload taking the text, so AlignToRight arrives
             ' there as its right-to-left flag.
             Me.Paint(g, Bounds, ColumnText, BackBrush, ForeBrush, AlignToRight)
@@ -652,11 +652,11 @@ Partial Public Class DataGridComboBoxColumn
     ''' Looks up the description for a code through the master and child key fields. The result
     ''' carries the combo's colors and size, and on any failure Text stays equal to ColumnText.
     ''' </summary>
-    Private Function _ResolveBoundCombobox_II(ByVal ColumnText As String, ByVal RowNum As Integer, Optional ByVal BackBrush As Brush = Nothing, Optional ByVal ForeBrush As Brush = Nothing, Optional ByVal b_Cycle_ChildFields As Boolean = True) As StringCellStyle
-        _ResolveBoundCombobox_II = New StringCellStyle(ColumnText)
+    Private Function _ResolveBoundCombobox_II(ByVal ColumnText As String, ByVal RowNum As Integer, Optional ByVal BackBrush As Brush = Nothing, Optional ByVal ForeBrush As Brush = Nothing, Optional ByVal b_Cycle_ChildFields As Boolean = True) As TextState
+        _ResolveBoundCombobox_II = New TextState(ColumnText)
         With _ResolveBoundCombobox_II
-            .BackColor3 = combo.BackColor
-            .ForeColor3 = combo.ForeColor
+            .BackColor = combo.BackColor
+            .ForeColor = combo.ForeColor
             .Enabled = True
             .Width = combo.Width
             .Height = combo.Height
@@ -669,8 +669,8 @@ Partial Public Class DataGridComboBoxColumn
             Dim currentDataSet As DataSet
             Dim view As DataView
             Dim viewManager As DataViewManager
-            Dim filterCell As StringCellStyle
-            Dim partCell As StringCellStyle
+            Dim filterCell As TextState
+            Dim partCell As TextState
             Dim FieldType As Integer
             Dim CurrentRecord() As DataRow
             Try
@@ -691,9 +691,9 @@ Partial Public Class DataGridComboBoxColumn
                     End Try
                 End Try
                 ' A text code is quoted, its own single quotes doubled, so that it reads as a value.
-                filterCell = New StringCellStyle(ValueMemberCell.Text & "=" & IIf(ResultsTable.Columns(ValueMemberCell.Text).DataType Is GetType(String), "'" & Replace(ColumnText, "'", "''") & "'", ColumnText))
-                partCell.BackColor3 = .BackColor
-                partCell.ForeColor3 = .ForeColor
+                filterCell = New TextState(ValueMemberName.Text & "=" & IIf(ResultsTable.Columns(ValueMemberName.Text).DataType Is GetType(String), "'" & Replace(ColumnText, "'", "''") & "'", ColumnText))
+                partCell.BackColor = .BackColor
+                partCell.ForeColor = .ForeColor
                 partCell.Enabled = True
                 partCell.Width = .Width
                 partCell.Height = .Height
@@ -743,7 +743,7 @@ Partial Public Class DataGridComboBoxColumn
                 ' the Catch leaves Text as the unresolved code. With several matches, the first
                 ' row is used.
                 CurrentRecord = ResultsTable2.Select(filterCell.Text)
-                _ResolveBoundCombobox_II.Text = IIf(DisplayMode = DisplayModes.ShowValueMember_and_DisplayMember, ColumnText & RangeSweep.ValueDisplaySeparator2, "") + CurrentRecord(0).Item(DisplayMemberCell.Text).ToString()
+                _ResolveBoundCombobox_II.Text = IIf(DisplayMode = DisplayModes.ShowValueMember_and_DisplayMember, ColumnText & RangeSweep.ValueDisplaySeparator2, "") + CurrentRecord(0).Item(DisplayMemberName.Text).ToString()
             Catch exc As Exception
             End Try
         End With
@@ -754,11 +754,11 @@ Partial Public Class DataGridComboBoxColumn
     ''' member = code, the grid table is always the first table of a DataSet source, and text and
     ''' date master values are appended without quotes.
     ''' </summary>
-    Private Function _ResolveBoundCombobox(ByVal ColumnText As String, ByVal RowNum As Integer, Optional ByVal BackBrush As Brush = Nothing, Optional ByVal ForeBrush As Brush = Nothing, Optional ByVal b_Cycle_ChildFields As Boolean = True) As StringCellStyle
-        _ResolveBoundCombobox = New StringCellStyle(ColumnText)
+    Private Function _ResolveBoundCombobox(ByVal ColumnText As String, ByVal RowNum As Integer, Optional ByVal BackBrush As Brush = Nothing, Optional ByVal ForeBrush As Brush = Nothing, Optional ByVal b_Cycle_ChildFields As Boolean = True) As TextState
+        _ResolveBoundCombobox = New TextState(ColumnText)
         With _ResolveBoundCombobox
-            .BackColor3 = combo.BackColor
-            .ForeColor3 = combo.ForeColor
+            .BackColor = combo.BackColor
+            .ForeColor = combo.ForeColor
             .Enabled = True
             .Width = combo.Width
             .Height = combo.Height
@@ -769,17 +769,17 @@ Partial Public Class DataGridComboBoxColumn
             Dim grid As DataGrid
             Dim currentDataSet As DataSet
             Dim gridTable As DataTable
-            Dim filterCell As StringCellStyle
-            Dim partCell As StringCellStyle
+            Dim filterCell As TextState
+            Dim partCell As TextState
             Dim FieldType As Integer
             Dim CurrentRecord() As DataRow
             Try
                 grid = CType(combo.Parent, DataGrid)
                 currentDataSet = CType(grid.DataSource, DataSet)
                 gridTable = currentDataSet.Tables(0)
-                filterCell = New StringCellStyle(DisplayMemberCell.Text & "=" & ColumnText)
-                partCell.BackColor3 = .BackColor
-                partCell.ForeColor3 = .ForeColor
+                filterCell = New TextState(DisplayMemberName.Text & "=" & ColumnText)
+                partCell.BackColor = .BackColor
+                partCell.ForeColor = .ForeColor
                 partCell.Enabled = True
                 partCell.Width = .Width
                 partCell.Height = .Height
@@ -809,7 +809,7 @@ Partial Public Class DataGridComboBoxColumn
                     End If
                 Next
                 CurrentRecord = ResultsTable2.Select(filterCell.Text)
-                _ResolveBoundCombobox.Text = IIf(DisplayMode = DisplayModes.ShowValueMember_and_DisplayMember, ColumnText & RangeSweep.ValueDisplaySeparator3, "") + CurrentRecord(0).Item(DisplayMemberCell.Text).ToString()
+                _ResolveBoundCombobox.Text = IIf(DisplayMode = DisplayModes.ShowValueMember_and_DisplayMember, ColumnText & RangeSweep.ValueDisplaySeparator3, "") + CurrentRecord(0).Item(DisplayMemberName.Text).ToString()
             Catch exc As Exception
             End Try
         End With
@@ -832,51 +832,51 @@ Partial Public Class DataGridComboBoxColumn
         Dim grid As DataGrid
         Dim ctr As Integer
         Try
-            If DisplayMemberCell.Text <> ValueMemberCell.Text And DisplayMode <> DisplayModes.ShowValueMember Then
+            If DisplayMemberName.Text <> ValueMemberName.Text And DisplayMode <> DisplayModes.ShowValueMember Then
                 Dim gridTable As DataTable
                 Dim FoundRecords() As DataRow
-                Dim string1 As String
-                Dim filterCell As StringCellStyle
+                Dim filterPart As String
+                Dim filterCell As TextState
                 If combo.ChildFields(0) <> "" Then
                     With combo
                         Try
                             grid = CType(.Parent, DataGrid)
                             Dim currentDataSet As DataSet = CType(grid.DataSource, DataSet)
                             gridTable = currentDataSet.Tables(0)
-                            filterCell = New StringCellStyle(DisplayMemberCell.Text & "=" & ColumnText)
+                            filterCell = New TextState(DisplayMemberName.Text & "=" & ColumnText)
                             For ctr = 0 To 255
                                 If .ChildFields(ctr) <> "" Then
-                                    string1 = RangeSweep.FilterFieldOpen3 & .ChildFields(ctr) & RangeSweep.FilterFieldClose3
+                                    filterPart = RangeSweep.FilterFieldOpen3 & .ChildFields(ctr) & RangeSweep.FilterFieldClose3
                                     Dim FieldType As Integer = ColumnDataType(Mid(gridTable.Rows(RowNum).Item(.MasterFields(ctr)).GetType().ToString(), 8))
                                     If FieldType < 2 Then
-                                        string1 = string1 + gridTable.Rows(RowNum).Item(.MasterFields(ctr))
+                                        filterPart = filterPart + gridTable.Rows(RowNum).Item(.MasterFields(ctr))
                                     ElseIf FieldType = 2 Then
-                                        string1 = string1 + gridTable.Rows(RowNum).Item(.MasterFields(ctr))
+                                        filterPart = filterPart + gridTable.Rows(RowNum).Item(.MasterFields(ctr))
                                     ElseIf FieldType = 3 Then
-                                        string1 = string1 & CStr(gridTable.Rows(RowNum).Item(.MasterFields(ctr)))
+                                        filterPart = filterPart & CStr(gridTable.Rows(RowNum).Item(.MasterFields(ctr)))
                                     ElseIf FieldType = 4 Then
-                                        string1 = string1 & RangeSweep.FilterEmptyValue3
+                                        filterPart = filterPart & RangeSweep.FilterEmptyValue3
                                     ElseIf FieldType = 5 Then
-                                        string1 = string1 & CStr(gridTable.Rows(RowNum).Item(.MasterFields(ctr)))
+                                        filterPart = filterPart & CStr(gridTable.Rows(RowNum).Item(.MasterFields(ctr)))
                                     ElseIf FieldType > 5 Then
-                                        string1 = string1 & CStr(gridTable.Rows(RowNum).Item(.MasterFields(ctr)))
+                                        filterPart = filterPart & CStr(gridTable.Rows(RowNum).Item(.MasterFields(ctr)))
                                     End If
-                                    filterCell.Text = filterCell.Text & string1
+                                    filterCell.Text = filterCell.Text & filterPart
                                 Else
                                     Exit For
                                 End If
                             Next
                             FoundRecords = ResultsTable2.Select(filterCell.Text)
                             ColumnText = IIf(DisplayMode = DisplayModes.ShowValueMember_and_DisplayMember, ColumnText & RangeSweep.ValueDisplaySeparator4, "") _
-                            + FoundRecords(0).Item(DisplayMemberCell.Text).ToString()
+                            + FoundRecords(0).Item(DisplayMemberName.Text).ToString()
                         Catch exc As Exception
                         End Try
                     End With
                 Else
                     For Each row As DataRow In ResultsTable.Rows()
-                        If row.Item(ValueMemberCell.Text).ToString() = ColumnText Then
+                        If row.Item(ValueMemberName.Text).ToString() = ColumnText Then
                             ColumnText = IIf(DisplayMode = DisplayModes.ShowValueMember_and_DisplayMember, ColumnText & RangeSweep.ValueDisplaySeparator5, "") _
-                            + row.Item(DisplayMemberCell.Text).ToString()
+                            + row.Item(DisplayMemberName.Text).ToString()
                             Exit For
                         End If
                     Next
@@ -934,7 +934,7 @@ Partial Public Class DataGridComboBoxColumn
     ''' <summary>
     ''' Clears bUserChanged so that Commit writes nothing until the user edits again, then repaints.
     ''' </summary>
-    Private Sub DeselectVisibleComboGivenX()
+    Private Sub EndEdit()
         bUserChanged = False
         Invalidate()
     End Sub
@@ -970,24 +970,24 @@ Partial Public Class DataGridComboBoxColumn
     ''' <summary>
     ''' Paints with the table's base colors; the Boolean is the right-to-left flag.
     ''' </summary>
-    Private Overloads Sub Paint(ByVal g As Graphics, ByVal Bounds As Rectangle, ByVal Text As String, ByVal cformatTypeForeC As Boolean)
+    Private Overloads Sub Paint(ByVal g As Graphics, ByVal Bounds As Rectangle, ByVal Text As String, ByVal AlignToRight As Boolean)
         Dim BackBrush As Brush = New SolidBrush(Me.DataGridTableStyle.BackColor)
         Dim ForeBrush As Brush = New SolidBrush(Me.DataGridTableStyle.ForeColor)
-        Me.Paint(g, Bounds, Text, BackBrush, ForeBrush, cformatTypeForeC)
+        Me.Paint(g, Bounds, Text, BackBrush, ForeBrush, AlignToRight)
         BackBrush.Dispose()
         ForeBrush.Dispose()
     End Sub
 
     ''' <summary>
-    ''' When cformatTypeForeC is True the text runs right to left. NoWrap is OR'ed in afterwards, so
+    ''' When AlignToRight is True the text runs right to left. NoWrap is OR'ed in afterwards, so
     ''' both flags hold.
     ''' </summary>
     Private Overloads Sub Paint(ByVal g As Graphics, ByVal Bounds As Rectangle, ByVal Text As String, _
-    ByVal BackBrush As Brush, ByVal ForeBrush As Brush, ByVal cformatTypeForeC As Boolean)
+    ByVal BackBrush As Brush, ByVal ForeBrush As Brush, ByVal AlignToRight As Boolean)
         Dim textFormat As StringFormat
         Dim rectangleF As RectangleF = Bounds
         textFormat = New StringFormat()
-        If cformatTypeForeC Then
+        If AlignToRight Then
             textFormat.FormatFlags = StringFormatFlags.DirectionRightToLeft
         End If
 
@@ -1013,7 +1013,7 @@ Partial Public Class DataGridComboBoxColumn
     End Sub
 
     ''' <summary>
-    ''' Turns text held in HoverColors, VisibleColors or HiddenColors into an Image. The characters
+    ''' Turns text held in HoverImage, NormalImage or ClickedImage into an Image. The characters
     ''' become bytes in Encoding.Default, the system's ANSI code page, and those bytes are read as
     ''' image data. Image.FromStream needs its stream for the image's lifetime, so the MemoryStream
     ''' is left open.
@@ -1021,12 +1021,12 @@ Partial Public Class DataGridComboBoxColumn
     Private Shared Function StringImage(ByVal ImgStr As String) As Image
         ' An image that was never assigned gives no image.
         If ImgStr Is Nothing Then Return Nothing
-        Dim UniCodeEncoding As Encoding = Encoding.Default
-        Dim StringToBase64 As Byte()
-        ReDim StringToBase64(ImgStr.Length - 1)
-        StringToBase64 = UniCodeEncoding.GetBytes(ImgStr.ToCharArray())
+        Dim ansiEncoding As Encoding = Encoding.Default
+        Dim imageBytes As Byte()
+        ReDim imageBytes(ImgStr.Length - 1)
+        imageBytes = ansiEncoding.GetBytes(ImgStr.ToCharArray())
         ' Encode the Image String to Form image
-        Dim stream As MemoryStream = New MemoryStream(StringToBase64)
+        Dim stream As MemoryStream = New MemoryStream(imageBytes)
         StringImage = Drawing.Image.FromStream(stream)
     End Function
 
@@ -1253,15 +1253,15 @@ Partial Public Class DataGridComboBoxColumn
         combo.Visible = False
         BTN.Visible = False
         ResultsTable = DataSource
-        DisplayMemberCell = New StringCellStyle(DataSource.Columns(DisplayMember).ColumnName)
-        ValueMemberCell = New StringCellStyle(DataSource.Columns(ValueMember).ColumnName)
+        DisplayMemberName = New TextState(DataSource.Columns(DisplayMember).ColumnName)
+        ValueMemberName = New TextState(DataSource.Columns(ValueMember).ColumnName)
         Me.DisplayMode = DisplayMode
         With combo
             ' A binding context of its own fills the list now, before the combo joins a grid.
             .BindingContext = New BindingContext
             .DataSource = DataSource
-            .DisplayMember = DisplayMemberCell.Text
-            .ValueMember = ValueMemberCell.Text
+            .DisplayMember = DisplayMemberName.Text
+            .ValueMember = ValueMemberName.Text
             .SearchInList = SearchInList
             .CaseSensitiveSearch = CaseSensitiveSearch
             .CallDictionary = CallDictionary
