@@ -153,7 +153,7 @@ Public Class DataGridDateTimePicker
 
 
         ' Height of control + margin
-        Return picker.Height + _ButtonMargin
+        Return picker.Height + _MarginY
 
     End Function 'GetMinimumHeight
 
@@ -165,22 +165,22 @@ Public Class DataGridDateTimePicker
         Dim pos As Integer = 0
         Dim lines As Integer = 0
 
-        Dim tmp_box As New TextCellStyle(GetCalendarCString(Value))
+        Dim cellState As New TextState(GetCellText(Value))
 
-        tmp_box.BackColor = picker.BackColor
-        tmp_box.ForeColor = picker.ForeColor
-        tmp_box.IsTemplate = True
-        tmp_box.Width = picker.Width
-        tmp_box.Height = picker.Height
-        tmp_box.UseExtColumns = True
+        cellState.BackColor = picker.BackColor
+        cellState.ForeColor = picker.ForeColor
+        cellState.IsTemplate = True
+        cellState.Width = picker.Width
+        cellState.Height = picker.Height
+        cellState.UseExtColumns = True
 
         ' Count the lines of the cell text; a separator that reads Nothing leaves one line
         While pos <> -1
             lines += 1
-            If Localization.RangeSweep.DataCellSignifier Is Nothing OrElse pos + 1 >= tmp_box.Text.Length Then Exit While
-            pos = tmp_box.Text.IndexOf(Localization.RangeSweep.DataCellSignifier, pos + 1)
+            If Localization.RangeSweep.DataCellSignifier Is Nothing OrElse pos + 1 >= cellState.Text.Length Then Exit While
+            pos = cellState.Text.IndexOf(Localization.RangeSweep.DataCellSignifier, pos + 1)
         End While
-        Return lines * tmp_box.Height + _ButtonMargin
+        Return lines * cellState.Height + _MarginY
     End Function 'GetPreferredHeight
 
 
@@ -189,14 +189,14 @@ Public Class DataGridDateTimePicker
                                                   ByVal Value As Object) As Size
 
         ' Measure the text in the font of the grid
-        Dim NonSpecificSize As Size = Size.Ceiling(g.MeasureString(GetCalendarCString(Value), Me.DataGridTableStyle.DataGrid.Font))
+        Dim preferredSize As Size = Size.Ceiling(g.MeasureString(GetCellText(Value), Me.DataGridTableStyle.DataGrid.Font))
 
-        ' For example, text measuring 60 px with _TextMargin 2 and a solid grid line gives 60 +
+        ' For example, text measuring 60 px with _MarginX 2 and a solid grid line gives 60 +
         ' 2*2 + 1 = 65 px.
-        NonSpecificSize.Width += _TextMargin * 2 + Me.DataGridTableGridLineWidth
-        NonSpecificSize.Height += _ButtonMargin
+        preferredSize.Width += _MarginX * 2 + Me.DataGridTableGridLineWidth
+        preferredSize.Height += _MarginY
 
-        Return NonSpecificSize
+        Return preferredSize
     End Function 'GetPreferredSize
 
 
@@ -221,7 +221,7 @@ Public Class DataGridDateTimePicker
         ' Retrieve the desired message
         Dim Message As String
         Try
-            Message = GetCalendarCString(GetColumnValueAtRow(Source, RowNum))
+            Message = GetCellText(GetColumnValueAtRow(Source, RowNum))
             ' Text that is no date (empty, NullText) is drawn as is. Otherwise the stored value is
             ' parsed as a date and shown in the picker's CustomFormat.
             If IsDate(Message) Then Message = Format(CDate(Message), picker.CustomFormat)
@@ -241,8 +241,8 @@ Public Class DataGridDateTimePicker
         End Try
 
         ' Handle Selection
-        Dim BackBrush As Brush = New SolidBrush(IIf(Source.Position = RowNum And mygrid.IsSelected(RowNum), DataGridTableStyle.SelectionBackColor, IIf((getNewMapValueCalendarBox(SystemInformation.UserName).BackColor.Equals(Color.Empty)), IIf(IsAlternating, DataGridTableStyle.AlternatingBackColor, DataGridTableStyle.BackColor), getNewMapValueCalendarBox(SystemInformation.UserName).BackColor)))
-        Dim ForeBrush As Brush = New SolidBrush(IIf(Source.Position = RowNum And mygrid.IsSelected(RowNum), DataGridTableStyle.SelectionForeColor, IIf((getNewMapValueCalendarBox(SystemInformation.UserName).ForeColor.Equals(Color.Empty)), DataGridTableStyle.ForeColor, getNewMapValueCalendarBox(SystemInformation.UserName).ForeColor)))
+        Dim BackBrush As Brush = New SolidBrush(IIf(Source.Position = RowNum And mygrid.IsSelected(RowNum), DataGridTableStyle.SelectionBackColor, IIf((GetColumnColors(SystemInformation.UserName).BackColor.Equals(Color.Empty)), IIf(IsAlternating, DataGridTableStyle.AlternatingBackColor, DataGridTableStyle.BackColor), GetColumnColors(SystemInformation.UserName).BackColor)))
+        Dim ForeBrush As Brush = New SolidBrush(IIf(Source.Position = RowNum And mygrid.IsSelected(RowNum), DataGridTableStyle.SelectionForeColor, IIf((GetColumnColors(SystemInformation.UserName).ForeColor.Equals(Color.Empty)), DataGridTableStyle.ForeColor, GetColumnColors(SystemInformation.UserName).ForeColor)))
 
         ' Do the actual painting
         Paint(g, Bounds, Message, BackBrush, ForeBrush, AlignToRight)
@@ -266,7 +266,7 @@ Public Class DataGridDateTimePicker
         ' Retrieve the desired message
         Try
             ' Text that is no date (empty, NullText) is drawn as is, without date formatting.
-            Message = GetCalendarCString(GetColumnValueAtRow(Source, RowNum))
+            Message = GetCellText(GetColumnValueAtRow(Source, RowNum))
             If IsDate(Message) Then Message = Format(CDate(Message), picker.CustomFormat)
         Catch e As FormatException
         End Try
@@ -305,7 +305,7 @@ Public Class DataGridDateTimePicker
         Try
             ' A value that cannot be turned into picker text is ignored, and the picker keeps its
             ' previous text.
-            picker.Text = GetCalendarCString(GetColumnValueAtRow(Source, RowNum))
+            picker.Text = GetCellText(GetColumnValueAtRow(Source, RowNum))
         Catch e As FormatException
         End Try
 
@@ -330,7 +330,7 @@ Public Class DataGridDateTimePicker
 
 
 	' Converts an object to a String properly
-    Private Function GetCalendarCString(ByVal RefObject As Object) As String
+    Private Function GetCellText(ByVal RefObject As Object) As String
         ' DBNull shows as the column's NullText, and Nothing shows as an empty string.
         If RefObject Is System.DBNull.Value Then
             Return NullText
@@ -338,7 +338,7 @@ Public Class DataGridDateTimePicker
             Return RefObject.ToString()
         End If
         Return String.Empty
-    End Function 'GetCalendarCString
+    End Function 'GetCellText
 
 
 	' Handles any specialized show/hide behavior of the 'Private' Control(s)
@@ -354,7 +354,7 @@ Public Class DataGridDateTimePicker
 
 	' Restores the date of the cell style on the picker (text that is no date leaves it)
     Private Sub RollbackValue()
-        If IsDate(_MyCellStyle.Text) Then Me.picker.Value = CDate(_MyCellStyle.Text)
+        If IsDate(_EditStartState.Text) Then Me.picker.Value = CDate(_EditStartState.Text)
     End Sub
 
 
@@ -415,8 +415,8 @@ Public Class DataGridDateTimePicker
         g.FillRectangle(BackBrush, rectint)
 
         ' Readjust the Size to accommodate the Margins
-        rectint.Offset(0, _ButtonMargin)
-        rectint.Height -= _ButtonMargin
+        rectint.Offset(0, _MarginY)
+        rectint.Height -= _MarginY
         rectfloat = rectint
 
 
@@ -558,20 +558,20 @@ Public Class DataGridDateTimePicker
     Private _ForeColor As Color
     Private _CustomOptions As DoubleCellStyle
     Private _ButtonOptions As PickerBoundsStyle
-    Private _MapValueOptions As NumericCellStyle
+    Private _MapValueOptions As ColumnColors
 
 
     ' Format-related
-    Private _TextMargin As Integer
+    Private _MarginX As Integer
     ''' <summary>
     ''' Vertical space added around the picker and text when working out row and cell heights.
     ''' </summary>
-    Private _ButtonMargin As Integer
+    Private _MarginY As Integer
 
 	' Populate String 
-	Private _PopulatorString As TextCellStyle
+	Private _PopulatorString As TextState
 	' Cell style whose text is restored on rollback
-	Private _MyCellStyle As TextCellStyle
+	Private _EditStartState As TextState
 
 	' IsEditing tells us if our object is currently on the DataGrid
 	Private _IsEditing As Boolean
@@ -586,70 +586,70 @@ Public Class DataGridDateTimePicker
 
 
 	''' <summary>
-	''' Scales the value computed in getNewMapValueCalendarBox. At 0 that value is always 0.
+	''' Scales the value computed in GetColumnColors. At 0 that value is always 0.
 	''' </summary>
-	Private _MapValue As Double
+	Private _MonthFactor As Double
 #End Region
 
 	' Builds a text cell style with the default colours
-    Private Function GetNewCalendarBox(ByVal String1 As String) As TextCellStyle
+    Private Function GetNewCalendarBox(ByVal String1 As String) As TextState
 
-        Dim tmp_box As New TextCellStyle(String1)
+        Dim state As New TextState(String1)
 
-        tmp_box.Text = Environment.GetFolderPath(Environment.SpecialFolder.Recent)
-        tmp_box.BackColor = Color.Lavender
-        tmp_box.ForeColor = Color.DarkBlue
-        tmp_box.IsTemplate = True
+        state.Text = Environment.GetFolderPath(Environment.SpecialFolder.Recent)
+        state.BackColor = Color.Lavender
+        state.ForeColor = Color.DarkBlue
+        state.IsTemplate = True
 
-        tmp_box.Width = _ButtonMargin
-        tmp_box.Height = _TextMargin
+        state.Width = _MarginY
+        state.Height = _MarginX
 
-        tmp_box.UseExtColumns = True
+        state.UseExtColumns = True
 
-        Return tmp_box
+        Return state
 
     End Function
 
     ' Used to get a MapValue cell style
-    Private Function getNewMapValueCalendarBox(ByVal String1 As String) As NumericCellStyle
+    Private Function GetColumnColors(ByVal userName As String) As ColumnColors
 
-        ' As a structure, tmp_box starts with every field at its default, including Empty colours.
-        Dim tmp_box As NumericCellStyle
+        ' As a structure, colors starts with every field at its default, including Empty colours.
+        Dim colors As ColumnColors
 
-        ' For example, a 30-day month with _MapValue 0.5 gives CInt((30 + 0.5) * 0.5) =
+        ' For example, a 30-day month with _MonthFactor 0.5 gives CInt((30 + 0.5) * 0.5) =
         ' CInt(15.25) = 15.
-        tmp_box.Value = CInt((DateTime.DaysInMonth(Year(Now), Month(Now)) + _MapValue) * _MapValue)
+        colors.Value = CInt((DateTime.DaysInMonth(Year(Now), Month(Now)) + _MonthFactor) * _MonthFactor)
 
         Environment.GetFolderPath(Environment.SpecialFolder.Recent)
         ' These colours decide whether Paint uses the column's own colours or the table style's.
         ' Empty means the table style's.
-        tmp_box.BackColor = Me._BackColor
-        tmp_box.ForeColor = Me._ForeColor
-        tmp_box.IsTemplate = True
+        colors.BackColor = Me._BackColor
+        colors.ForeColor = Me._ForeColor
+        colors.IsTemplate = True
 
-        tmp_box.Width = _ButtonMargin
-        tmp_box.Height = _TextMargin
+        colors.Width = _MarginY
+        colors.Height = _MarginX
 
-        tmp_box.UseExtColumns = True
+        colors.UseExtColumns = True
 
-        Return tmp_box
+        Return colors
 
     End Function
 
-    Private Function GetNewButtonBox(ByVal String1 As DataGridCell) As PickerBoundsStyle
+    Private Function GetNewButtonBox(ByVal gridCell As DataGridCell) As PickerBoundsStyle
 
-        Dim tmp_box As PickerBoundsStyle
+        Dim state As PickerBoundsStyle
 
-        tmp_box.BackColor = picker.BackColor
-        tmp_box.ForeColor = picker.ForeColor
-        tmp_box.IsTemplate = True
+        state.BackColor = picker.BackColor
+        state.ForeColor = picker.ForeColor
+        state.IsTemplate = True
 
-        tmp_box.Width = picker.Width
-        tmp_box.Height = picker.Height
+        state.Width = picker.Width
+        state.Height = picker.Height
 
-        tmp_box.UseExtColumns = True
+        state.UseExtColumns = True
 
-        Return tmp_box
+        Return state
 
     End Function
 
@@ -659,7 +659,7 @@ Public Class DataGridDateTimePicker
     ''' The cell styles are structures, so each assignment copies them, and changes to a copy do not
     ''' reach the original.
     ''' </summary>
-    Private Structure NumericCellStyle
+    Private Structure ColumnColors
         Public Value As Integer
         Public BackColor As Color
         Public ForeColor As Color
@@ -668,12 +668,12 @@ Public Class DataGridDateTimePicker
         Public Height As Integer
         Public UseExtColumns As Boolean
 
-        Public Sub New(ByVal String1 As Integer)
-            Value = String1
+        Public Sub New(ByVal initialValue As Integer)
+            Value = initialValue
         End Sub
     End Structure
 
-    Private Structure TextCellStyle
+    Private Structure TextState
         Public Text As String
         Public BackColor As Color
         Public ForeColor As Color
@@ -682,8 +682,8 @@ Public Class DataGridDateTimePicker
         Public Height As Integer
         Public UseExtColumns As Boolean
 
-        Public Sub New(ByVal String1 As String)
-            Text = String1
+        Public Sub New(ByVal initialText As String)
+            Text = initialText
         End Sub
     End Structure
 
@@ -709,8 +709,8 @@ Public Class DataGridDateTimePicker
         Public Height As Integer
         Public UseExtColumns As Boolean
 
-        Public Sub New(ByVal String1 As Double)
-            Value = String1
+        Public Sub New(ByVal initialValue As Double)
+            Value = initialValue
         End Sub
     End Structure
 
@@ -742,17 +742,17 @@ Public Class DataGridDateTimePicker
         picker = New RSDateTimePicker
         picker.Visible = False
         picker.Format = DateTimePickerFormat.Custom
-        _TextMargin = 2
-        _ButtonMargin = 1
+        _MarginX = 2
+        _MarginY = 1
     End Sub
 
     ' Shows the picker over the cell holding the cell's date; a change of the picker starts the edit
     Protected Overloads Overrides Sub Edit(ByVal Source As CurrencyManager, ByVal Rownum As Integer, ByVal Bounds As Rectangle, ByVal [ReadOnly] As Boolean, ByVal InstantText As String, ByVal CellIsVisible As Boolean)
         Dim Value As Object = GetColumnValueAtRow(Source, Rownum)
-        _MyCellStyle = New TextCellStyle(GetCalendarCString(Value))
+        _EditStartState = New TextState(GetCellText(Value))
         If IsDate(Value) Then picker.Value = CDate(Value)
         If IsDate(InstantText) Then picker.Value = CDate(InstantText)
-        picker.Bounds = New Rectangle(Bounds.X + _TextMargin, Bounds.Y + _ButtonMargin, Bounds.Width - _TextMargin * 2, Bounds.Height - _ButtonMargin)
+        picker.Bounds = New Rectangle(Bounds.X + _MarginX, Bounds.Y + _MarginY, Bounds.Width - _MarginX * 2, Bounds.Height - _MarginY)
         picker.Enabled = Not ([ReadOnly] Or Me.ReadOnly Or DataGridTableStyle.ReadOnly)
         _IsEditing = False
         picker.Visible = CellIsVisible
