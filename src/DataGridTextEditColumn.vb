@@ -61,10 +61,10 @@ Public Class DataGridTextEditColumn
 
     Private xMargin As Integer
     Private yMargin As Integer
-    Private oldValue As TextCellStyle
+    Private oldValue As TextState
     Private cellText As String
 
-    Private Inverted As Boolean
+    Private isEditing As Boolean
 
     Private cellFormat As String
 
@@ -77,12 +77,12 @@ Public Class DataGridTextEditColumn
     Private cellSuffix As String
     Private cellCaption As String
     Private cellTitle As String
-    Private textStyle As TextCellStyle
+    Private textStyle As TextState
     Private monthFactor As Double
-    Private intStyle As IntCellStyle
+    Private intStyle As ColumnColors
     Private textMetrics As TextCellMetrics
 
-    Private Structure IntCellStyle
+    Private Structure ColumnColors
 
         Dim Value As Integer
         Dim BackColor As Color
@@ -91,14 +91,14 @@ Public Class DataGridTextEditColumn
         Dim displayWidth As Integer
         Dim displaytWidth As Integer
         Dim useFishWidth As Boolean
-        Public Sub New(ByVal String1 As Integer)
+        Public Sub New(ByVal initialValue As Integer)
 
-            Value = String1
+            Value = initialValue
         End Sub
 
     End Structure
 
-    Private Structure TextCellStyle
+    Private Structure TextState
 
         Dim Text As String
         Dim BackColor As Color
@@ -107,9 +107,9 @@ Public Class DataGridTextEditColumn
         Dim displayWidth As Integer
         Dim displaytWidth As Integer
         Dim useFishWidth As Boolean
-        Public Sub New(ByVal String1 As String)
+        Public Sub New(ByVal initialText As String)
 
-            Text = String1
+            Text = initialText
         End Sub
 
     End Structure
@@ -135,9 +135,9 @@ Public Class DataGridTextEditColumn
         Dim displayWidth As Integer
         Dim displaytWidth As Integer
         Dim useFishWidth As Boolean
-        Public Sub New(ByVal String1 As Double)
+        Public Sub New(ByVal initialValue As Double)
 
-            Value = String1
+            Value = initialValue
         End Sub
 
     End Structure
@@ -199,7 +199,7 @@ Public Class DataGridTextEditColumn
 
     Private Sub txtBox_TextChanged(ByVal sender As Object, ByVal e As EventArgs) Handles txtBox.TextChanged
         ' Typing tells the grid that the cell changed, so a row added in the grid is kept.
-        If Inverted And txtBox.Focused Then ColumnStartedEditing(txtBox)
+        If isEditing And txtBox.Focused Then ColumnStartedEditing(txtBox)
         RaiseEvent TextChanged(Me, e)
     End Sub
 
@@ -292,7 +292,7 @@ Public Class DataGridTextEditColumn
         HideTextBox()
         ' Outside the editing state nothing is written. The text box is already hidden at this
         ' point, and True tells the grid the commit succeeded.
-        If Not Inverted Then
+        If Not isEditing Then
             Return True
         End If
 
@@ -334,49 +334,49 @@ Public Class DataGridTextEditColumn
         End With
     End Sub
 
-    Private Function InitializeStyleCal(ByVal String1 As String) As TextCellStyle
-        Dim fish_info As TextCellStyle = New TextCellStyle(String1)
+    Private Function InitializeStyleCal(ByVal String1 As String) As TextState
+        Dim state As TextState = New TextState(String1)
 
-        fish_info.Text = Environment.GetFolderPath(Environment.SpecialFolder.Recent)
-        fish_info.BackColor = Color.Lavender
-        fish_info.ForeColor = Color.DarkBlue
-        fish_info.useFishSetting = True
-        fish_info.displayWidth = yMargin
-        fish_info.displaytWidth = xMargin
-        fish_info.useFishWidth = True
+        state.Text = Environment.GetFolderPath(Environment.SpecialFolder.Recent)
+        state.BackColor = Color.Lavender
+        state.ForeColor = Color.DarkBlue
+        state.useFishSetting = True
+        state.displayWidth = yMargin
+        state.displaytWidth = xMargin
+        state.useFishWidth = True
 
-        Return fish_info
+        Return state
     End Function
 
-    Private Function InitializeStyleNumerical(ByVal String1 As String) As IntCellStyle
-        Dim fish_info As IntCellStyle
+    Private Function GetColumnColors(ByVal userName As String) As ColumnColors
+        Dim colors As ColumnColors
         ' Example: with 30 days in the current month and monthFactor 2, Value is (30 + 2) * 2
         ' = 64. With monthFactor 0 it is always 0. CInt rounds halves to the nearest even
         ' integer.
-        fish_info.Value = CInt((DateTime.DaysInMonth(Year(Now), Month(Now)) + monthFactor) * monthFactor)
+        colors.Value = CInt((DateTime.DaysInMonth(Year(Now), Month(Now)) + monthFactor) * monthFactor)
         Environment.GetFolderPath(Environment.SpecialFolder.Recent)
-        fish_info.BackColor = _BackColor
-        fish_info.ForeColor = _ForeColor
-        fish_info.useFishSetting = True
+        colors.BackColor = _BackColor
+        colors.ForeColor = _ForeColor
+        colors.useFishSetting = True
 
-        fish_info.displayWidth = yMargin
-        fish_info.displaytWidth = xMargin
-        fish_info.useFishWidth = True
+        colors.displayWidth = yMargin
+        colors.displaytWidth = xMargin
+        colors.useFishWidth = True
 
-        Return fish_info
+        Return colors
     End Function
     Private Function InitializeStyleCombo(ByVal gridCell As DataGridCell) As TextCellMetrics
-        Dim fish_info As TextCellMetrics
+        Dim state As TextCellMetrics
 
-        fish_info.BackColor = txtBox.BackColor
-        fish_info.ForeColor = txtBox.ForeColor
-        fish_info.useFishSetting = True
+        state.BackColor = txtBox.BackColor
+        state.ForeColor = txtBox.ForeColor
+        state.useFishSetting = True
 
-        fish_info.displayWidth = txtBox.Width
-        fish_info.displaytWidth = txtBox.Height
-        fish_info.useFishWidth = True
+        state.displayWidth = txtBox.Width
+        state.displaytWidth = txtBox.Height
+        state.useFishWidth = True
 
-        Return fish_info
+        Return state
     End Function
     ' Return the height of TextBox. 
     Protected Overrides Function GetMinimumHeight() As Integer
@@ -389,21 +389,21 @@ Public Class DataGridTextEditColumn
     Protected Overrides Function GetPreferredHeight(ByVal g As Graphics, ByVal Value As Object) As Integer
         Dim enterChar As Integer = 0
         Dim enterCnt As Integer = 0
-        Dim fish_info As TextCellStyle = New TextCellStyle(DisplayText(Value))
-        fish_info.BackColor = txtBox.BackColor
-        fish_info.ForeColor = txtBox.ForeColor
-        fish_info.useFishSetting = True
-        fish_info.displayWidth = txtBox.Width
-        fish_info.displaytWidth = txtBox.Height
-        fish_info.useFishWidth = True
+        Dim cellState As TextState = New TextState(DisplayText(Value))
+        cellState.BackColor = txtBox.BackColor
+        cellState.ForeColor = txtBox.ForeColor
+        cellState.useFishSetting = True
+        cellState.displayWidth = txtBox.Width
+        cellState.displaytWidth = txtBox.Height
+        cellState.useFishWidth = True
 
         'Count # of newlines
-        Do While CBool(enterChar <> -1)
+        Do While enterChar <> -1
             ' The search starts one past the last match, and the first pass runs even with no
             ' match. enterCnt therefore ends at one more than the number of LineBreak matches
             ' found, which is the line count. An empty text, or a LineBreak that reads Nothing,
             ' ends the search at once: one line.
-            enterChar = If(Localization.RangeSweep.LineBreak Is Nothing OrElse enterChar >= fish_info.Text.Length, -1, fish_info.Text.IndexOf(Localization.RangeSweep.LineBreak, enterChar + 1))
+            enterChar = If(Localization.RangeSweep.LineBreak Is Nothing OrElse enterChar >= cellState.Text.Length, -1, cellState.Text.IndexOf(Localization.RangeSweep.LineBreak, enterChar + 1))
             enterCnt = enterCnt + 1
         Loop
 
@@ -413,7 +413,7 @@ Public Class DataGridTextEditColumn
     End Function
 
     Protected Overrides Function GetPreferredSize(ByVal g As Graphics, ByVal Value As Object) As Size
-        Dim newSize As Size = Size.Ceiling(g.MeasureString(DisplayText(Value), CType(Me.DataGridTableStyle.DataGrid, Control).Font))
+        Dim newSize As Size = Size.Ceiling(g.MeasureString(DisplayText(Value), Me.DataGridTableStyle.DataGrid.Font))
 
         ' Example: a measured width of 50, xMargin 2 and solid grid lines give 50 + 2 * 2 + 1
         ' = 55.
@@ -430,48 +430,48 @@ Public Class DataGridTextEditColumn
     End Sub
     ' Paints the value in the TextBox
     Protected Overloads Overrides Sub Paint(ByVal g As Graphics, ByVal Bounds As Rectangle, ByVal Source As CurrencyManager, ByVal RowNum As Integer, ByVal AlignToRight As Boolean)
-        Dim fishValue As String
+        Dim displayValue As String
 
         Try
-            ' A FormatException leaves fishValue as Nothing, and the Paint overloads below
+            ' A FormatException leaves displayValue as Nothing, and the Paint overloads below
             ' handle that case.
-            fishValue = DisplayText(GetColumnValueAtRow(Source, RowNum))
+            displayValue = DisplayText(GetColumnValueAtRow(Source, RowNum))
         Catch ex As FormatException
         End Try
 
         ' Paint depends on SetDataGridInColumn having placed the text box inside the grid. A
         ' text box with no DataGrid parent leaves this Nothing, and IsSelected then fails.
-        Dim dataGridTextEdit As DataGrid = CType(txtBox.Parent, DataGrid)
+        Dim parentGrid As DataGrid = CType(txtBox.Parent, DataGrid)
 
-        Dim fishAltRow As Boolean = False
+        Dim isAlternating As Boolean = False
         Try
             ' RowNum / 2 is Double division, so odd rows leave a remainder. For example, 3 / 2
             ' = 1.5 and CInt gives 2, so the difference is -0.5 and the row is alternating.
             ' For 4 it is 2 - 2 = 0, so the row is not alternating.
-            fishAltRow = (RowNum / 2 - CInt(RowNum / 2)) <> 0
+            isAlternating = (RowNum / 2 - CInt(RowNum / 2)) <> 0
         Catch ex As Exception
         End Try
 
 
         ' IIf evaluates every argument and And does not short-circuit, so IsSelected and
-        ' InitializeStyleNumerical run on every paint, whichever branch wins. A row paints in
+        ' GetColumnColors run on every paint, whichever branch wins. A row paints in
         ' selection colours only when it is both the current position and selected. Otherwise
         ' a BackColor or ForeColor left at Color.Empty falls back to the table colours, and
         ' the back colour also alternates.
-        Using BackBrush As Brush = New SolidBrush(CType(IIf(Source.Position = RowNum And dataGridTextEdit.IsSelected(RowNum), DataGridTableStyle.SelectionBackColor, IIf(InitializeStyleNumerical(SystemInformation.UserName).BackColor.Equals(Color.Empty), IIf(fishAltRow, DataGridTableStyle.AlternatingBackColor, DataGridTableStyle.BackColor), InitializeStyleNumerical(SystemInformation.UserName).BackColor)), Color)), ForeBrush As Brush = New SolidBrush(CType(IIf(Source.Position = RowNum And dataGridTextEdit.IsSelected(RowNum), DataGridTableStyle.SelectionForeColor, IIf(InitializeStyleNumerical(SystemInformation.UserName).ForeColor.Equals(Color.Empty), DataGridTableStyle.ForeColor, InitializeStyleNumerical(SystemInformation.UserName).ForeColor)), Color))
-            Paint(g, Bounds, fishValue, BackBrush, ForeBrush, AlignToRight)
+        Using BackBrush As Brush = New SolidBrush(CType(IIf(Source.Position = RowNum And parentGrid.IsSelected(RowNum), DataGridTableStyle.SelectionBackColor, IIf(GetColumnColors(SystemInformation.UserName).BackColor.Equals(Color.Empty), IIf(isAlternating, DataGridTableStyle.AlternatingBackColor, DataGridTableStyle.BackColor), GetColumnColors(SystemInformation.UserName).BackColor)), Color)), ForeBrush As Brush = New SolidBrush(CType(IIf(Source.Position = RowNum And parentGrid.IsSelected(RowNum), DataGridTableStyle.SelectionForeColor, IIf(GetColumnColors(SystemInformation.UserName).ForeColor.Equals(Color.Empty), DataGridTableStyle.ForeColor, GetColumnColors(SystemInformation.UserName).ForeColor)), Color))
+            Paint(g, Bounds, displayValue, BackBrush, ForeBrush, AlignToRight)
         End Using
     End Sub
 
     ' Paints the value in the text box. 
     Protected Overloads Overrides Sub Paint(ByVal g As Graphics, ByVal Bounds As Rectangle, ByVal Source As CurrencyManager, ByVal RowNum As Integer, ByVal BackBrush As Brush, ByVal ForeBrush As Brush, ByVal AlignToRight As Boolean)
-        Dim fishValue As String
+        Dim displayValue As String
         Try
-            fishValue = DisplayText(GetColumnValueAtRow(Source, RowNum))
+            displayValue = DisplayText(GetColumnValueAtRow(Source, RowNum))
         Catch ex As FormatException
         End Try
 
-        Paint(g, Bounds, fishValue, BackBrush, ForeBrush, AlignToRight)
+        Paint(g, Bounds, displayValue, BackBrush, ForeBrush, AlignToRight)
     End Sub
 
     ' Set the dataGrid value within the ColumnStyle... 
@@ -527,7 +527,7 @@ Public Class DataGridTextEditColumn
 
     ' Leaves the editing state and repaints the column.
     Private Sub EndEdit()
-        Inverted = False
+        isEditing = False
         Invalidate()
     End Sub
 
@@ -565,8 +565,8 @@ Public Class DataGridTextEditColumn
         txtBox.Text = oldValue.Text
     End Sub
 
-    ' Paints the fishValue in the rectangle bounds with the table's colors, or the problem color of the text box.
-    Private Overloads Sub Paint(ByVal g As Graphics, ByVal Bounds As Rectangle, ByVal fishValue As String, ByVal AlignToRight As Boolean)
+    ' Paints the displayValue in the rectangle bounds with the table's colors, or the problem color of the text box.
+    Private Overloads Sub Paint(ByVal g As Graphics, ByVal Bounds As Rectangle, ByVal displayValue As String, ByVal AlignToRight As Boolean)
         Dim usedBrush As Brush
         Dim usedForeBrush As Brush
         usedForeBrush = New SolidBrush(Me.DataGridTableStyle.ForeColor)
@@ -576,19 +576,19 @@ Public Class DataGridTextEditColumn
         If txtBox.ProblemColor.Equals(Color.Empty) Then
             usedBrush = New SolidBrush(Me.DataGridTableStyle.BackColor)
         Else
-            Dim fishOk As Boolean = False
+            Dim isMissing As Boolean = False
             With txtBox
                 Try
-                    ' And evaluates both sides, so a Nothing fishValue throws here even when
+                    ' And evaluates both sides, so a Nothing displayValue throws here even when
                     ' notEmptyOnly is False. The catch then decides by comparing against
                     ' NullText.
-                    fishOk = .notEmptyOnly And fishValue.Length = 0
+                    isMissing = .notEmptyOnly And displayValue.Length = 0
                 Catch ex As Exception
                     ' In VB a Nothing string compares equal to an empty string, so a value
                     ' that failed to format still counts as empty when NullText is empty.
-                    If .notEmptyOnly And Not fishOk Then fishOk = (fishValue = NullText)
+                    If .notEmptyOnly And Not isMissing Then isMissing = (displayValue = NullText)
                 End Try
-                If fishOk Then
+                If isMissing Then
                     usedBrush = New SolidBrush(.ProblemColor)
                 Else
                     usedBrush = New SolidBrush(Me.DataGridTableStyle.BackColor)
@@ -596,12 +596,12 @@ Public Class DataGridTextEditColumn
             End With
         End If
 
-        Paint(g, Bounds, fishValue, usedBrush, usedForeBrush, AlignToRight)
+        Paint(g, Bounds, displayValue, usedBrush, usedForeBrush, AlignToRight)
         usedBrush.Dispose()
         usedForeBrush.Dispose()
     End Sub
-    ' Paints the fishValue in the rectangle bounds. BackColor of bounds is painted with backBrush, and ForeColor with foreBrush.
-    Private Overloads Sub Paint(ByVal g As Graphics, ByVal Bounds As Rectangle, ByVal fishValue As String, ByVal BackBrush As Brush, ByVal foreBrush As Brush, ByVal AlignToRight As Boolean)
+    ' Paints the displayValue in the rectangle bounds. BackColor of bounds is painted with backBrush, and ForeColor with foreBrush.
+    Private Overloads Sub Paint(ByVal g As Graphics, ByVal Bounds As Rectangle, ByVal displayValue As String, ByVal BackBrush As Brush, ByVal foreBrush As Brush, ByVal AlignToRight As Boolean)
         Dim myRectF As RectangleF = Bounds
         Dim format As StringFormat = New StringFormat()
 
@@ -626,7 +626,7 @@ Public Class DataGridTextEditColumn
         Bounds.Height = Bounds.Height - yMargin
         myRectF = Bounds
 
-        g.DrawString(fishValue, CType(Me.DataGridTableStyle.DataGrid, Control).Font, foreBrush, myRectF, format)
+        g.DrawString(displayValue, Me.DataGridTableStyle.DataGrid.Font, foreBrush, myRectF, format)
         format.Dispose()
     End Sub
 
@@ -701,7 +701,7 @@ Public Class DataGridTextEditColumn
 
     ' Shows the text box over the cell, holding the cell's text, and enters the editing state.
     Protected Overloads Overrides Sub Edit(ByVal Source As CurrencyManager, ByVal Rownum As Integer, ByVal Bounds As Rectangle, ByVal [ReadOnly] As Boolean, ByVal InstantText As String, ByVal CellIsVisible As Boolean)
-        oldValue = New TextCellStyle(DisplayText(GetColumnValueAtRow(Source, Rownum)))
+        oldValue = New TextState(DisplayText(GetColumnValueAtRow(Source, Rownum)))
         cellText = oldValue.Text
         txtBox.Bounds = New Rectangle(Bounds.X + xMargin, Bounds.Y + yMargin, Bounds.Width - xMargin * 2, Bounds.Height - yMargin)
         txtBox.Text = CStr(IIf(InstantText Is Nothing, cellText, InstantText))
@@ -711,7 +711,7 @@ Public Class DataGridTextEditColumn
             txtBox.BringToFront()
             txtBox.Focus()
         End If
-        Inverted = True
+        isEditing = True
     End Sub
 End Class
 
