@@ -65,10 +65,10 @@ Public Class DataGridComboBox
     Private FoundSame As Boolean
 
     ' declare variables for datagrid in search for
-    Dim dgx As DataGrid
-    Dim dsx As DataSet
-    Dim dtx As DataTable ' the table in grid
-    Dim drx As DataRow
+    Dim masterGrid As DataGrid
+    Dim masterDataSet As DataSet
+    Dim masterTable As DataTable ' the table in grid
+    Dim listRow As DataRow
 
     Dim GP As GraphicsPath
     Dim PointA As PointF
@@ -84,12 +84,12 @@ Public Class DataGridComboBox
         ButtonColor = Color.LightBlue
     End Sub
 
-#Region " Fill1"
+#Region " Combo_DataSourceChanged"
     ''' <summary>
     ''' _Recordset is captured from DataSource only on the first call, so later calls keep using
     ''' that first table. DataSource must be a DataTable then.
     ''' </summary>
-    Private Sub Fill1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.DataSourceChanged
+    Private Sub Combo_DataSourceChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.DataSourceChanged
         Dim Combo As System.Windows.Forms.ComboBox
         Combo = DirectCast(sender, System.Windows.Forms.ComboBox)
 
@@ -111,19 +111,19 @@ Public Class DataGridComboBox
     End Sub
 #End Region
 
-#Region " ComboBoxSearchKeyUpAndDown"
+#Region " ComboBoxSearch_TextChanged"
     ' populates the combobox as you type
-    Private Sub ComboBoxSearchKeyUpAndDown(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.TextChanged
+    Private Sub ComboBoxSearch_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.TextChanged
 
 
-        ' Autocompletes the typed text. The first cc characters of each row's DisplayMember are
-        ' compared with the first cc typed characters, where cc is the caret position. The first
+        ' Autocompletes the typed text. The first caretPos characters of each row's DisplayMember are
+        ' compared with the first caretPos typed characters, where caretPos is the caret position. The first
         ' row in table order that matches replaces the text. With "Apple" and "Apricot", typing
         ' "Apr" gives "Apricot" with the caret at 3. With no match, "Apx" becomes "Ap" with the
         ' caret at 2. A caret at 0 does nothing, and errors are ignored.
         Dim Combo As System.Windows.Forms.ComboBox
-        Dim c As SearchState
-        Dim cc As Integer
+        Dim typed As SearchState
+        Dim caretPos As Integer
 
         If SearchInList = False Then
             Exit Sub
@@ -135,18 +135,18 @@ Public Class DataGridComboBox
 
             ' The typed text is kept before Combo.Text is overwritten, so the no-match branch
             ' still sees what the user entered.
-            c.Text = Combo.Text
-            cc = Combo.SelectionStart
+            typed.Text = Combo.Text
+            caretPos = Combo.SelectionStart
 
             ''if backspace was pressed delete the char prior to
             ''selection start or text.length.
-            If cc <> 0 Then
+            If caretPos <> 0 Then
 
                 FoundSame = False
 
                 For structRecord.Index = 0 To _Recordset.Rows.Count - 1
 
-                    If CBool(IIf(CaseSensitiveSearch, StrComp(Mid(_Recordset.Rows(structRecord.Index).Item(Combo.DisplayMember).ToString, 1, cc), Mid(c.Text, 1, cc)) = 0, StrComp(UCase(Mid(_Recordset.Rows(structRecord.Index).Item(Combo.DisplayMember).ToString, 1, cc)), UCase(Mid(c.Text, 1, cc))) = 0)) Then
+                    If CBool(IIf(CaseSensitiveSearch, StrComp(Mid(_Recordset.Rows(structRecord.Index).Item(Combo.DisplayMember).ToString, 1, caretPos), Mid(typed.Text, 1, caretPos)) = 0, StrComp(UCase(Mid(_Recordset.Rows(structRecord.Index).Item(Combo.DisplayMember).ToString, 1, caretPos)), UCase(Mid(typed.Text, 1, caretPos))) = 0)) Then
 
                         'if a match has been found set the text currently
                         'displayed and assign the selection start to the
@@ -155,7 +155,7 @@ Public Class DataGridComboBox
                         Combo.Text = _Recordset.Rows(structRecord.Index).Item(Combo.DisplayMember).ToString
                         ' Assigning Text moves the caret, so it is put back after the typed
                         ' prefix, leaving the completed tail after it.
-                        Combo.SelectionStart = cc
+                        Combo.SelectionStart = caretPos
                         FoundSame = True
                         Exit For
                     End If
@@ -165,8 +165,8 @@ Public Class DataGridComboBox
                 'character just entered.
 
                 If FoundSame = False Then
-                    Combo.Text = Mid(c.Text, 1, cc - 1) & Mid(c.Text, cc + 1)
-                    Combo.SelectionStart = cc - 1
+                    Combo.Text = Mid(typed.Text, 1, caretPos - 1) & Mid(typed.Text, caretPos + 1)
+                    Combo.SelectionStart = caretPos - 1
                 End If
 
             End If
@@ -193,7 +193,7 @@ Public Class DataGridComboBox
 
             Dim currentrecord As RowCursor = New RowCursor(0)
             Dim i As Integer
-            Dim xx As Point
+            Dim boxLocation As Point
             Dim AffectedRows As DataRowCollection
 
 
@@ -259,18 +259,18 @@ Public Class DataGridComboBox
                     ddHeight = SystemInformation.VirtualScreen.Height / 2 - 50
                 End If
 
-                xx = box.Location
+                boxLocation = box.Location
 
                 ' Adding Location and then subtracting Top cancels out, leaving the box's own
                 ' screen top. The window therefore opens just below the box.
-                .Top = box.PointToScreen(xx).Y - box.Top + box.Height
+                .Top = box.PointToScreen(boxLocation).Y - box.Top + box.Height
                 ' If fewer than ddHeight pixels remain below, the window opens above the box
                 ' instead.
                 If SystemInformation.VirtualScreen.Height - .Top <= ddHeight Then
-                    .Top = box.PointToScreen(xx).Y - box.Top - ddHeight
+                    .Top = box.PointToScreen(boxLocation).Y - box.Top - ddHeight
                 End If
 
-                .Left = box.PointToScreen(xx).X - box.Left
+                .Left = box.PointToScreen(boxLocation).X - box.Left
                 ' Width is set only when allDictionaryColumns is 0, making it 15 pixels wider than
                 ' the box.
                 If allDictionaryColumns = 0 Then
@@ -290,7 +290,7 @@ Public Class DataGridComboBox
                 'On user exit from the DG, Return a value for the current row of the dictionary
                 If ChildFields IsNot Nothing AndAlso ChildFields(0) <> "" Then
 
-                    Dim Curr As DataView
+                    Dim currentView As DataView
                     Dim CurrentViewManager As DataViewManager
 
                     ' When nothing changed, GetChanges returns Nothing and reading Rows throws.
@@ -311,7 +311,7 @@ Public Class DataGridComboBox
                             _Recordset.AcceptChanges()
 
                             'code to link pairings to master table
-                            dgx = box.Parent
+                            masterGrid = box.Parent
 
                             'get the source of the datagrid
                             'search objects currently in main form that could
@@ -322,15 +322,15 @@ Public Class DataGridComboBox
                                 ' The grid's DataSource is tried as a DataSet with DataMember,
                                 ' then as a DataView, then as a DataViewManager. Each failure
                                 ' falls through to the next.
-                                dsx = dgx.DataSource
-                                dtx = dsx.Tables(dgx.DataMember.ToString)
+                                masterDataSet = masterGrid.DataSource
+                                masterTable = masterDataSet.Tables(masterGrid.DataMember.ToString)
                             Catch ee As Exception
                                 Try
-                                    Curr = dgx.DataSource
-                                    dtx = Curr.Table
+                                    currentView = masterGrid.DataSource
+                                    masterTable = currentView.Table
                                 Catch ex As Exception
-                                    CurrentViewManager = dgx.DataSource
-                                    dtx = CurrentViewManager.DataSet.Tables(dgx.DataMember.ToString)
+                                    CurrentViewManager = masterGrid.DataSource
+                                    masterTable = CurrentViewManager.DataSet.Tables(masterGrid.DataMember.ToString)
                                 End Try
 
                             End Try
@@ -339,13 +339,13 @@ Public Class DataGridComboBox
                             ' master row, not only the rows that changed. That row is taken from
                             ' the grid's own list, which may be sorted or filtered, so its position
                             ' in the table can differ from the grid's row number.
-                            For Each drx In _Recordset.Rows
+                            For Each listRow In _Recordset.Rows
 
                                 ' At most 256 pairs are read, and the loop stops at the first
                                 ' empty child name or at the end of the array.
                                 For i = 0 To Math.Min(255, ChildFields.Length - 1)
                                     If ChildFields(i) <> "" Then
-                                        drx(ChildFields(i)) = CType(dgx.BindingContext(dgx.DataSource, dgx.DataMember).Current, DataRowView).Row.Item(MasterFields(i))
+                                        listRow(ChildFields(i)) = CType(masterGrid.BindingContext(masterGrid.DataSource, masterGrid.DataMember).Current, DataRowView).Row.Item(MasterFields(i))
                                     Else
                                         Exit For
                                     End If
@@ -489,8 +489,8 @@ Public Property ButtonColor() As System.Drawing.Color
         Public Height As Integer
         Public Enabled As Boolean
 
-        Public Sub New(ByVal String1 As Integer)
-            Index = String1
+        Public Sub New(ByVal initialIndex As Integer)
+            Index = initialIndex
         End Sub
     End Structure
 
@@ -506,8 +506,8 @@ Public Property ButtonColor() As System.Drawing.Color
         Public Length As Integer
         Public Enabled As Boolean
 
-        Public Sub New(ByVal String1 As String)
-            Text = String1
+        Public Sub New(ByVal initialText As String)
+            Text = initialText
         End Sub
     End Structure
 #End Region
