@@ -99,7 +99,7 @@ Public Class frmDG
                 cm = Me.BindingContext(Tbl)
 
                 Dim i As Integer
-                Dim dcBGround As DataColumn
+                Dim dcColumn As DataColumn
                 ' The built-in styling ignores every DG field.
                 If Me.DGColumns Is Nothing Then
                     If Me.allDictionaryColumns > 0 Then
@@ -118,8 +118,8 @@ Public Class frmDG
                             If dWidth <= 0 Then dWidth = 35
                             With .GridColumnStyles
                                 i = 0
-                                For Each dcBGround In Tbl.Columns()
-                                    Dim bFound As Boolean = True
+                                For Each dcColumn In Tbl.Columns()
+                                    Dim bShow As Boolean = True
                                     ' With allDictionaryColumns = 2 and a non-empty first entry,
                                     ' the columns named in ChildFields are hidden. Any other value
                                     ' above 0 shows every column.
@@ -129,16 +129,16 @@ Public Class frmDG
                                             ' An empty entry ends the list, so names after it are
                                             ' ignored.
                                             If Me.ChildFields(c) = "" Then Exit For
-                                            bFound = Not (Me.ChildFields(c) = dcBGround.ColumnName)
-                                            If Not bFound Then Exit For
+                                            bShow = Not (Me.ChildFields(c) = dcColumn.ColumnName)
+                                            If Not bShow Then Exit For
                                         Next
                                     End If
-                                    If bFound Then
-                                        .Add(New DataGridTextBoxColumn(cm.GetItemProperties.Item(dcBGround.ColumnName)))
+                                    If bShow Then
+                                        .Add(New DataGridTextBoxColumn(cm.GetItemProperties.Item(dcColumn.ColumnName)))
                                         ' i counts only the columns added so far, so it indexes
                                         ' the style just added, not the table column.
-                                        .Item(i).MappingName = dcBGround.ColumnName
-                                        .Item(i).HeaderText = dcBGround.ColumnName
+                                        .Item(i).MappingName = dcColumn.ColumnName
+                                        .Item(i).HeaderText = dcColumn.ColumnName
                                         ' Empty NullText shows DBNull as a blank cell instead of
                                         ' the grid's default "(null)".
                                         .Item(i).NullText = String.Empty
@@ -239,10 +239,10 @@ Public Class frmDG
                     .ReadOnly = Me.DGReadOnly
                     .ParentRowsBackColor = Me.DGParentRowsBackColor
                     .ParentRowsForeColor = Me.DGParentRowsForeColor
-                    Dim x As Integer
-                    ' x is the auto width: 20 px of margin and chrome plus every column width.
-                    ' With 1 + 17 + 2 + 20 = 40 and columns of 100 and 150 px, x is 290.
-                    x = SystemInformation.BorderSize.Width + SystemInformation.VerticalScrollBarWidth + SystemInformation.Border3DSize.Width + 20
+                    Dim autoWidth As Integer
+                    ' autoWidth is the automatic width: 20 px of margin and chrome plus every column width.
+                    ' With 1 + 17 + 2 + 20 = 40 and columns of 100 and 150 px, autoWidth is 290.
+                    autoWidth = SystemInformation.BorderSize.Width + SystemInformation.VerticalScrollBarWidth + SystemInformation.Border3DSize.Width + 20
                     With Me.ts
                         .MappingName = Tbl.TableName
                         .BackColor = Me.DGRowsBackColor
@@ -256,7 +256,7 @@ Public Class frmDG
                         For Each colStyle As DataGridColumnStyle In Me.DGColumns
                             ' The caller's own column style objects are added to ts.
                             .GridColumnStyles.Add(colStyle)
-                            x += colStyle.Width
+                            autoWidth += colStyle.Width
                         Next
                         Dim dWidth As Integer
                         dWidth = (Me.Width - .RowHeaderWidth) - SystemInformation.BorderSize.Width - SystemInformation.VerticalScrollBarWidth - SystemInformation.Border3DSize.Width - 10
@@ -265,7 +265,7 @@ Public Class frmDG
 
                     ' A DGWidth or DGHeight of 0 or less keeps the automatic width and the current
                     ' height.
-                    Me.Width = IIf(Me.DGWidth > 0, Me.DGWidth, x)
+                    Me.Width = IIf(Me.DGWidth > 0, Me.DGWidth, autoWidth)
                     Me.Height = IIf(Me.DGHeight > 0, Me.DGHeight, Me.Height)
                     Me.btnCancel.Left = Me.Width - 70
                     Me.btnOk.Left = Me.Width - 36
@@ -348,16 +348,16 @@ Public Class frmDG
         i = DataGrid1.CurrentRowIndex()
         Try
             DataGrid1.Update()
-            Dim X As Integer
+            Dim newRow As Integer
             Dim NewCell As DataGridCell
-            Dim Y As DataGridCell
+            Dim currentCell As DataGridCell
             ' Moving the current cell to a neighbouring row ends any edit in progress on row i
             ' before the form closes. Row 0 moves to row 1 and any other row moves up one, so row
             ' 5 moves to row 4. Errors are swallowed, so ReturnRow is still i and the form still
             ' closes.
-            X = i + IIf(i = 0, 1, -1)
-            Y = Me.DataGrid1.CurrentCell
-            NewCell = New DataGridCell(X, Y.ColumnNumber)
+            newRow = i + IIf(i = 0, 1, -1)
+            currentCell = Me.DataGrid1.CurrentCell
+            NewCell = New DataGridCell(newRow, currentCell.ColumnNumber)
 
             DataGrid1.CurrentCell = NewCell
 
@@ -411,13 +411,13 @@ Public Class frmDG
     Private Function MakeImage(ByVal Data As String) As System.Drawing.Image
         ' An image that was never assigned gives no image.
         If Data Is Nothing Then Return Nothing
-        Dim B As System.Text.Encoding
-        B = System.Text.Encoding.Default
-        Dim Dt() As Byte
-        ReDim Dt(Data.Length - 1)
-        Dt = B.GetBytes(Data.ToCharArray)
+        Dim ansiEncoding As System.Text.Encoding
+        ansiEncoding = System.Text.Encoding.Default
+        Dim imageBytes() As Byte
+        ReDim imageBytes(Data.Length - 1)
+        imageBytes = ansiEncoding.GetBytes(Data.ToCharArray)
         ' The stream stays open because Image.FromStream needs it for the life of the image.
-        Return System.Drawing.Image.FromStream(New System.IO.MemoryStream(Dt))
+        Return System.Drawing.Image.FromStream(New System.IO.MemoryStream(imageBytes))
     End Function
     Private Structure IntGridState
         Dim Value As Integer
@@ -427,8 +427,8 @@ Public Class frmDG
         Dim Width As Integer
         Dim Extra As Integer
         Dim IsLoaded As Boolean
-        Public Sub New(ByVal String1 As Integer)
-            Value = String1
+        Public Sub New(ByVal initialValue As Integer)
+            Value = initialValue
         End Sub
     End Structure
     Private Structure TextGridState
@@ -439,8 +439,8 @@ Public Class frmDG
         Dim Width As Integer
         Dim Extra As Integer
         Dim IsLoaded As Boolean
-        Public Sub New(ByVal String1 As String)
-            Text = String1
+        Public Sub New(ByVal initialText As String)
+            Text = initialText
         End Sub
     End Structure
     ''' <summary>
@@ -465,8 +465,8 @@ Public Class frmDG
         Dim Width As Integer
         Dim Extra As Integer
         Dim IsLoaded As Boolean
-        Public Sub New(ByVal String1 As Double)
-            Value = String1
+        Public Sub New(ByVal initialValue As Double)
+            Value = initialValue
         End Sub
     End Structure
     Private Structure PlainTextState
