@@ -8,7 +8,7 @@ Public Class RSLabel
 
     Protected Overrides Function ProcessKeyMessage(ByRef m As System.Windows.Forms.Message) As Boolean
 
-        PreProcessKey = (CType(m.WParam, System.IntPtr).ToInt32())
+        PreProcessKey = (m.WParam.ToInt32())
 
         ' False leaves the key unhandled so default processing continues.
         Return False
