@@ -99,15 +99,11 @@ Public Class DataGridMemoColumn
     End Sub
 
     Protected Overrides Sub Paint(ByVal g As System.Drawing.Graphics, ByVal Bounds As System.Drawing.Rectangle, ByVal Source As System.Windows.Forms.CurrencyManager, ByVal RowNum As Integer, ByVal AlignToRight As Boolean)
-        Dim txt As String = TextOf(GetColumnValueAtRow(Source, RowNum))
-
-        Paint(g, Bounds, txt, AlignToRight)
+        Paint(g, Bounds, TextOf(GetColumnValueAtRow(Source, RowNum)), AlignToRight)
     End Sub
 
     Protected Overloads Overrides Sub Paint(ByVal g As System.Drawing.Graphics, ByVal Bounds As System.Drawing.Rectangle, ByVal Source As System.Windows.Forms.CurrencyManager, ByVal RowNum As Integer, ByVal BackBrush As System.Drawing.Brush, ByVal ForeBrush As System.Drawing.Brush, ByVal AlignToRight As Boolean)
-        Dim txt As String = TextOf(GetColumnValueAtRow(Source, RowNum))
-
-        Paint(g, Bounds, txt, BackBrush, ForeBrush, AlignToRight)
+        Paint(g, Bounds, TextOf(GetColumnValueAtRow(Source, RowNum)), BackBrush, ForeBrush, AlignToRight)
     End Sub
 
     Private Overloads Sub Paint(ByVal g As System.Drawing.Graphics, ByVal Bounds As System.Drawing.Rectangle, ByVal txt As String, ByVal alignToRight As Boolean)
