@@ -228,7 +228,7 @@ Partial Public Class DataGridComboBoxColumn
     Private Sub _btn_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles BTN.Click
         Dim grid As DataGrid
         Dim ctr As Integer
-        Dim c As DataGridComboBox
+        Dim pairedCombo As DataGridComboBox
         Try
             If combo.ShowExtraButton And Not combo.CallDictionary Then
                 RaiseEvent ClickExtraButton(Me, e)
@@ -250,8 +250,8 @@ Partial Public Class DataGridComboBoxColumn
                     ' is used.
                     If InStr(grid.Controls(ctr).[GetType].ToString(), "DataGridComboBox", CompareMethod.Binary) > 0 And grid.Controls(ctr).Name <> String.Empty Then
                         If UCase(Mid(grid.Controls(ctr).Name, 1, 2)) = "CB" And Mid(grid.Controls(ctr).Name, 3) = Mid(BTN.Name, 3) Then                        ' Item found
-                            c = CType(grid.Controls(ctr), DataGridComboBox)
-                            c.DataGridComboBoxCallDictionary(c)
+                            pairedCombo = CType(grid.Controls(ctr), DataGridComboBox)
+                            pairedCombo.DataGridComboBoxCallDictionary(pairedCombo)
                             Exit For
                         End If
                     End If
@@ -420,7 +420,7 @@ Partial Public Class DataGridComboBoxColumn
 
         Dim oRow As DataRow
         Dim ctr, i As Integer
-        Dim DataTableColumns As DataRowCollection
+        Dim tableRows As DataRowCollection
         Dim refreshCell As TextState
         Dim userCell As TextState
         With combo
@@ -438,31 +438,31 @@ Partial Public Class DataGridComboBoxColumn
                 ' AcceptChanges removes rows marked deleted before the copy, since reading Item on
                 ' a deleted row would throw.
                 ResultsTable.AcceptChanges()
-                DataTableColumns = ResultsTable.Rows
-                For ctr = 0 To DataTableColumns.Count - 1
+                tableRows = ResultsTable.Rows
+                For ctr = 0 To tableRows.Count - 1
                     oRow = ResultsTable2.NewRow
                     ' Columns are copied by position, so ResultsTable2 needs at least as many
                     ' columns as ResultsTable, in the same order and with compatible types. The
                     ' same holds for ResultsTable_Aux below.
                     For i = 0 To ResultsTable.Columns.Count - 1
-                        If IsDBNull(DataTableColumns(ctr).Item(i)) Then
+                        If IsDBNull(tableRows(ctr).Item(i)) Then
                             oRow.Item(i) = Convert.DBNull
                         Else
-                            oRow.Item(i) = DataTableColumns(ctr).Item(i)
+                            oRow.Item(i) = tableRows(ctr).Item(i)
                         End If
                     Next
                     ResultsTable2.Rows.Add(oRow)
                 Next
                 ' copy the child joined data table
                 ResultsTable_Aux.AcceptChanges()
-                DataTableColumns = ResultsTable_Aux.Rows
-                For ctr = 0 To DataTableColumns.Count - 1
+                tableRows = ResultsTable_Aux.Rows
+                For ctr = 0 To tableRows.Count - 1
                     oRow = ResultsTable2.NewRow
                     For i = 0 To ResultsTable_Aux.Columns.Count - 1
-                        If IsDBNull(DataTableColumns(ctr).Item(i)) Then
+                        If IsDBNull(tableRows(ctr).Item(i)) Then
                             oRow.Item(i) = Convert.DBNull
                         Else
-                            oRow.Item(i) = DataTableColumns(ctr).Item(i)
+                            oRow.Item(i) = tableRows(ctr).Item(i)
                         End If
                     Next
                     ResultsTable2.Rows.Add(oRow)
@@ -544,7 +544,7 @@ Partial Public Class DataGridComboBoxColumn
     ''' text, or a LineBreakText that reads Nothing, gives one line.
     ''' </summary>
     Protected Overrides Function GetPreferredHeight(ByVal g As Graphics, ByVal Value As Object) As Integer
-        Dim preferredHeight As Integer = 0
+        Dim breakPos As Integer = 0
         Dim lines As Integer = 0
 
         Dim formattedString As TextState = New TextState(GetString(Value))
@@ -557,8 +557,8 @@ Partial Public Class DataGridComboBoxColumn
             .Visible = True
         End With
 
-        Do Until preferredHeight = -1
-            If RangeSweep.LineBreakText Is Nothing OrElse preferredHeight + 1 > formattedString.Text.Length Then preferredHeight = -1 Else preferredHeight = formattedString.Text.IndexOf(RangeSweep.LineBreakText, preferredHeight + 1)
+        Do Until breakPos = -1
+            If RangeSweep.LineBreakText Is Nothing OrElse breakPos + 1 > formattedString.Text.Length Then breakPos = -1 Else breakPos = formattedString.Text.IndexOf(RangeSweep.LineBreakText, breakPos + 1)
             lines = lines + 1
         Loop
         Return lines * combo.PreferredHeight + RowHeightPadding
