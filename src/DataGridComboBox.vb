@@ -57,7 +57,7 @@ Public Class DataGridComboBox
     Private structRecords As SearchState
     Private _Record As Object
     Private _Recordset, _Recordset1, _Recordset2 As DataTable
-    Private _IsEditingCombo As Boolean
+    Private _RecordsetCaptured As Boolean
     Private _ButtonBrush, _TextBrush, _ArrowBrush As Brush
     Private _ButtonColor As Color
     Private _borderStyle As System.Windows.Forms.BorderStyle
@@ -93,8 +93,8 @@ Public Class DataGridComboBox
         Dim Combo As System.Windows.Forms.ComboBox
         Combo = DirectCast(sender, System.Windows.Forms.ComboBox)
 
-        If Not _IsEditingCombo Then
-            _IsEditingCombo = True
+        If Not _RecordsetCaptured Then
+            _RecordsetCaptured = True
 
             'STEP 1 Assign the DataSource property of the combobox
             'to the _Recordset variable
