@@ -292,7 +292,7 @@ Public Class frmDG
     ''' <summary>
     ''' Runs on the grid's Enter event and fills in the row counter before any cell change.
     ''' </summary>
-    Private Sub DataGrid1_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles DataGrid1.Enter
+    Private Sub DataGrid1_Enter(ByVal sender As Object, ByVal e As System.EventArgs) Handles DataGrid1.Enter
         With myGrid
             .Table = DataGrid1.DataSource
             .BackColor = DataGrid1.BackColor
