@@ -1141,9 +1141,9 @@ Public Class DBTreeView
             ' Matches are found by comparing the full tag; if none matches, trn becomes Nothing
             ' and the catch ends the walk without a message.
             If IIf(rMatchCapital, trn.Tag = FindStrings(fromPos), LCase(trn.Tag) = LCase(FindStrings(fromPos))) Then
-              ' Lastsearch 1 replaces the current match and 2 replaces every match; any other
-              ' value only selects it.
-              If Lastsearch = 1 Then
+              ' Historysearch.uzmia replaces the current match and Historysearch.replace every
+              ' match; any other value only selects it.
+              If Lastsearch = Historysearch.uzmia Then
                 trn.Text = Replace(trn.Text, Lastfind, Lastreplace, , , IIf(rMatchCapital, CompareMethod.Binary, CompareMethod.Text))
                 ftm = InStr(trn.Tag, "^A!")
                 mot = InStr(trn.Tag, "^B!")
@@ -1158,7 +1158,7 @@ Public Class DBTreeView
                 mDataSet.AcceptChanges()
                 Modified = True
                 xmlModified = True
-              ElseIf Lastsearch = 2 Then
+              ElseIf Lastsearch = Historysearch.replace Then
                 ' Replace all walks the tree from the root and consumes FindStrings in order. This
                 ' works because the search visits a row, its fields and then its child rows in the
                 ' same order as the tree.
@@ -1203,7 +1203,7 @@ Public Class DBTreeView
         If searchMulti Then
           Dim ds As frmFind
           ds = New frmFind
-          ds.Text = IIf(Lastsearch = 0, "Find", "Replace")
+          ds.Text = IIf(Lastsearch = Historysearch.find, "Find", "Replace")
           ds.ShowDialog()
           If ds.Result Then
             MenuEditFindNext.PerformClick()
