@@ -1314,7 +1314,7 @@ Public Class DBTreeView
     Try
       With dlgFont
         If TagName = Localization.RangeSweep.PreviewTag Then
-          .Font = New Font(vPreviewTreeFontName, CInt(vPreviewTreeFontSize), FontValue(vPreviewTreeFontStyle))
+          .Font = New Font(vPreviewTreeFontName, vPreviewTreeFontSize, FontValue(vPreviewTreeFontStyle))
           .ShowDialog()
           vPreviewTreeFontName = .Font.Name
           vPreviewTreeFontStyle = .Font.Style.ToString
@@ -1322,7 +1322,7 @@ Public Class DBTreeView
           ' Cancel, .Font keeps the value set above.
           vPreviewTreeFontSize = CInt(.Font.Size)
         Else
-          .Font = New Font(vXmlTreeFontName, CInt(vXmlTreeFontSize), FontValue(vXmlTreeFontStyle))
+          .Font = New Font(vXmlTreeFontName, vXmlTreeFontSize, FontValue(vXmlTreeFontStyle))
           .ShowDialog()
           vXmlTreeFontName = .Font.Name
           vXmlTreeFontStyle = .Font.Style.ToString
