@@ -721,7 +721,7 @@ Public Class DBTreeView
     End Try
   End Function
 
-  Private Sub treeTextBox_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles DbTree.MouseDown
+  Private Sub DbTree_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles DbTree.MouseDown
     mouseButton = e.Button
   End Sub
 
@@ -744,10 +744,10 @@ Public Class DBTreeView
   End Sub
 
   ''' <summary>
-  ''' Despite its name this handles DbTree.Click: an edit is committed when the tree is clicked, and
-  ''' is written to the node it was started on, even when the click selected another node.
+  ''' An edit is committed when the tree is clicked, and is written to the node it was started on,
+  ''' even when the click selected another node.
   ''' </summary>
-  Private Sub treeTextBox_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles DbTree.Click
+  Private Sub DbTree_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles DbTree.Click
     Dim a, b, c, d, n, e1, f1, field As Integer
     Dim table As String
 
@@ -1302,7 +1302,7 @@ Public Class DBTreeView
     End Try
   End Function
 
-  Private Sub DbTree_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles BottomPanel.Resize
+  Private Sub BottomPanel_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles BottomPanel.Resize
     ' The separators are not docked, so they are moved 2 pixels left of each docked label whenever
     ' the panel resizes.
     Seprtr1.Left = lblRows.Left - 2
