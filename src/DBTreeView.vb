@@ -1083,8 +1083,8 @@ Public Class DBTreeView
     Dim counter, ri As Integer
     Dim drw As DataRow
     Dim trn As TreeNode
-    Dim table, fstr As String
-    Dim fromTop, ftm, mot, col, row, column, arValue, sumF, fofs As Integer
+    Dim table As String
+    Dim fromTop, a, b1, b2, b3, row, field, fofs As Integer
 
     Try
       If Lastfind = String.Empty Then Exit Sub
@@ -1145,16 +1145,14 @@ Public Class DBTreeView
               ' match; any other value only selects it.
               If Lastsearch = Historysearch.uzmia Then
                 trn.Text = Replace(trn.Text, Lastfind, Lastreplace, , , IIf(rMatchCapital, CompareMethod.Binary, CompareMethod.Text))
-                ftm = InStr(trn.Tag, "^A!")
-                mot = InStr(trn.Tag, "^B!")
-                col = InStr(trn.Tag, "^C!")
-                ' column receives the ^B! row index, arValue the ^C! column index, and row only
-                ' the ^D! position.
-                row = InStr(trn.Tag, "^D!")
-                table = Mid(trn.Tag, ftm + 3, mot - ftm - 3)
-                column = CInt(Mid(trn.Tag, mot + 3, col - mot - 3))
-                arValue = CInt(Mid(trn.Tag, col + 3, row - col - 3))
-                mDataSet.Tables(table).Rows(column).Item(arValue) = trn.Text
+                a = InStr(trn.Tag, "^A!")
+                b1 = InStr(trn.Tag, "^B!")
+                b2 = InStr(trn.Tag, "^C!")
+                b3 = InStr(trn.Tag, "^D!")
+                table = Mid(trn.Tag, a + 3, b1 - a - 3)
+                row = CInt(Mid(trn.Tag, b1 + 3, b2 - b1 - 3))
+                field = CInt(Mid(trn.Tag, b2 + 3, b3 - b2 - 3))
+                mDataSet.Tables(table).Rows(row).Item(field) = trn.Text
                 mDataSet.AcceptChanges()
                 Modified = True
                 xmlModified = True
@@ -1167,14 +1165,14 @@ Public Class DBTreeView
 
                   If IIf(rMatchCapital, trn.Tag = FindStrings(fromTop), LCase(trn.Tag) = LCase(FindStrings(fromTop))) Then
                     trn.Text = Replace(trn.Text, Lastfind, Lastreplace, , , IIf(rMatchCapital, CompareMethod.Binary, CompareMethod.Text))
-                    ftm = InStr(trn.Tag, "^A!")
-                    mot = InStr(trn.Tag, "^B!")
-                    col = InStr(trn.Tag, "^C!")
-                    row = InStr(trn.Tag, "^D!")
-                    fstr = Mid(trn.Tag, ftm + 3, mot - ftm - 3)
-                    sumF = CInt(Mid(trn.Tag, mot + 3, col - mot - 3))
-                    arValue = CInt(Mid(trn.Tag, col + 3, row - col - 3))
-                    mDataSet.Tables(fstr).Rows(sumF).Item(arValue) = trn.Text
+                    a = InStr(trn.Tag, "^A!")
+                    b1 = InStr(trn.Tag, "^B!")
+                    b2 = InStr(trn.Tag, "^C!")
+                    b3 = InStr(trn.Tag, "^D!")
+                    table = Mid(trn.Tag, a + 3, b1 - a - 3)
+                    row = CInt(Mid(trn.Tag, b1 + 3, b2 - b1 - 3))
+                    field = CInt(Mid(trn.Tag, b2 + 3, b3 - b2 - 3))
+                    mDataSet.Tables(table).Rows(row).Item(field) = trn.Text
                     mDataSet.AcceptChanges()
                     fromTop += 1
                   End If
