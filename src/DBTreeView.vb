@@ -748,7 +748,7 @@ Public Class DBTreeView
   ''' even when the click selected another node.
   ''' </summary>
   Private Sub DbTree_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles DbTree.Click
-    Dim a, b, c, d, n, e1, f1, field As Integer
+    Dim a, b, c, d, field, e1, f1, row As Integer
     Dim table As String
 
     TextBoxLabel.Visible = False
@@ -761,14 +761,13 @@ Public Class DBTreeView
           c = InStr(editNode.Tag, "^C!")
           d = InStr(editNode.Tag, "^D!")
           table = Mid(editNode.Tag, a + 3, b - a - 3)
-          ' Here field receives the ^B! row index and n the ^C! column index; for header nodes ^B!
-          ' is the TopStrings index.
-          field = CInt(Mid(editNode.Tag, b + 3, c - b - 3))
-          n = CInt(Mid(editNode.Tag, c + 3, d - c - 3))
+          ' For header nodes the ^B! value in row is the TopStrings index.
+          row = CInt(Mid(editNode.Tag, b + 3, c - b - 3))
+          field = CInt(Mid(editNode.Tag, c + 3, d - c - 3))
           If table = "!TopStrings!" Then
-            e1 = InStr(TopStrings(field), "^1^")
-            f1 = InStr(TopStrings(field), "^2^")
-            Dim g1 As Integer = InStr(TopStrings(field), "^3^")
+            e1 = InStr(TopStrings(row), "^1^")
+            f1 = InStr(TopStrings(row), "^2^")
+            Dim g1 As Integer = InStr(TopStrings(row), "^3^")
             ' Same leading line-break strip as in LoadTreeView, so the stored text matches what a
             ' reload shows.
             While InStr(TreeTextBox.Text, vbLf) = 1 Or InStr(TreeTextBox.Text, vbCr) = 1
@@ -782,28 +781,28 @@ Public Class DBTreeView
             If Mid(editNode.Tag, 1, a - 1) = "DTD Reference" Then
               ' Rebuilds the DOCTYPE from the new reference and the kept subset; the brackets are
               ' omitted when the subset is empty.
-              TopStringsEdit(field, 0) = "<!DOCTYPE " & Mid(TopStrings(field), e1 + 3, f1 - e1 - 3) & " " & TreeTextBox.Text & IIf(TopStringsEdit(field, 2) <> "", " [" & TopStringsEdit(field, 2) & "]", "") & ">"
-              TopStringsEdit(field, 1) = TreeTextBox.Text
+              TopStringsEdit(row, 0) = "<!DOCTYPE " & Mid(TopStrings(row), e1 + 3, f1 - e1 - 3) & " " & TreeTextBox.Text & IIf(TopStringsEdit(row, 2) <> "", " [" & TopStringsEdit(row, 2) & "]", "") & ">"
+              TopStringsEdit(row, 1) = TreeTextBox.Text
               ' TopStrings takes each header edit too, so a rebuild of the tree keeps it.
-              TopStrings(field) = Mid(TopStrings(field), 1, g1 + 2) & TreeTextBox.Text
+              TopStrings(row) = Mid(TopStrings(row), 1, g1 + 2) & TreeTextBox.Text
             ElseIf Mid(editNode.Tag, 1, a - 1) = "DTD Declaration" Then
-              TopStringsEdit(field, 0) = "<!DOCTYPE " & Mid(TopStrings(field), e1 + 3, f1 - e1 - 3) & " " & TopStringsEdit(field, 1) & IIf(TreeTextBox.Text <> "", " [" & TreeTextBox.Text & "]", "") & ">"
-              TopStringsEdit(field, 2) = TreeTextBox.Text
-              TopStrings(field) = Mid(TopStrings(field), 1, f1 + 2) & TreeTextBox.Text & Mid(TopStrings(field), g1)
+              TopStringsEdit(row, 0) = "<!DOCTYPE " & Mid(TopStrings(row), e1 + 3, f1 - e1 - 3) & " " & TopStringsEdit(row, 1) & IIf(TreeTextBox.Text <> "", " [" & TreeTextBox.Text & "]", "") & ">"
+              TopStringsEdit(row, 2) = TreeTextBox.Text
+              TopStrings(row) = Mid(TopStrings(row), 1, f1 + 2) & TreeTextBox.Text & Mid(TopStrings(row), g1)
             Else
               If Mid(editNode.Tag, 1, a - 1) = "Comment" Then
-                TopStringsEdit(field, 0) = "<!--" & Mid(TopStrings(field), e1 + 3, f1 - e1 - 3) & " " & TreeTextBox.Text & "-->"
+                TopStringsEdit(row, 0) = "<!--" & Mid(TopStrings(row), e1 + 3, f1 - e1 - 3) & " " & TreeTextBox.Text & "-->"
 
               ElseIf Mid(editNode.Tag, 1, a - 1) = "CDATA" Then
-                TopStringsEdit(field, 0) = "<![" & Mid(TopStrings(field), e1 + 3, f1 - e1 - 3) & " [" & TreeTextBox.Text & "]]>"
+                TopStringsEdit(row, 0) = "<![" & Mid(TopStrings(row), e1 + 3, f1 - e1 - 3) & " [" & TreeTextBox.Text & "]]>"
               Else
-                TopStringsEdit(field, 0) = "<?" & Mid(TopStrings(field), e1 + 3, f1 - e1 - 3) & " " & TreeTextBox.Text & "?>"
+                TopStringsEdit(row, 0) = "<?" & Mid(TopStrings(row), e1 + 3, f1 - e1 - 3) & " " & TreeTextBox.Text & "?>"
               End If
-              TopStrings(field) = Mid(TopStrings(field), 1, f1 + 2) & TreeTextBox.Text & Mid(TopStrings(field), g1)
+              TopStrings(row) = Mid(TopStrings(row), 1, f1 + 2) & TreeTextBox.Text & Mid(TopStrings(row), g1)
             End If
           Else
             editNode.Text = TreeTextBox.Text
-            mDataSet.Tables(table).Rows(field).Item(n) = TreeTextBox.Text
+            mDataSet.Tables(table).Rows(row).Item(field) = TreeTextBox.Text
             mDataSet.AcceptChanges()
           End If
           Modified = True
