@@ -482,7 +482,7 @@ Public Class DBTreeView
     Dim cdr() As DataRow
     Dim drw As DataRow
     Dim xmlDs As DataSet
-    Dim dr As frmPasteMsg
+    Dim dlgPaste As frmPasteMsg
     Dim b As Boolean
 
     If InStr(currNode.Tag, "!TopStrings!") Then Exit Sub
@@ -507,8 +507,8 @@ Public Class DBTreeView
               End If
             Catch ex As Exception
             End Try
-            dr = New frmPasteMsg
-            With dr
+            dlgPaste = New frmPasteMsg
+            With dlgPaste
               .Label1.Text = "Would you like to paste the copied row before selected row or after?"
               .Button1.Text = "Before"
               .Button2.Text = "After"
@@ -539,8 +539,8 @@ Public Class DBTreeView
             End If
 
             If j > 0 Then
-              dr = New frmPasteMsg
-              With dr
+              dlgPaste = New frmPasteMsg
+              With dlgPaste
                 .Label1.Text = "Would you like to paste the copied row on Top of all rows or on the Bottom?"
                 .Button1.Text = "Top"
                 .Button2.Text = "Bottom"
@@ -887,7 +887,7 @@ Public Class DBTreeView
     Dim tNode As TreeNode
     Dim fStr, table As String
     Dim drw As DataRow, ds As DataSet
-    Dim dr As frmPasteMsg
+    Dim dlgPaste As frmPasteMsg
 
     Try
       tNode = DbTree.SelectedNode
@@ -911,8 +911,8 @@ Public Class DBTreeView
             End If
           Catch ex As Exception
           End Try
-          dr = New frmPasteMsg
-          With dr
+          dlgPaste = New frmPasteMsg
+          With dlgPaste
             .Text = "How to insert new Row?"
             .Label1.Text = "Would you like to insert a new row before selected row or after?"
             .Button1.Text = "Before"
@@ -964,7 +964,7 @@ Public Class DBTreeView
     Dim tNode As TreeNode
     Dim table, fName, fValue As String
     Dim Col As DataColumn
-    Dim dr As frmColumns
+    Dim dlgColumns As frmColumns
 
     Try
       tNode = DbTree.SelectedNode
@@ -979,8 +979,8 @@ Public Class DBTreeView
           ' Example: a table with 4 columns proposes "Field4".
           fName = "Field" & mDataSet.Tables(table).Columns.Count
           fValue = ""
-          dr = New frmColumns
-          With dr
+          dlgColumns = New frmColumns
+          With dlgColumns
             .Label1.Text = "Please define new Field Properties"
             .TextBox1.Text = fName
             .txbxValue.Text = fValue
@@ -1065,12 +1065,12 @@ Public Class DBTreeView
   End Sub
 
   Public Sub FindClick(ByVal title As String)
-    Dim dr As frmFind
+    Dim dlgFind As frmFind
 
-    dr = New frmFind
-    dr.Text = title
-    dr.ShowDialog()
-    If dr.Result Then
+    dlgFind = New frmFind
+    dlgFind.Text = title
+    dlgFind.ShowDialog()
+    If dlgFind.Result Then
       ' Goes through the Find Next menu item so the dialog and F3 share one search path.
       MenuEditFindNext.PerformClick()
     End If
@@ -1198,11 +1198,11 @@ Public Class DBTreeView
         ' Reopening the dialog and clicking Find Next again repeats the search until the dialog
         ' returns False.
         If searchMulti Then
-          Dim ds As frmFind
-          ds = New frmFind
-          ds.Text = IIf(Lastsearch = Historysearch.find, "Find", "Replace")
-          ds.ShowDialog()
-          If ds.Result Then
+          Dim dlgFind As frmFind
+          dlgFind = New frmFind
+          dlgFind.Text = IIf(Lastsearch = Historysearch.find, "Find", "Replace")
+          dlgFind.ShowDialog()
+          If dlgFind.Result Then
             MenuEditFindNext.PerformClick()
           End If
         End If
