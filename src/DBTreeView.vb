@@ -477,13 +477,13 @@ Public Class DBTreeView
   End Sub
 
   Public Sub PasteXMLNode(ByVal currNode As TreeNode)
-    Dim a, i, j, m, row, field As Integer
-    Dim table, fStr As String
+    Dim a, parentRow, j, m, row, field As Integer
+    Dim table, parentTable As String
     Dim cdr() As DataRow
     Dim drw As DataRow
     Dim xmlDs As DataSet
     Dim dlgPaste As frmPasteMsg
-    Dim b As Boolean
+    Dim isChildTable As Boolean
 
     If InStr(currNode.Tag, "!TopStrings!") Then Exit Sub
 
@@ -493,16 +493,16 @@ Public Class DBTreeView
         If a > 0 And xmlNodeIndex = 2 Then
           table = Mid(currNode.Tag, 8, a - 8)
           row = CInt(Mid(currNode.Tag, a + 5))
-          fStr = ""
+          parentTable = ""
           If table = xmlPasteDS.Tables(0).TableName Then
             Try
               ' Top-level rows sit under the untagged root, whose Nothing tag compares equal to ""
-              ' here, so fStr stays empty and no parent link column is written.
+              ' here, so parentTable stays empty and no parent link column is written.
               If Not currNode.Parent.Tag = "" Then
                 a = InStr(currNode.Parent.Tag, "^ROW!")
                 If a > 0 Then
-                  fStr = Mid(currNode.Parent.Tag, 8, a - 8)
-                  i = CInt(Mid(currNode.Parent.Tag, a + 5))
+                  parentTable = Mid(currNode.Parent.Tag, 8, a - 8)
+                  parentRow = CInt(Mid(currNode.Parent.Tag, a + 5))
                 End If
               End If
             Catch ex As Exception
@@ -522,18 +522,18 @@ Public Class DBTreeView
               End Select
             End With
           Else
-            ' The target row becomes the parent: fStr and i name it, and the copied table must be
-            ' one of its child tables.
-            fStr = table : i = row : table = xmlPasteDS.Tables(0).TableName : row = 0 : b = False
+            ' The target row becomes the parent: parentTable and parentRow name it, and the copied
+            ' table must be one of its child tables.
+            parentTable = table : parentRow = row : table = xmlPasteDS.Tables(0).TableName : row = 0 : isChildTable = False
 
-            For Each rel As DataRelation In mDataSet.Tables(fStr).ChildRelations
+            For Each rel As DataRelation In mDataSet.Tables(parentTable).ChildRelations
               If rel.ChildTable.TableName = table Then
-                b = True
-                cdr = mDataSet.Tables(fStr).Rows(i).GetChildRows(rel)
+                isChildTable = True
+                cdr = mDataSet.Tables(parentTable).Rows(parentRow).GetChildRows(rel)
                 j = cdr.GetUpperBound(0) + 1 : Exit For
               End If
             Next rel
-            If b = False Then
+            If isChildTable = False Then
               MessageBox.Show("The copied node doesn’t fit the selected node and will not be pasted.", "Cannot Paste", MessageBoxButtons.OK, MessageBoxIcon.Stop)
               Exit Sub
             End If
@@ -558,10 +558,10 @@ Public Class DBTreeView
 
           drw = mDataSet.Tables(table).NewRow
           For m = 0 To mDataSet.Tables(table).Columns.Count - 1
-            ' The parent link receives the _Id of the parent row at position i, and the row's own
-            ' _Id keeps the next value NewRow gave it.
-            If mDataSet.Tables(table).Columns(m).ColumnName = fStr & "_Id" And fStr <> "" Then
-              drw(m) = mDataSet.Tables(fStr).Rows(i)(fStr & "_Id")
+            ' The parent link receives the _Id of the parent row at position parentRow, and the
+            ' row's own _Id keeps the next value NewRow gave it.
+            If mDataSet.Tables(table).Columns(m).ColumnName = parentTable & "_Id" And parentTable <> "" Then
+              drw(m) = mDataSet.Tables(parentTable).Rows(parentRow)(parentTable & "_Id")
             ElseIf mDataSet.Tables(table).Columns(m).ColumnName = table & "_Id" Then
             Else
               drw(m) = xmlPasteDS.Tables(table).Rows(0)(m)
@@ -883,9 +883,9 @@ Public Class DBTreeView
   End Sub
 
   Private Sub DbTree_MenuEditInsert2_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuEditInsert2.Click
-    Dim a, row, i As Integer
+    Dim a, row, parentRow As Integer
     Dim tNode As TreeNode
-    Dim fStr, table As String
+    Dim parentTable, table As String
     Dim drw As DataRow, ds As DataSet
     Dim dlgPaste As frmPasteMsg
 
@@ -900,13 +900,13 @@ Public Class DBTreeView
         If a > 0 Then
           table = Mid(tNode.Tag, 8, a - 8)
           row = CInt(Mid(tNode.Tag, a + 5))
-          fStr = ""
+          parentTable = ""
           Try
             If Not tNode.Parent.Tag = "" Then
               a = InStr(tNode.Parent.Tag, "^ROW!")
               If a > 0 Then
-                fStr = Mid(tNode.Parent.Tag, 8, a - 8)
-                i = CInt(Mid(tNode.Parent.Tag, a + 5))
+                parentTable = Mid(tNode.Parent.Tag, 8, a - 8)
+                parentRow = CInt(Mid(tNode.Parent.Tag, a + 5))
               End If
             End If
           Catch ex As Exception
@@ -927,8 +927,8 @@ Public Class DBTreeView
 
           drw = mDataSet.Tables(table).NewRow
           For m As Integer = 0 To mDataSet.Tables(table).Columns.Count - 1
-            If mDataSet.Tables(table).Columns(m).ColumnName = fStr & "_Id" And fStr <> "" Then
-              drw(m) = mDataSet.Tables(fStr).Rows(i)(fStr & "_Id")
+            If mDataSet.Tables(table).Columns(m).ColumnName = parentTable & "_Id" And parentTable <> "" Then
+              drw(m) = mDataSet.Tables(parentTable).Rows(parentRow)(parentTable & "_Id")
             ElseIf mDataSet.Tables(table).Columns(m).ColumnName = table & "_Id" Then
             Else
               ' Columns other than the two key columns get their DefaultValue, which is DBNull
