@@ -41,7 +41,7 @@ Public Class DBTreeView
     End Set
   End Property
 
-  Dim prevSelectedTreeNode As String
+  Dim prevSelectedTag As String
   ''' <summary>
   ''' The node StartNodeEdit opened the edit box on; the commit writes to it.
   ''' </summary>
@@ -50,7 +50,7 @@ Public Class DBTreeView
   ''' 0 when nothing has been copied, 1 for copied field text in xmlPasteText, 2 for a copied row in
   ''' xmlPasteDS.
   ''' </summary>
-  Dim xmlNodeIndex As Integer
+  Dim xmlPasteKind As Integer
   Dim xmlPasteText As String
   Dim xmlPasteDS As DataSet
   Dim mouseButton As Integer
@@ -296,7 +296,7 @@ Public Class DBTreeView
 
     Try
       ' Stored for DbTree_DoubleClick and MenuTraverse, which compare against it.
-      prevSelectedTreeNode = DbTree.SelectedNode.Tag
+      prevSelectedTag = DbTree.SelectedNode.Tag
       Dim sender1 As Object = CType(sender, TreeView)
       If Mid(sender1.SelectedNode.Tag, 1, 7) = "^TABLE!" Then
         lblField.Text = ""
@@ -407,7 +407,7 @@ Public Class DBTreeView
       If Mid(currNode.Tag, 1, 7) = "^TABLE!" Then
         a = InStr(currNode.Tag, "^ROW!")
         If a > 0 Then
-          xmlNodeIndex = 2
+          xmlPasteKind = 2
           table = Mid(currNode.Tag, 8, a - 8)
           row = CInt(Mid(currNode.Tag, a + 5))
 
@@ -427,7 +427,7 @@ Public Class DBTreeView
           xmlPasteDS.AcceptChanges()
         End If
       Else
-        xmlNodeIndex = 1
+        xmlPasteKind = 1
         xmlPasteText = currNode.Text
       End If
 
@@ -490,7 +490,7 @@ Public Class DBTreeView
     Try
       If Mid(currNode.Tag, 1, 7) = "^TABLE!" Or currNode Is DbTree.Nodes(0) Then
         a = InStr(currNode.Tag, "^ROW!")
-        If a > 0 And xmlNodeIndex = 2 Then
+        If a > 0 And xmlPasteKind = 2 Then
           table = Mid(currNode.Tag, 8, a - 8)
           row = CInt(Mid(currNode.Tag, a + 5))
           parentTable = ""
@@ -656,7 +656,7 @@ Public Class DBTreeView
       ' Only leaf nodes are edited; for any other node nothing is shown and the function returns
       ' False.
       If eNode.GetNodeCount(True) = 0 Then
-        prevSelectedTreeNode = eNode.Tag
+        prevSelectedTag = eNode.Tag
         editNode = eNode
         TextBoxLabel.Visible = True
         w = eNode.Bounds.Width + 10 : h = 50
@@ -727,7 +727,7 @@ Public Class DBTreeView
 
   Private Sub DbTree_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles DbTree.DoubleClick
     Try
-      If prevSelectedTreeNode = DbTree.SelectedNode.Tag And Not TreeTextBox.Visible Then
+      If prevSelectedTag = DbTree.SelectedNode.Tag And Not TreeTextBox.Visible Then
         StartNodeEdit(DbTree.SelectedNode)
       End If
     Catch ex As Exception
@@ -836,8 +836,8 @@ Public Class DBTreeView
             Case "Edit"
               subMnu.Enabled = (DbTree.SelectedNode.GetNodeCount(True) = 0)
             Case "Insert"
-              ' The header test reads prevSelectedTreeNode, the tag stored by DbTree_AfterSelect.
-              subMnu.Enabled = (Not DbTree.SelectedNode Is DbTree.Nodes(0)) And InStr(prevSelectedTreeNode, "!TopStrings!") = 0
+              ' The header test reads prevSelectedTag, the tag stored by DbTree_AfterSelect.
+              subMnu.Enabled = (Not DbTree.SelectedNode Is DbTree.Nodes(0)) And InStr(prevSelectedTag, "!TopStrings!") = 0
               If subMnu.Enabled Then
                 For Each treeItem In subMnu.MenuItems
                   Select Case treeItem.Text
@@ -848,13 +848,13 @@ Public Class DBTreeView
                 Next
               End If
             Case "Cut"
-              subMnu.Enabled = (Not DbTree.SelectedNode Is DbTree.Nodes(0)) And InStr(prevSelectedTreeNode, "!TopStrings!") = 0
+              subMnu.Enabled = (Not DbTree.SelectedNode Is DbTree.Nodes(0)) And InStr(prevSelectedTag, "!TopStrings!") = 0
             Case "Copy"
-              subMnu.Enabled = (Not DbTree.SelectedNode Is DbTree.Nodes(0)) And InStr(prevSelectedTreeNode, "!TopStrings!") = 0
+              subMnu.Enabled = (Not DbTree.SelectedNode Is DbTree.Nodes(0)) And InStr(prevSelectedTag, "!TopStrings!") = 0
             Case "Paste"
               subMnu.Enabled = CanPaste(DbTree.SelectedNode)
             Case "Delete"
-              subMnu.Enabled = (Not DbTree.SelectedNode Is DbTree.Nodes(0)) And InStr(prevSelectedTreeNode, "!TopStrings!") = 0
+              subMnu.Enabled = (Not DbTree.SelectedNode Is DbTree.Nodes(0)) And InStr(prevSelectedTag, "!TopStrings!") = 0
             Case "Find"
               subMnu.Enabled = True
             Case "Find Next"
@@ -1271,17 +1271,17 @@ Public Class DBTreeView
     Dim a As Integer
     ' Row nodes accept only a copied row, and field nodes only non-empty copied text. The root's
     ' Nothing tag equals "" but lacks ^ROW!, so it never accepts a paste.
-    If xmlNodeIndex = 0 Then
+    If xmlPasteKind = 0 Then
       Return False
     ElseIf Mid(currNode.Tag, 1, 7) = "^TABLE!" Or currNode.Tag = "" Then
       a = InStr(currNode.Tag, "^ROW!")
       If a > 0 Then
-        Return (xmlNodeIndex = 2)
+        Return (xmlPasteKind = 2)
       Else
         Return False
       End If
     Else
-      Return xmlNodeIndex = 1 And xmlPasteText <> ""
+      Return xmlPasteKind = 1 And xmlPasteText <> ""
     End If
   End Function
 
