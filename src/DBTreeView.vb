@@ -74,21 +74,21 @@ Public Class DBTreeView
   Public FindStrings() As String
 
   Private Sub LoadTreeView(Optional ByVal SelNode As TreeNode = Nothing)
-    Dim enuRow As IEnumerator
+    Dim enuTable As IEnumerator
     Dim i, j, k, l, m, n As Integer
     Dim dtb As DataTable
-    Dim selCodeL As String
+    Dim selTag As String
     Dim strTmp As String
     Dim node As TreeNode
     Dim nodeR As TreeNode
 
     Try
-      selCodeL = ""
+      selTag = ""
       Try
         If Not SelNode Is Nothing Then
           ' The node is found again by its tag because every node is recreated below. The tag
           ' holds positions, so after rows shift it can match a different row.
-          selCodeL = SelNode.Tag
+          selTag = SelNode.Tag
         End If
       Catch ex As Exception
         SelNode = Nothing
@@ -126,11 +126,11 @@ Public Class DBTreeView
 
             node = New TreeNode("DocumentType")
             DbTree.Nodes(0).Nodes.Add(node)
-            Dim selC As String
-            selC = Trim(Mid(TopStrings(j), m + 3))
+            Dim dtdRef As String
+            dtdRef = Trim(Mid(TopStrings(j), m + 3))
 
-            If selC <> "" Then
-              node = New TreeNode(selC)
+            If dtdRef <> "" Then
+              node = New TreeNode(dtdRef)
               node.Tag = "DTD Reference^A!!TopStrings!^B!" & j & "^C!" & j & "^D!DTD Reference: " & Mid(TopStrings(j), k + 3, l - k - 3)
               ' Nodes(j) is the header node added for entry j; this holds only while header nodes
               ' are added first, one per TopStrings entry, in order.
@@ -139,12 +139,12 @@ Public Class DBTreeView
             End If
             node = New TreeNode(strTmp)
 
-            node.Tag = "DTD Declaration^A!!TopStrings!^B!" & j & "^C!" & j & "^D!DTD Declaration" & IIf(selC = "", ": " & Mid(TopStrings(j), k + 3, l - k - 3), "")
+            node.Tag = "DTD Declaration^A!!TopStrings!^B!" & j & "^C!" & j & "^D!DTD Declaration" & IIf(dtdRef = "", ": " & Mid(TopStrings(j), k + 3, l - k - 3), "")
             DbTree.Nodes(0).Nodes(j).Nodes.Add(node)
 
             ' Example: name "html", reference "x" and subset "y" give "<!DOCTYPE html x [y]>".
-            TopStringsEdit(j, 0) = "<!DOCTYPE " & Mid(TopStrings(j), k + 3, l - k - 3) & IIf(selC <> "", " " & selC, "") & " [" & strTmp & "]>"
-            TopStringsEdit(j, 1) = selC
+            TopStringsEdit(j, 0) = "<!DOCTYPE " & Mid(TopStrings(j), k + 3, l - k - 3) & IIf(dtdRef <> "", " " & dtdRef, "") & " [" & strTmp & "]>"
+            TopStringsEdit(j, 1) = dtdRef
             TopStringsEdit(j, 2) = strTmp
 
           Else
@@ -166,9 +166,9 @@ Public Class DBTreeView
       Catch ex As Exception
       End Try
 
-      enuRow = mDataSet.Tables.GetEnumerator
-      While enuRow.MoveNext
-        dtb = enuRow.Current
+      enuTable = mDataSet.Tables.GetEnumerator
+      While enuTable.MoveNext
+        dtb = enuTable.Current
         ' Only tables with no parent relation start at the root; nested tables are reached through
         ' AddTreeNodesChild.
         If dtb.ParentRelations.Count = 0 Then
@@ -183,7 +183,7 @@ Public Class DBTreeView
           ' tag matches, node becomes Nothing, reading its Tag throws and the catch ends the
           ' search with no reselection.
           While True
-            If node.Tag = selCodeL Then
+            If node.Tag = selTag Then
               DbTree.SelectedNode = node
               Exit Try
             End If
@@ -241,7 +241,7 @@ Public Class DBTreeView
 
   Private Sub AddTreeNodesChild(ByVal dtb As DataTable, ByVal dr As DataRow, ByVal pnode As TreeNode)
 
-    Dim enuRow, enuCol As IEnumerator
+    Dim enuRelation, enuRow As IEnumerator
     Dim j, n As Integer
     Dim crw, drw As DataRow
     Dim drc As DataRelation
@@ -250,18 +250,18 @@ Public Class DBTreeView
     Dim nodeR As TreeNode
 
     Try
-      enuRow = dtb.ChildRelations.GetEnumerator
+      enuRelation = dtb.ChildRelations.GetEnumerator
 
-      While enuRow.MoveNext
-        drc = enuRow.Current
+      While enuRelation.MoveNext
+        drc = enuRelation.Current
         cdr = dr.GetChildRows(drc)
         For Each crw In cdr
           j = 0
-          enuCol = drc.ChildTable.Rows.GetEnumerator
+          enuRow = drc.ChildTable.Rows.GetEnumerator
           ' j is the row's position in the whole child table, not among its parent's children, so
           ' Rows(j) addresses it directly later. The scan is linear for every child row.
-          While enuCol.MoveNext
-            drw = enuCol.Current
+          While enuRow.MoveNext
+            drw = enuRow.Current
             If drw Is crw Then Exit While
             j += 1
           End While
