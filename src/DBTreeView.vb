@@ -41,7 +41,7 @@ Public Class DBTreeView
     End Set
   End Property
 
-  Dim prevSelectedTreeNode As String
+  Dim prevSelectedTag As String
   ''' <summary>
   ''' The node StartNodeEdit opened the edit box on; the commit writes to it.
   ''' </summary>
@@ -50,7 +50,7 @@ Public Class DBTreeView
   ''' 0 when nothing has been copied, 1 for copied field text in xmlPasteText, 2 for a copied row in
   ''' xmlPasteDS.
   ''' </summary>
-  Dim xmlNodeIndex As Integer
+  Dim xmlPasteKind As Integer
   Dim xmlPasteText As String
   Dim xmlPasteDS As DataSet
   Dim mouseButton As Integer
@@ -74,21 +74,21 @@ Public Class DBTreeView
   Public FindStrings() As String
 
   Private Sub LoadTreeView(Optional ByVal SelNode As TreeNode = Nothing)
-    Dim enuRow As IEnumerator
+    Dim enuTable As IEnumerator
     Dim i, j, k, l, m, n As Integer
     Dim dtb As DataTable
-    Dim selCodeL As String
+    Dim selTag As String
     Dim strTmp As String
     Dim node As TreeNode
     Dim nodeR As TreeNode
 
     Try
-      selCodeL = ""
+      selTag = ""
       Try
         If Not SelNode Is Nothing Then
           ' The node is found again by its tag because every node is recreated below. The tag
           ' holds positions, so after rows shift it can match a different row.
-          selCodeL = SelNode.Tag
+          selTag = SelNode.Tag
         End If
       Catch ex As Exception
         SelNode = Nothing
@@ -126,11 +126,11 @@ Public Class DBTreeView
 
             node = New TreeNode("DocumentType")
             DbTree.Nodes(0).Nodes.Add(node)
-            Dim selC As String
-            selC = Trim(Mid(TopStrings(j), m + 3))
+            Dim dtdRef As String
+            dtdRef = Trim(Mid(TopStrings(j), m + 3))
 
-            If selC <> "" Then
-              node = New TreeNode(selC)
+            If dtdRef <> "" Then
+              node = New TreeNode(dtdRef)
               node.Tag = "DTD Reference^A!!TopStrings!^B!" & j & "^C!" & j & "^D!DTD Reference: " & Mid(TopStrings(j), k + 3, l - k - 3)
               ' Nodes(j) is the header node added for entry j; this holds only while header nodes
               ' are added first, one per TopStrings entry, in order.
@@ -139,12 +139,12 @@ Public Class DBTreeView
             End If
             node = New TreeNode(strTmp)
 
-            node.Tag = "DTD Declaration^A!!TopStrings!^B!" & j & "^C!" & j & "^D!DTD Declaration" & IIf(selC = "", ": " & Mid(TopStrings(j), k + 3, l - k - 3), "")
+            node.Tag = "DTD Declaration^A!!TopStrings!^B!" & j & "^C!" & j & "^D!DTD Declaration" & IIf(dtdRef = "", ": " & Mid(TopStrings(j), k + 3, l - k - 3), "")
             DbTree.Nodes(0).Nodes(j).Nodes.Add(node)
 
             ' Example: name "html", reference "x" and subset "y" give "<!DOCTYPE html x [y]>".
-            TopStringsEdit(j, 0) = "<!DOCTYPE " & Mid(TopStrings(j), k + 3, l - k - 3) & IIf(selC <> "", " " & selC, "") & " [" & strTmp & "]>"
-            TopStringsEdit(j, 1) = selC
+            TopStringsEdit(j, 0) = "<!DOCTYPE " & Mid(TopStrings(j), k + 3, l - k - 3) & IIf(dtdRef <> "", " " & dtdRef, "") & " [" & strTmp & "]>"
+            TopStringsEdit(j, 1) = dtdRef
             TopStringsEdit(j, 2) = strTmp
 
           Else
@@ -166,9 +166,9 @@ Public Class DBTreeView
       Catch ex As Exception
       End Try
 
-      enuRow = mDataSet.Tables.GetEnumerator
-      While enuRow.MoveNext
-        dtb = enuRow.Current
+      enuTable = mDataSet.Tables.GetEnumerator
+      While enuTable.MoveNext
+        dtb = enuTable.Current
         ' Only tables with no parent relation start at the root; nested tables are reached through
         ' AddTreeNodesChild.
         If dtb.ParentRelations.Count = 0 Then
@@ -183,7 +183,7 @@ Public Class DBTreeView
           ' tag matches, node becomes Nothing, reading its Tag throws and the catch ends the
           ' search with no reselection.
           While True
-            If node.Tag = selCodeL Then
+            If node.Tag = selTag Then
               DbTree.SelectedNode = node
               Exit Try
             End If
@@ -241,7 +241,7 @@ Public Class DBTreeView
 
   Private Sub AddTreeNodesChild(ByVal dtb As DataTable, ByVal dr As DataRow, ByVal pnode As TreeNode)
 
-    Dim enuRow, enuCol As IEnumerator
+    Dim enuRelation, enuRow As IEnumerator
     Dim j, n As Integer
     Dim crw, drw As DataRow
     Dim drc As DataRelation
@@ -250,18 +250,18 @@ Public Class DBTreeView
     Dim nodeR As TreeNode
 
     Try
-      enuRow = dtb.ChildRelations.GetEnumerator
+      enuRelation = dtb.ChildRelations.GetEnumerator
 
-      While enuRow.MoveNext
-        drc = enuRow.Current
+      While enuRelation.MoveNext
+        drc = enuRelation.Current
         cdr = dr.GetChildRows(drc)
         For Each crw In cdr
           j = 0
-          enuCol = drc.ChildTable.Rows.GetEnumerator
+          enuRow = drc.ChildTable.Rows.GetEnumerator
           ' j is the row's position in the whole child table, not among its parent's children, so
           ' Rows(j) addresses it directly later. The scan is linear for every child row.
-          While enuCol.MoveNext
-            drw = enuCol.Current
+          While enuRow.MoveNext
+            drw = enuRow.Current
             If drw Is crw Then Exit While
             j += 1
           End While
@@ -296,7 +296,7 @@ Public Class DBTreeView
 
     Try
       ' Stored for DbTree_DoubleClick and MenuTraverse, which compare against it.
-      prevSelectedTreeNode = DbTree.SelectedNode.Tag
+      prevSelectedTag = DbTree.SelectedNode.Tag
       Dim sender1 As Object = CType(sender, TreeView)
       If Mid(sender1.SelectedNode.Tag, 1, 7) = "^TABLE!" Then
         lblField.Text = ""
@@ -407,7 +407,7 @@ Public Class DBTreeView
       If Mid(currNode.Tag, 1, 7) = "^TABLE!" Then
         a = InStr(currNode.Tag, "^ROW!")
         If a > 0 Then
-          xmlNodeIndex = 2
+          xmlPasteKind = 2
           table = Mid(currNode.Tag, 8, a - 8)
           row = CInt(Mid(currNode.Tag, a + 5))
 
@@ -427,7 +427,7 @@ Public Class DBTreeView
           xmlPasteDS.AcceptChanges()
         End If
       Else
-        xmlNodeIndex = 1
+        xmlPasteKind = 1
         xmlPasteText = currNode.Text
       End If
 
@@ -477,38 +477,38 @@ Public Class DBTreeView
   End Sub
 
   Public Sub PasteXMLNode(ByVal currNode As TreeNode)
-    Dim a, i, j, m, row, field As Integer
-    Dim table, fStr As String
+    Dim a, parentRow, j, m, row, field As Integer
+    Dim table, parentTable As String
     Dim cdr() As DataRow
     Dim drw As DataRow
     Dim xmlDs As DataSet
-    Dim dr As frmPasteMsg
-    Dim b As Boolean
+    Dim dlgPaste As frmPasteMsg
+    Dim isChildTable As Boolean
 
     If InStr(currNode.Tag, "!TopStrings!") Then Exit Sub
 
     Try
       If Mid(currNode.Tag, 1, 7) = "^TABLE!" Or currNode Is DbTree.Nodes(0) Then
         a = InStr(currNode.Tag, "^ROW!")
-        If a > 0 And xmlNodeIndex = 2 Then
+        If a > 0 And xmlPasteKind = 2 Then
           table = Mid(currNode.Tag, 8, a - 8)
           row = CInt(Mid(currNode.Tag, a + 5))
-          fStr = ""
+          parentTable = ""
           If table = xmlPasteDS.Tables(0).TableName Then
             Try
               ' Top-level rows sit under the untagged root, whose Nothing tag compares equal to ""
-              ' here, so fStr stays empty and no parent link column is written.
+              ' here, so parentTable stays empty and no parent link column is written.
               If Not currNode.Parent.Tag = "" Then
                 a = InStr(currNode.Parent.Tag, "^ROW!")
                 If a > 0 Then
-                  fStr = Mid(currNode.Parent.Tag, 8, a - 8)
-                  i = CInt(Mid(currNode.Parent.Tag, a + 5))
+                  parentTable = Mid(currNode.Parent.Tag, 8, a - 8)
+                  parentRow = CInt(Mid(currNode.Parent.Tag, a + 5))
                 End If
               End If
             Catch ex As Exception
             End Try
-            dr = New frmPasteMsg
-            With dr
+            dlgPaste = New frmPasteMsg
+            With dlgPaste
               .Label1.Text = "Would you like to paste the copied row before selected row or after?"
               .Button1.Text = "Before"
               .Button2.Text = "After"
@@ -522,25 +522,25 @@ Public Class DBTreeView
               End Select
             End With
           Else
-            ' The target row becomes the parent: fStr and i name it, and the copied table must be
-            ' one of its child tables.
-            fStr = table : i = row : table = xmlPasteDS.Tables(0).TableName : row = 0 : b = False
+            ' The target row becomes the parent: parentTable and parentRow name it, and the copied
+            ' table must be one of its child tables.
+            parentTable = table : parentRow = row : table = xmlPasteDS.Tables(0).TableName : row = 0 : isChildTable = False
 
-            For Each rel As DataRelation In mDataSet.Tables(fStr).ChildRelations
+            For Each rel As DataRelation In mDataSet.Tables(parentTable).ChildRelations
               If rel.ChildTable.TableName = table Then
-                b = True
-                cdr = mDataSet.Tables(fStr).Rows(i).GetChildRows(rel)
+                isChildTable = True
+                cdr = mDataSet.Tables(parentTable).Rows(parentRow).GetChildRows(rel)
                 j = cdr.GetUpperBound(0) + 1 : Exit For
               End If
             Next rel
-            If b = False Then
+            If isChildTable = False Then
               MessageBox.Show("The copied node doesn’t fit the selected node and will not be pasted.", "Cannot Paste", MessageBoxButtons.OK, MessageBoxIcon.Stop)
               Exit Sub
             End If
 
             If j > 0 Then
-              dr = New frmPasteMsg
-              With dr
+              dlgPaste = New frmPasteMsg
+              With dlgPaste
                 .Label1.Text = "Would you like to paste the copied row on Top of all rows or on the Bottom?"
                 .Button1.Text = "Top"
                 .Button2.Text = "Bottom"
@@ -558,10 +558,10 @@ Public Class DBTreeView
 
           drw = mDataSet.Tables(table).NewRow
           For m = 0 To mDataSet.Tables(table).Columns.Count - 1
-            ' The parent link receives the _Id of the parent row at position i, and the row's own
-            ' _Id keeps the next value NewRow gave it.
-            If mDataSet.Tables(table).Columns(m).ColumnName = fStr & "_Id" And fStr <> "" Then
-              drw(m) = mDataSet.Tables(fStr).Rows(i)(fStr & "_Id")
+            ' The parent link receives the _Id of the parent row at position parentRow, and the
+            ' row's own _Id keeps the next value NewRow gave it.
+            If mDataSet.Tables(table).Columns(m).ColumnName = parentTable & "_Id" And parentTable <> "" Then
+              drw(m) = mDataSet.Tables(parentTable).Rows(parentRow)(parentTable & "_Id")
             ElseIf mDataSet.Tables(table).Columns(m).ColumnName = table & "_Id" Then
             Else
               drw(m) = xmlPasteDS.Tables(table).Rows(0)(m)
@@ -656,7 +656,7 @@ Public Class DBTreeView
       ' Only leaf nodes are edited; for any other node nothing is shown and the function returns
       ' False.
       If eNode.GetNodeCount(True) = 0 Then
-        prevSelectedTreeNode = eNode.Tag
+        prevSelectedTag = eNode.Tag
         editNode = eNode
         TextBoxLabel.Visible = True
         w = eNode.Bounds.Width + 10 : h = 50
@@ -721,13 +721,13 @@ Public Class DBTreeView
     End Try
   End Function
 
-  Private Sub treeTextBox_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles DbTree.MouseDown
+  Private Sub DbTree_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles DbTree.MouseDown
     mouseButton = e.Button
   End Sub
 
   Private Sub DbTree_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles DbTree.DoubleClick
     Try
-      If prevSelectedTreeNode = DbTree.SelectedNode.Tag And Not TreeTextBox.Visible Then
+      If prevSelectedTag = DbTree.SelectedNode.Tag And Not TreeTextBox.Visible Then
         StartNodeEdit(DbTree.SelectedNode)
       End If
     Catch ex As Exception
@@ -744,11 +744,11 @@ Public Class DBTreeView
   End Sub
 
   ''' <summary>
-  ''' Despite its name this handles DbTree.Click: an edit is committed when the tree is clicked, and
-  ''' is written to the node it was started on, even when the click selected another node.
+  ''' An edit is committed when the tree is clicked, and is written to the node it was started on,
+  ''' even when the click selected another node.
   ''' </summary>
-  Private Sub treeTextBox_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles DbTree.Click
-    Dim a, b, c, d, n, e1, f1, field As Integer
+  Private Sub DbTree_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles DbTree.Click
+    Dim a, b, c, d, field, e1, f1, row As Integer
     Dim table As String
 
     TextBoxLabel.Visible = False
@@ -761,14 +761,13 @@ Public Class DBTreeView
           c = InStr(editNode.Tag, "^C!")
           d = InStr(editNode.Tag, "^D!")
           table = Mid(editNode.Tag, a + 3, b - a - 3)
-          ' Here field receives the ^B! row index and n the ^C! column index; for header nodes ^B!
-          ' is the TopStrings index.
-          field = CInt(Mid(editNode.Tag, b + 3, c - b - 3))
-          n = CInt(Mid(editNode.Tag, c + 3, d - c - 3))
+          ' For header nodes the ^B! value in row is the TopStrings index.
+          row = CInt(Mid(editNode.Tag, b + 3, c - b - 3))
+          field = CInt(Mid(editNode.Tag, c + 3, d - c - 3))
           If table = "!TopStrings!" Then
-            e1 = InStr(TopStrings(field), "^1^")
-            f1 = InStr(TopStrings(field), "^2^")
-            Dim g1 As Integer = InStr(TopStrings(field), "^3^")
+            e1 = InStr(TopStrings(row), "^1^")
+            f1 = InStr(TopStrings(row), "^2^")
+            Dim g1 As Integer = InStr(TopStrings(row), "^3^")
             ' Same leading line-break strip as in LoadTreeView, so the stored text matches what a
             ' reload shows.
             While InStr(TreeTextBox.Text, vbLf) = 1 Or InStr(TreeTextBox.Text, vbCr) = 1
@@ -782,28 +781,28 @@ Public Class DBTreeView
             If Mid(editNode.Tag, 1, a - 1) = "DTD Reference" Then
               ' Rebuilds the DOCTYPE from the new reference and the kept subset; the brackets are
               ' omitted when the subset is empty.
-              TopStringsEdit(field, 0) = "<!DOCTYPE " & Mid(TopStrings(field), e1 + 3, f1 - e1 - 3) & " " & TreeTextBox.Text & IIf(TopStringsEdit(field, 2) <> "", " [" & TopStringsEdit(field, 2) & "]", "") & ">"
-              TopStringsEdit(field, 1) = TreeTextBox.Text
+              TopStringsEdit(row, 0) = "<!DOCTYPE " & Mid(TopStrings(row), e1 + 3, f1 - e1 - 3) & " " & TreeTextBox.Text & IIf(TopStringsEdit(row, 2) <> "", " [" & TopStringsEdit(row, 2) & "]", "") & ">"
+              TopStringsEdit(row, 1) = TreeTextBox.Text
               ' TopStrings takes each header edit too, so a rebuild of the tree keeps it.
-              TopStrings(field) = Mid(TopStrings(field), 1, g1 + 2) & TreeTextBox.Text
+              TopStrings(row) = Mid(TopStrings(row), 1, g1 + 2) & TreeTextBox.Text
             ElseIf Mid(editNode.Tag, 1, a - 1) = "DTD Declaration" Then
-              TopStringsEdit(field, 0) = "<!DOCTYPE " & Mid(TopStrings(field), e1 + 3, f1 - e1 - 3) & " " & TopStringsEdit(field, 1) & IIf(TreeTextBox.Text <> "", " [" & TreeTextBox.Text & "]", "") & ">"
-              TopStringsEdit(field, 2) = TreeTextBox.Text
-              TopStrings(field) = Mid(TopStrings(field), 1, f1 + 2) & TreeTextBox.Text & Mid(TopStrings(field), g1)
+              TopStringsEdit(row, 0) = "<!DOCTYPE " & Mid(TopStrings(row), e1 + 3, f1 - e1 - 3) & " " & TopStringsEdit(row, 1) & IIf(TreeTextBox.Text <> "", " [" & TreeTextBox.Text & "]", "") & ">"
+              TopStringsEdit(row, 2) = TreeTextBox.Text
+              TopStrings(row) = Mid(TopStrings(row), 1, f1 + 2) & TreeTextBox.Text & Mid(TopStrings(row), g1)
             Else
               If Mid(editNode.Tag, 1, a - 1) = "Comment" Then
-                TopStringsEdit(field, 0) = "<!--" & Mid(TopStrings(field), e1 + 3, f1 - e1 - 3) & " " & TreeTextBox.Text & "-->"
+                TopStringsEdit(row, 0) = "<!--" & Mid(TopStrings(row), e1 + 3, f1 - e1 - 3) & " " & TreeTextBox.Text & "-->"
 
               ElseIf Mid(editNode.Tag, 1, a - 1) = "CDATA" Then
-                TopStringsEdit(field, 0) = "<![" & Mid(TopStrings(field), e1 + 3, f1 - e1 - 3) & " [" & TreeTextBox.Text & "]]>"
+                TopStringsEdit(row, 0) = "<![" & Mid(TopStrings(row), e1 + 3, f1 - e1 - 3) & " [" & TreeTextBox.Text & "]]>"
               Else
-                TopStringsEdit(field, 0) = "<?" & Mid(TopStrings(field), e1 + 3, f1 - e1 - 3) & " " & TreeTextBox.Text & "?>"
+                TopStringsEdit(row, 0) = "<?" & Mid(TopStrings(row), e1 + 3, f1 - e1 - 3) & " " & TreeTextBox.Text & "?>"
               End If
-              TopStrings(field) = Mid(TopStrings(field), 1, f1 + 2) & TreeTextBox.Text & Mid(TopStrings(field), g1)
+              TopStrings(row) = Mid(TopStrings(row), 1, f1 + 2) & TreeTextBox.Text & Mid(TopStrings(row), g1)
             End If
           Else
             editNode.Text = TreeTextBox.Text
-            mDataSet.Tables(table).Rows(field).Item(n) = TreeTextBox.Text
+            mDataSet.Tables(table).Rows(row).Item(field) = TreeTextBox.Text
             mDataSet.AcceptChanges()
           End If
           Modified = True
@@ -837,8 +836,8 @@ Public Class DBTreeView
             Case "Edit"
               subMnu.Enabled = (DbTree.SelectedNode.GetNodeCount(True) = 0)
             Case "Insert"
-              ' The header test reads prevSelectedTreeNode, the tag stored by DbTree_AfterSelect.
-              subMnu.Enabled = (Not DbTree.SelectedNode Is DbTree.Nodes(0)) And InStr(prevSelectedTreeNode, "!TopStrings!") = 0
+              ' The header test reads prevSelectedTag, the tag stored by DbTree_AfterSelect.
+              subMnu.Enabled = (Not DbTree.SelectedNode Is DbTree.Nodes(0)) And InStr(prevSelectedTag, "!TopStrings!") = 0
               If subMnu.Enabled Then
                 For Each treeItem In subMnu.MenuItems
                   Select Case treeItem.Text
@@ -849,13 +848,13 @@ Public Class DBTreeView
                 Next
               End If
             Case "Cut"
-              subMnu.Enabled = (Not DbTree.SelectedNode Is DbTree.Nodes(0)) And InStr(prevSelectedTreeNode, "!TopStrings!") = 0
+              subMnu.Enabled = (Not DbTree.SelectedNode Is DbTree.Nodes(0)) And InStr(prevSelectedTag, "!TopStrings!") = 0
             Case "Copy"
-              subMnu.Enabled = (Not DbTree.SelectedNode Is DbTree.Nodes(0)) And InStr(prevSelectedTreeNode, "!TopStrings!") = 0
+              subMnu.Enabled = (Not DbTree.SelectedNode Is DbTree.Nodes(0)) And InStr(prevSelectedTag, "!TopStrings!") = 0
             Case "Paste"
               subMnu.Enabled = CanPaste(DbTree.SelectedNode)
             Case "Delete"
-              subMnu.Enabled = (Not DbTree.SelectedNode Is DbTree.Nodes(0)) And InStr(prevSelectedTreeNode, "!TopStrings!") = 0
+              subMnu.Enabled = (Not DbTree.SelectedNode Is DbTree.Nodes(0)) And InStr(prevSelectedTag, "!TopStrings!") = 0
             Case "Find"
               subMnu.Enabled = True
             Case "Find Next"
@@ -884,11 +883,11 @@ Public Class DBTreeView
   End Sub
 
   Private Sub DbTree_MenuEditInsert2_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuEditInsert2.Click
-    Dim a, row, i As Integer
+    Dim a, row, parentRow As Integer
     Dim tNode As TreeNode
-    Dim fStr, table As String
+    Dim parentTable, table As String
     Dim drw As DataRow, ds As DataSet
-    Dim dr As frmPasteMsg
+    Dim dlgPaste As frmPasteMsg
 
     Try
       tNode = DbTree.SelectedNode
@@ -901,19 +900,19 @@ Public Class DBTreeView
         If a > 0 Then
           table = Mid(tNode.Tag, 8, a - 8)
           row = CInt(Mid(tNode.Tag, a + 5))
-          fStr = ""
+          parentTable = ""
           Try
             If Not tNode.Parent.Tag = "" Then
               a = InStr(tNode.Parent.Tag, "^ROW!")
               If a > 0 Then
-                fStr = Mid(tNode.Parent.Tag, 8, a - 8)
-                i = CInt(Mid(tNode.Parent.Tag, a + 5))
+                parentTable = Mid(tNode.Parent.Tag, 8, a - 8)
+                parentRow = CInt(Mid(tNode.Parent.Tag, a + 5))
               End If
             End If
           Catch ex As Exception
           End Try
-          dr = New frmPasteMsg
-          With dr
+          dlgPaste = New frmPasteMsg
+          With dlgPaste
             .Text = "How to insert new Row?"
             .Label1.Text = "Would you like to insert a new row before selected row or after?"
             .Button1.Text = "Before"
@@ -928,8 +927,8 @@ Public Class DBTreeView
 
           drw = mDataSet.Tables(table).NewRow
           For m As Integer = 0 To mDataSet.Tables(table).Columns.Count - 1
-            If mDataSet.Tables(table).Columns(m).ColumnName = fStr & "_Id" And fStr <> "" Then
-              drw(m) = mDataSet.Tables(fStr).Rows(i)(fStr & "_Id")
+            If mDataSet.Tables(table).Columns(m).ColumnName = parentTable & "_Id" And parentTable <> "" Then
+              drw(m) = mDataSet.Tables(parentTable).Rows(parentRow)(parentTable & "_Id")
             ElseIf mDataSet.Tables(table).Columns(m).ColumnName = table & "_Id" Then
             Else
               ' Columns other than the two key columns get their DefaultValue, which is DBNull
@@ -965,7 +964,7 @@ Public Class DBTreeView
     Dim tNode As TreeNode
     Dim table, fName, fValue As String
     Dim Col As DataColumn
-    Dim dr As frmColumns
+    Dim dlgColumns As frmColumns
 
     Try
       tNode = DbTree.SelectedNode
@@ -980,8 +979,8 @@ Public Class DBTreeView
           ' Example: a table with 4 columns proposes "Field4".
           fName = "Field" & mDataSet.Tables(table).Columns.Count
           fValue = ""
-          dr = New frmColumns
-          With dr
+          dlgColumns = New frmColumns
+          With dlgColumns
             .Label1.Text = "Please define new Field Properties"
             .TextBox1.Text = fName
             .txbxValue.Text = fValue
@@ -1066,12 +1065,12 @@ Public Class DBTreeView
   End Sub
 
   Public Sub FindClick(ByVal title As String)
-    Dim dr As frmFind
+    Dim dlgFind As frmFind
 
-    dr = New frmFind
-    dr.Text = title
-    dr.ShowDialog()
-    If dr.Result Then
+    dlgFind = New frmFind
+    dlgFind.Text = title
+    dlgFind.ShowDialog()
+    If dlgFind.Result Then
       ' Goes through the Find Next menu item so the dialog and F3 share one search path.
       MenuEditFindNext.PerformClick()
     End If
@@ -1083,8 +1082,8 @@ Public Class DBTreeView
     Dim counter, ri As Integer
     Dim drw As DataRow
     Dim trn As TreeNode
-    Dim table, fstr As String
-    Dim fromTop, ftm, mot, col, row, column, arValue, sumF, fofs As Integer
+    Dim table As String
+    Dim fromTop, a, b1, b2, b3, row, field, fofs As Integer
 
     Try
       If Lastfind = String.Empty Then Exit Sub
@@ -1141,24 +1140,22 @@ Public Class DBTreeView
             ' Matches are found by comparing the full tag; if none matches, trn becomes Nothing
             ' and the catch ends the walk without a message.
             If IIf(rMatchCapital, trn.Tag = FindStrings(fromPos), LCase(trn.Tag) = LCase(FindStrings(fromPos))) Then
-              ' Lastsearch 1 replaces the current match and 2 replaces every match; any other
-              ' value only selects it.
-              If Lastsearch = 1 Then
+              ' Historysearch.uzmia replaces the current match and Historysearch.replace every
+              ' match; any other value only selects it.
+              If Lastsearch = Historysearch.uzmia Then
                 trn.Text = Replace(trn.Text, Lastfind, Lastreplace, , , IIf(rMatchCapital, CompareMethod.Binary, CompareMethod.Text))
-                ftm = InStr(trn.Tag, "^A!")
-                mot = InStr(trn.Tag, "^B!")
-                col = InStr(trn.Tag, "^C!")
-                ' column receives the ^B! row index, arValue the ^C! column index, and row only
-                ' the ^D! position.
-                row = InStr(trn.Tag, "^D!")
-                table = Mid(trn.Tag, ftm + 3, mot - ftm - 3)
-                column = CInt(Mid(trn.Tag, mot + 3, col - mot - 3))
-                arValue = CInt(Mid(trn.Tag, col + 3, row - col - 3))
-                mDataSet.Tables(table).Rows(column).Item(arValue) = trn.Text
+                a = InStr(trn.Tag, "^A!")
+                b1 = InStr(trn.Tag, "^B!")
+                b2 = InStr(trn.Tag, "^C!")
+                b3 = InStr(trn.Tag, "^D!")
+                table = Mid(trn.Tag, a + 3, b1 - a - 3)
+                row = CInt(Mid(trn.Tag, b1 + 3, b2 - b1 - 3))
+                field = CInt(Mid(trn.Tag, b2 + 3, b3 - b2 - 3))
+                mDataSet.Tables(table).Rows(row).Item(field) = trn.Text
                 mDataSet.AcceptChanges()
                 Modified = True
                 xmlModified = True
-              ElseIf Lastsearch = 2 Then
+              ElseIf Lastsearch = Historysearch.replace Then
                 ' Replace all walks the tree from the root and consumes FindStrings in order. This
                 ' works because the search visits a row, its fields and then its child rows in the
                 ' same order as the tree.
@@ -1167,14 +1164,14 @@ Public Class DBTreeView
 
                   If IIf(rMatchCapital, trn.Tag = FindStrings(fromTop), LCase(trn.Tag) = LCase(FindStrings(fromTop))) Then
                     trn.Text = Replace(trn.Text, Lastfind, Lastreplace, , , IIf(rMatchCapital, CompareMethod.Binary, CompareMethod.Text))
-                    ftm = InStr(trn.Tag, "^A!")
-                    mot = InStr(trn.Tag, "^B!")
-                    col = InStr(trn.Tag, "^C!")
-                    row = InStr(trn.Tag, "^D!")
-                    fstr = Mid(trn.Tag, ftm + 3, mot - ftm - 3)
-                    sumF = CInt(Mid(trn.Tag, mot + 3, col - mot - 3))
-                    arValue = CInt(Mid(trn.Tag, col + 3, row - col - 3))
-                    mDataSet.Tables(fstr).Rows(sumF).Item(arValue) = trn.Text
+                    a = InStr(trn.Tag, "^A!")
+                    b1 = InStr(trn.Tag, "^B!")
+                    b2 = InStr(trn.Tag, "^C!")
+                    b3 = InStr(trn.Tag, "^D!")
+                    table = Mid(trn.Tag, a + 3, b1 - a - 3)
+                    row = CInt(Mid(trn.Tag, b1 + 3, b2 - b1 - 3))
+                    field = CInt(Mid(trn.Tag, b2 + 3, b3 - b2 - 3))
+                    mDataSet.Tables(table).Rows(row).Item(field) = trn.Text
                     mDataSet.AcceptChanges()
                     fromTop += 1
                   End If
@@ -1201,11 +1198,11 @@ Public Class DBTreeView
         ' Reopening the dialog and clicking Find Next again repeats the search until the dialog
         ' returns False.
         If searchMulti Then
-          Dim ds As frmFind
-          ds = New frmFind
-          ds.Text = IIf(Lastsearch = 0, "Find", "Replace")
-          ds.ShowDialog()
-          If ds.Result Then
+          Dim dlgFind As frmFind
+          dlgFind = New frmFind
+          dlgFind.Text = IIf(Lastsearch = Historysearch.find, "Find", "Replace")
+          dlgFind.ShowDialog()
+          If dlgFind.Result Then
             MenuEditFindNext.PerformClick()
           End If
         End If
@@ -1274,17 +1271,17 @@ Public Class DBTreeView
     Dim a As Integer
     ' Row nodes accept only a copied row, and field nodes only non-empty copied text. The root's
     ' Nothing tag equals "" but lacks ^ROW!, so it never accepts a paste.
-    If xmlNodeIndex = 0 Then
+    If xmlPasteKind = 0 Then
       Return False
     ElseIf Mid(currNode.Tag, 1, 7) = "^TABLE!" Or currNode.Tag = "" Then
       a = InStr(currNode.Tag, "^ROW!")
       If a > 0 Then
-        Return (xmlNodeIndex = 2)
+        Return (xmlPasteKind = 2)
       Else
         Return False
       End If
     Else
-      Return xmlNodeIndex = 1 And xmlPasteText <> ""
+      Return xmlPasteKind = 1 And xmlPasteText <> ""
     End If
   End Function
 
@@ -1302,7 +1299,7 @@ Public Class DBTreeView
     End Try
   End Function
 
-  Private Sub DbTree_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles BottomPanel.Resize
+  Private Sub BottomPanel_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles BottomPanel.Resize
     ' The separators are not docked, so they are moved 2 pixels left of each docked label whenever
     ' the panel resizes.
     Seprtr1.Left = lblRows.Left - 2
@@ -1314,7 +1311,7 @@ Public Class DBTreeView
     Try
       With dlgFont
         If TagName = Localization.RangeSweep.PreviewTag Then
-          .Font = New Font(vPreviewTreeFontName, CInt(vPreviewTreeFontSize), FontValue(vPreviewTreeFontStyle))
+          .Font = New Font(vPreviewTreeFontName, vPreviewTreeFontSize, FontValue(vPreviewTreeFontStyle))
           .ShowDialog()
           vPreviewTreeFontName = .Font.Name
           vPreviewTreeFontStyle = .Font.Style.ToString
@@ -1322,7 +1319,7 @@ Public Class DBTreeView
           ' Cancel, .Font keeps the value set above.
           vPreviewTreeFontSize = CInt(.Font.Size)
         Else
-          .Font = New Font(vXmlTreeFontName, CInt(vXmlTreeFontSize), FontValue(vXmlTreeFontStyle))
+          .Font = New Font(vXmlTreeFontName, vXmlTreeFontSize, FontValue(vXmlTreeFontStyle))
           .ShowDialog()
           vXmlTreeFontName = .Font.Name
           vXmlTreeFontStyle = .Font.Style.ToString
