@@ -220,15 +220,15 @@ Partial Public Class frmMain
         MoveGridRow(Integer.MaxValue)
     End Sub
 
-    Private Sub SetTreeExpansion(ByVal bExpand As Boolean, ByVal e As System.EventArgs)
+    Private Sub HandleGridMove(ByVal bCellChanged As Boolean, ByVal e As System.EventArgs)
         ShowPosition()
     End Sub
 
-    Private Sub HandleTreeMouse(ByVal sender As Object, ByVal bUp As Boolean, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub HandleGridMouse(ByVal sender As Object, ByVal bUp As Boolean, ByVal e As System.Windows.Forms.MouseEventArgs)
         ShowPosition()
     End Sub
 
-    Private Sub HandleTreeKey(ByVal bUp As Boolean, ByVal e As System.Windows.Forms.KeyEventArgs)
+    Private Sub HandleGridKey(ByVal bUp As Boolean, ByVal e As System.Windows.Forms.KeyEventArgs)
         If bUp Then ShowPosition()
     End Sub
 

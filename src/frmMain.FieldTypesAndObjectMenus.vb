@@ -260,10 +260,10 @@ Partial Public Class frmMain
         RightFieldNameOracle = NewName
     End Function
 
-    Private Sub HandleNodeUnchecked(ByVal sender As Object, ByVal e As System.Windows.Forms.TreeViewEventArgs) Handles tvwData.AfterCheck
+    Private Sub HandleNodeCheck(ByVal sender As Object, ByVal e As System.Windows.Forms.TreeViewEventArgs) Handles tvwData.AfterCheck
         ChildSeleccionados(False, e)
     End Sub
-    Private Sub HandleNodeChecked(ByVal sender As Object, ByVal e As System.Windows.Forms.TreeViewEventArgs)
+    Private Sub HandleNodeSelect(ByVal sender As Object, ByVal e As System.Windows.Forms.TreeViewEventArgs)
         ChildSeleccionados(True, e)
     End Sub
     Public Sub prgrBarValue(ByVal prgrBarValue As Integer)

@@ -158,28 +158,28 @@ Partial Public Class frmMain
 
     End Function
 
-    Private Sub CollapseTree(ByVal sender As Object, ByVal e As System.EventArgs) Handles DataGrid1.Click
-        SetTreeExpansion(False, e)
+    Private Sub OnGridClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles DataGrid1.Click
+        HandleGridMove(False, e)
     End Sub
 
-    Private Sub ExpandTree(ByVal sender As Object, ByVal e As System.EventArgs)
-        SetTreeExpansion(True, e)
+    Private Sub OnGridCurrentCellChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+        HandleGridMove(True, e)
     End Sub
 
-    Private Sub OnTreeMouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles DataGrid1.MouseDown
-        HandleTreeMouse(sender, False, e)
+    Private Sub OnGridMouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles DataGrid1.MouseDown
+        HandleGridMouse(sender, False, e)
     End Sub
 
-    Private Sub OnTreeMouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
-        HandleTreeMouse(sender, True, e)
+    Private Sub OnSplitterMouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+        HandleGridMouse(sender, True, e)
     End Sub
 
-    Private Sub OnTreeKeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles DataGrid1.KeyDown
-        HandleTreeKey(False, e)
+    Private Sub OnGridKeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles DataGrid1.KeyDown
+        HandleGridKey(False, e)
     End Sub
 
-    Private Sub OnTreeKeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
-        HandleTreeKey(True, e)
+    Private Sub OnGridKeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+        HandleGridKey(True, e)
     End Sub
 
     Private Sub SelectNodeFromLabel(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnScript.Click

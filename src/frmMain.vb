@@ -119,10 +119,10 @@ Partial Public Class frmMain
             mnutvwData.MenuItems.Add(item.CloneMenu())
         Next
         tvwData.ContextMenu = mnutvwData
-        AddHandler tvwData.AfterSelect, AddressOf HandleNodeChecked
-        AddHandler DataGrid1.CurrentCellChanged, AddressOf ExpandTree
-        AddHandler Splitter1.MouseUp, AddressOf OnTreeMouseUp
-        AddHandler DataGrid1.KeyUp, AddressOf OnTreeKeyUp
+        AddHandler tvwData.AfterSelect, AddressOf HandleNodeSelect
+        AddHandler DataGrid1.CurrentCellChanged, AddressOf OnGridCurrentCellChanged
+        AddHandler Splitter1.MouseUp, AddressOf OnSplitterMouseUp
+        AddHandler DataGrid1.KeyUp, AddressOf OnGridKeyUp
     End Sub
 
 #Region "Declarations"
