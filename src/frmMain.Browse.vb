@@ -71,7 +71,7 @@ Partial Public Class frmMain
         tvwData.EndUpdate()
     End Sub
 
-    Private Sub SetMode(ByVal bRefresh As Boolean, ByVal bTarget As Boolean)
+    Private Sub LoadTree(ByVal bRefresh As Boolean, ByVal bTarget As Boolean)
         ConnectToDatabase(bTarget, bRefresh)
     End Sub
 

@@ -6,7 +6,7 @@ Partial Public Class frmMain
     ''' Asks the new object's name. A table opens the table design (off Oracle, frmNewTable's script
     ''' is run); any other kind puts a template script into the Script tab, which Save runs.
     ''' </summary>
-    Private Sub frmXML(ByVal bTarget As Boolean, ByVal ObjectKind As String)
+    Private Sub CreateDBObject(ByVal bTarget As Boolean, ByVal ObjectKind As String)
         Dim frm As New frmNewDBobject
         frm.ObjectType = ObjectKind
         frm.ShowDialog()
@@ -21,7 +21,7 @@ Partial Public Class frmMain
             frmDesign.bCreateTable = True
             frmDesign.ShowDialog(Me)
             If frmDesign.Updated Then
-                SetMode(True, bTarget)
+                LoadTree(True, bTarget)
                 SelectObjectNode(strName, ObjectKind)
             End If
             Exit Sub
@@ -33,7 +33,7 @@ Partial Public Class frmMain
             frmTable.ShowDialog()
             If Not frmTable.frmReturn Then Exit Sub
             rchScript.Text = frmTable.NewTableScript
-            NavigateBrowse(bTarget, ObjectKind)
+            RunScript(bTarget, ObjectKind)
             Exit Sub
         End If
         Select Case ObjectKind
@@ -63,7 +63,7 @@ Partial Public Class frmMain
     ''' database's error it shows the message and stops, otherwise it rebuilds the tree and selects
     ''' the object that lblScript names.
     ''' </summary>
-    Private Sub NavigateBrowse(ByVal bTarget As Boolean, ByVal ObjectKind As String)
+    Private Sub RunScript(ByVal bTarget As Boolean, ByVal ObjectKind As String)
         Dim strName As String = Trim(Mid(lblScript.Text, InStr(lblScript.Text, " - ") + 3))
         Dim conn As New OleDbConnection(ConnectionString())
         Try
@@ -81,7 +81,7 @@ Partial Public Class frmMain
         Finally
             conn.Close()
         End Try
-        SetMode(True, bTarget)
+        LoadTree(True, bTarget)
         SelectObjectNode(strName, ObjectKind)
     End Sub
 

@@ -15,7 +15,7 @@ Partial Public Class frmMain
         frm.vData = tvwData
         frm.bCreateTable = False
         frm.ShowDialog(Me)
-        If frm.Updated Then ShowSelectedNodePath(Nothing, Nothing)
+        If frm.Updated Then RefreshTree(Nothing, Nothing)
     End Sub
 
 End Class

@@ -276,62 +276,62 @@ Partial Public Class frmMain
         lblPrg.Refresh()
     End Sub
 
-    Private Sub ShowTableList(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuCreateTable.Click
-        frmXML(IsTriggerMenuSender(sender), "Table")
+    Private Sub CreateTable(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuCreateTable.Click
+        CreateDBObject(IsTargetMenuSender(sender), "Table")
     End Sub
-    Private Sub RunTableAction(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuDeleteTable.Click
+    Private Sub DeleteTable(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuDeleteTable.Click
         ' The numbers passed to DeleteNodo are the object kind codes, which must match the tree's
         ' top-level node order used by the Delete key.
-        DeleteNodo(1, IsTriggerMenuSender(sender))
+        DeleteNodo(1, IsTargetMenuSender(sender))
     End Sub
 
-    Private Sub ShowViewList(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuCreateView.Click
-        frmXML(IsTriggerMenuSender(sender), "View")
+    Private Sub CreateView(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuCreateView.Click
+        CreateDBObject(IsTargetMenuSender(sender), "View")
     End Sub
-    Private Sub RunViewAction(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuDeleteView.Click
-        DeleteNodo(3, IsTriggerMenuSender(sender))
-    End Sub
-
-    Private Sub ShowProcedureList(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuCreateProc.Click
-        frmXML(IsTriggerMenuSender(sender), "Procedure")
-    End Sub
-    Private Sub RunProcedureAction(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuDeleteProc.Click
-        DeleteNodo(4, IsTriggerMenuSender(sender))
+    Private Sub DeleteView(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuDeleteView.Click
+        DeleteNodo(3, IsTargetMenuSender(sender))
     End Sub
 
-    Private Sub ShowFunctionList(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuCreateFunction.Click
-        frmXML(IsTriggerMenuSender(sender), "Function")
+    Private Sub CreateProcedure(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuCreateProc.Click
+        CreateDBObject(IsTargetMenuSender(sender), "Procedure")
     End Sub
-    Private Sub RunFunctionAction(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuDeleteFunction.Click
-        DeleteNodo(5, IsTriggerMenuSender(sender))
-    End Sub
-
-    Private Sub ShowPackageList(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuCreatePackage.Click
-        frmXML(IsTriggerMenuSender(sender), "Package")
-    End Sub
-    Private Sub RunPackageAction(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuDeletePackage.Click
-        DeleteNodo(6, IsTriggerMenuSender(sender))
+    Private Sub DeleteProcedure(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuDeleteProc.Click
+        DeleteNodo(4, IsTargetMenuSender(sender))
     End Sub
 
-    Private Sub ShowTriggerList(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuCreateTrigger.Click
-        frmXML(IsTriggerMenuSender(sender), "Trigger")
+    Private Sub CreateFunction(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuCreateFunction.Click
+        CreateDBObject(IsTargetMenuSender(sender), "Function")
     End Sub
-    Private Sub RunTriggerAction(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuDeleteTrigger.Click
-        DeleteNodo(7, IsTriggerMenuSender(sender))
-    End Sub
-
-    Private Sub ShowSequenceList(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuCreateSequence.Click
-        frmXML(IsTriggerMenuSender(sender), "Sequence")
-    End Sub
-    Private Sub RunSequenceAction(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuDeleteSequence.Click
-        DeleteNodo(8, IsTriggerMenuSender(sender))
+    Private Sub DeleteFunction(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuDeleteFunction.Click
+        DeleteNodo(5, IsTargetMenuSender(sender))
     End Sub
 
-    Private Sub ShowTypeList(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuCreateType.Click
-        frmXML(IsTriggerMenuSender(sender), "Type")
+    Private Sub CreatePackage(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuCreatePackage.Click
+        CreateDBObject(IsTargetMenuSender(sender), "Package")
     End Sub
-    Private Sub RunTypeAction(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuDeleteType.Click
-        DeleteNodo(9, IsTriggerMenuSender(sender))
+    Private Sub DeletePackage(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuDeletePackage.Click
+        DeleteNodo(6, IsTargetMenuSender(sender))
+    End Sub
+
+    Private Sub CreateTrigger(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuCreateTrigger.Click
+        CreateDBObject(IsTargetMenuSender(sender), "Trigger")
+    End Sub
+    Private Sub DeleteTrigger(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuDeleteTrigger.Click
+        DeleteNodo(7, IsTargetMenuSender(sender))
+    End Sub
+
+    Private Sub CreateSequence(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuCreateSequence.Click
+        CreateDBObject(IsTargetMenuSender(sender), "Sequence")
+    End Sub
+    Private Sub DeleteSequence(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuDeleteSequence.Click
+        DeleteNodo(8, IsTargetMenuSender(sender))
+    End Sub
+
+    Private Sub CreateType(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuCreateType.Click
+        CreateDBObject(IsTargetMenuSender(sender), "Type")
+    End Sub
+    Private Sub DeleteType(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuDeleteType.Click
+        DeleteNodo(9, IsTargetMenuSender(sender))
     End Sub
 
     ''' <summary>
@@ -339,13 +339,13 @@ Partial Public Class frmMain
     ''' True, such as a sender that is not a MenuItem or an item that is not on a context menu,
     ''' where GetContextMenu gives Nothing.
     ''' </summary>
-    Private Function IsTriggerMenuSender(ByVal mnuItem As Object) As Boolean
+    Private Function IsTargetMenuSender(ByVal mnuItem As Object) As Boolean
         Try
             Dim mnuAux As New MenuItem
             mnuAux = mnuItem
-            IsTriggerMenuSender = InStr(mnuAux.GetContextMenu.SourceControl.Name, "_trg") > 0
+            IsTargetMenuSender = InStr(mnuAux.GetContextMenu.SourceControl.Name, "_trg") > 0
         Catch ex As Exception
-            IsTriggerMenuSender = True
+            IsTargetMenuSender = True
         End Try
     End Function
 

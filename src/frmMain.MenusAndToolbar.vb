@@ -182,7 +182,7 @@ Partial Public Class frmMain
         HandleGridKey(True, e)
     End Sub
 
-    Private Sub SelectNodeFromLabel(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnScript.Click
+    Private Sub SaveScript(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnScript.Click
         ''parse out what is displayed in a label to get the node in the tree
         ''and make it selected
 
@@ -191,7 +191,7 @@ Partial Public Class frmMain
         ' label without " - ") is not computed for other labels, and such a label gives "". For
         ' "New Table - X", " - " is at 10, so Mid(text, 4, 6) gives " Table", trimmed to "Table".
         strTxt = Trim(If(Mid(Me.lblScript.Text, 1, 4) = "New ", Mid(Me.lblScript.Text, 4, InStr(Me.lblScript.Text, " - ") - 4), Mid(Me.lblScript.Text, 1, InStr(Me.lblScript.Text, " - "))))
-        NavigateBrowse(False, strTxt)
+        RunScript(False, strTxt)
     End Sub
 
     ''' <summary>
@@ -244,7 +244,7 @@ Partial Public Class frmMain
 
     End Sub
 
-    Private Sub OnRefreshClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnConnect.Click, MenuItem30.Click
+    Private Sub OnConnectClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnConnect.Click, MenuItem30.Click
         ConnectToDatabase(False, False)
     End Sub
 

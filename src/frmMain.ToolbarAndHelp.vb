@@ -150,7 +150,7 @@ Partial Public Class frmMain
 
     End Sub
 
-    Private Sub ShowSelectedNodePath(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem4.Click
+    Private Sub RefreshTree(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem4.Click
         Dim NodeFound As Boolean = False
         Dim TestString As String
         Dim NodePath As String
@@ -171,7 +171,7 @@ Partial Public Class frmMain
             Catch myexception As Exception
                 NodePath = ""
             End Try
-            SetMode(True, False)
+            LoadTree(True, False)
             Call SelectNodeByPath(DataTree, NodePath)
         End If
 

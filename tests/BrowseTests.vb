@@ -36,7 +36,7 @@ Public Class BrowseTests
         Dim f As New Dranelix.frmMain
         f.Show()
         Application.DoEvents()
-        RunPrivate(f, "SetMode", True, False)
+        RunPrivate(f, "LoadTree", True, False)
         Return f
     End Function
 
@@ -230,7 +230,7 @@ Public Class BrowseTests
             Dim seen = OnDialog("MessageBoxForm", Sub(m) m.Close())
             C(f, "btnScript").PerformClick()
             Assert.Contains("ORA-00942", seen.Single())
-            RunPrivate(f, "SetMode", True, False)
+            RunPrivate(f, "LoadTree", True, False)
             Assert.Null(Node(f, 3, "V_BAD"))
         End Using
     End Sub
@@ -245,7 +245,7 @@ Public Class BrowseTests
             OnDialog("MessageBoxForm", Sub(m) Press(m, "Yes"))
             RunPrivate(f, "HandleTreeKeyDown", C(f, "tvwData"), New KeyEventArgs(Keys.Delete))
             Assert.Null(Node(f, 8, "SEQ_DEL"))
-            RunPrivate(f, "SetMode", True, False)
+            RunPrivate(f, "LoadTree", True, False)
             Assert.Null(Node(f, 8, "SEQ_DEL"))
         End Using
     End Sub
@@ -260,7 +260,7 @@ Public Class BrowseTests
             Assert.StartsWith("CREATE OR REPLACE TYPE POINT AS OBJECT (X NUMBER, Y NUMBER)", C(f, "rchScript").Text)
             OnDialog("MessageBoxForm", Sub(m) Press(m, "Yes"))
             C(f, "mnuDeleteType").PerformClick()
-            RunPrivate(f, "SetMode", True, False)
+            RunPrivate(f, "LoadTree", True, False)
             Assert.Null(Node(f, 9, "POINT"))
         End Using
     End Sub
