@@ -11,7 +11,7 @@ Partial Public Class frmMain
     ''' The hover image appears only when the tree holds at least one node. Reading Nodes(0) of an
     ''' empty tree throws, and the empty Catch treats that as no data loaded.
     ''' </summary>
-    Private Sub SetRshipImageOnSelect(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnRship.MouseEnter
+    Private Sub SetRshipHoverImage(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnRship.MouseEnter
         Dim NodeFound As Boolean = False
         Dim TestString As String
 
@@ -112,7 +112,7 @@ Partial Public Class frmMain
     ''' <summary>
     ''' Same rule as the relationship button: highlight only once the tree has a node.
     ''' </summary>
-    Private Sub SetCmdImageOnSelect(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnCmd.MouseEnter
+    Private Sub SetCmdHoverImage(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnCmd.MouseEnter
 
         Dim NodeFound As Boolean = False
         Dim TestString As String
@@ -136,7 +136,7 @@ Partial Public Class frmMain
 
     End Sub
 
-    Private Sub UpdateConvertImageAlt(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnConvert.MouseEnter
+    Private Sub SetConvertHoverImage(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnConvert.MouseEnter
 
         ' IIf evaluates both images and returns Object, hence the cast. While the grid is hidden,
         ' gifConvert0 is kept on hover and leave.
@@ -144,7 +144,7 @@ Partial Public Class frmMain
 
     End Sub
 
-    Private Sub UpdateConvertImage(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnConvert.MouseLeave
+    Private Sub SetConvertImage(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnConvert.MouseLeave
 
         Me.btnConvert.Image = imagingVariables.StringImage(CType(IIf(DataGrid1.Visible, imagingVariables.gifConvert, imagingVariables.gifConvert0), Byte()))
 
