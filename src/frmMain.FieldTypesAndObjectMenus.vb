@@ -266,11 +266,11 @@ Partial Public Class frmMain
     Private Sub HandleNodeSelect(ByVal sender As Object, ByVal e As System.Windows.Forms.TreeViewEventArgs)
         ChildSeleccionados(True, e)
     End Sub
-    Public Sub prgrBarValue(ByVal prgrBarValue As Integer)
+    Public Sub prgrBarValue(ByVal intValue As Integer)
         ' The value must lie between the bar's Minimum and Maximum, or ProgressBar throws.
-        prgrBar.Value = prgrBarValue
+        prgrBar.Value = intValue
         ' A value of 0 clears the label instead of showing "0%".
-        lblPrg.Text = IIf(prgrBarValue = 0, "", prgrBarValue & "%")
+        lblPrg.Text = IIf(intValue = 0, "", intValue & "%")
         ' Refresh repaints the label at once, so the percentage shows while long work runs on the
         ' UI thread.
         lblPrg.Refresh()
