@@ -24,191 +24,191 @@ Partial Public Class frmMain
 
     Public Function XlsColDataType(ByVal ColType As String) As Integer
         Dim lngColDataType As Integer
-        lngColDataType = 4
+        lngColDataType = XlsDataTypeEnum.xlVariant
         ' The match ignores case. Any name not listed falls to code 4, the same code given to the
         ' empty, variant and unknown kinds.
         Select Case UCase(ColType)
             Case "WLONGVARCHAR"
-                lngColDataType = 0
+                lngColDataType = XlsDataTypeEnum.xlMemo
             Case "LONGVARCHAR"
-                lngColDataType = 0
+                lngColDataType = XlsDataTypeEnum.xlMemo
             Case "ADLONGVARCHAR"
-                lngColDataType = 0
+                lngColDataType = XlsDataTypeEnum.xlMemo
             Case "ADLONGVARWCHAR"
-                lngColDataType = 0
+                lngColDataType = XlsDataTypeEnum.xlMemo
             Case "STRING"
-                lngColDataType = 1
+                lngColDataType = XlsDataTypeEnum.xlText
             Case "CHAR"
-                lngColDataType = 1
+                lngColDataType = XlsDataTypeEnum.xlText
             Case "WVARCHAR"
-                lngColDataType = 1
+                lngColDataType = XlsDataTypeEnum.xlText
             Case "WSTR"
-                lngColDataType = 1
+                lngColDataType = XlsDataTypeEnum.xlText
             Case "STR"
-                lngColDataType = 1
+                lngColDataType = XlsDataTypeEnum.xlText
             Case "BSTR"
-                lngColDataType = 1
+                lngColDataType = XlsDataTypeEnum.xlText
             Case "ADBSTR"
-                lngColDataType = 1
+                lngColDataType = XlsDataTypeEnum.xlText
             Case "ADCHAPTER"
-                lngColDataType = 1
+                lngColDataType = XlsDataTypeEnum.xlText
             Case "ADCHAR"
-                lngColDataType = 1
+                lngColDataType = XlsDataTypeEnum.xlText
             Case "ADVARWCHAR"
-                lngColDataType = 1
+                lngColDataType = XlsDataTypeEnum.xlText
             Case "ADWCHAR"
-                lngColDataType = 1
+                lngColDataType = XlsDataTypeEnum.xlText
             Case "ADVARCHAR"
-                lngColDataType = 1
+                lngColDataType = XlsDataTypeEnum.xlText
             Case "DATETIME"
-                lngColDataType = 2
+                lngColDataType = XlsDataTypeEnum.xlDate
             Case "DATE"
-                lngColDataType = 2
+                lngColDataType = XlsDataTypeEnum.xlDate
             Case "DBDATE"
-                lngColDataType = 2
+                lngColDataType = XlsDataTypeEnum.xlDate
             Case "ADDATE"
-                lngColDataType = 2
+                lngColDataType = XlsDataTypeEnum.xlDate
             Case "ADDBDATE"
-                lngColDataType = 2
+                lngColDataType = XlsDataTypeEnum.xlDate
             Case "CY"
                 ' CY gets its own code 9, while ADCURRENCY below is mapped to the numeric code 3.
-                lngColDataType = 9
+                lngColDataType = XlsDataTypeEnum.xlCurrency
             Case "I2"
-                lngColDataType = 3
+                lngColDataType = XlsDataTypeEnum.xlNumber
             Case "I4"
-                lngColDataType = 3
+                lngColDataType = XlsDataTypeEnum.xlNumber
             Case "I8"
-                lngColDataType = 3
+                lngColDataType = XlsDataTypeEnum.xlNumber
             Case "NUMERIC"
-                lngColDataType = 3
+                lngColDataType = XlsDataTypeEnum.xlNumber
             Case "R4"
-                lngColDataType = 3
+                lngColDataType = XlsDataTypeEnum.xlNumber
             Case "R8"
-                lngColDataType = 3
+                lngColDataType = XlsDataTypeEnum.xlNumber
             Case "DOUBLE"
-                lngColDataType = 3
+                lngColDataType = XlsDataTypeEnum.xlNumber
             Case "SINGLE"
-                lngColDataType = 3
+                lngColDataType = XlsDataTypeEnum.xlNumber
             Case "UI2"
-                lngColDataType = 3
+                lngColDataType = XlsDataTypeEnum.xlNumber
             Case "INT16"
-                lngColDataType = 3
+                lngColDataType = XlsDataTypeEnum.xlNumber
             Case "INT32"
-                lngColDataType = 3
+                lngColDataType = XlsDataTypeEnum.xlNumber
             Case "INT64"
-                lngColDataType = 3
+                lngColDataType = XlsDataTypeEnum.xlNumber
             Case "UI4"
-                lngColDataType = 3
+                lngColDataType = XlsDataTypeEnum.xlNumber
             Case "UI8"
-                lngColDataType = 3
+                lngColDataType = XlsDataTypeEnum.xlNumber
             Case "DECIMAL"
-                lngColDataType = 3
+                lngColDataType = XlsDataTypeEnum.xlNumber
             Case "NUMBER"
-                lngColDataType = 3
+                lngColDataType = XlsDataTypeEnum.xlNumber
             Case "FLOAT"
-                lngColDataType = 3
+                lngColDataType = XlsDataTypeEnum.xlNumber
             Case "ADBIGINT"
-                lngColDataType = 3
+                lngColDataType = XlsDataTypeEnum.xlNumber
             Case "ADCURRENCY"
-                lngColDataType = 3 'Changed from Currency, will have precision problems else
+                lngColDataType = XlsDataTypeEnum.xlNumber 'Changed from Currency, will have precision problems else
             Case "ADDECIMAL"
-                lngColDataType = 3
+                lngColDataType = XlsDataTypeEnum.xlNumber
             Case "ADDOUBLE"
-                lngColDataType = 3
+                lngColDataType = XlsDataTypeEnum.xlNumber
             Case "ADINTEGER"
-                lngColDataType = 3
+                lngColDataType = XlsDataTypeEnum.xlNumber
             Case "ADVARNUMERIC"
-                lngColDataType = 3
+                lngColDataType = XlsDataTypeEnum.xlNumber
             Case "ADSINGLE"
-                lngColDataType = 3
+                lngColDataType = XlsDataTypeEnum.xlNumber
             Case "ADSMALLINT"
-                lngColDataType = 3
+                lngColDataType = XlsDataTypeEnum.xlNumber
             Case "ADNUMERIC"
-                lngColDataType = 3
+                lngColDataType = XlsDataTypeEnum.xlNumber
             Case "ADUNSIGNEDBIGINT"
-                lngColDataType = 3
+                lngColDataType = XlsDataTypeEnum.xlNumber
             Case "ADUNSIGNEDINT"
-                lngColDataType = 3
+                lngColDataType = XlsDataTypeEnum.xlNumber
             Case "ADUNSIGNEDSMALLINT"
-                lngColDataType = 3
+                lngColDataType = XlsDataTypeEnum.xlNumber
             Case "ADUNSIGNEDTINYINT"
-                lngColDataType = 3
+                lngColDataType = XlsDataTypeEnum.xlNumber
             Case "ADTINYINT"
-                lngColDataType = 3
+                lngColDataType = XlsDataTypeEnum.xlNumber
             Case "EMPTY"
-                lngColDataType = 4
+                lngColDataType = XlsDataTypeEnum.xlVariant
             Case "ERROR"
-                lngColDataType = 4
+                lngColDataType = XlsDataTypeEnum.xlVariant
             Case "HCHAPTER"
-                lngColDataType = 4
+                lngColDataType = XlsDataTypeEnum.xlVariant
             Case "IDISPATCH"
-                lngColDataType = 4
+                lngColDataType = XlsDataTypeEnum.xlVariant
             Case "IUNKNOWN"
-                lngColDataType = 4
+                lngColDataType = XlsDataTypeEnum.xlVariant
             Case "NULL"
-                lngColDataType = 4
+                lngColDataType = XlsDataTypeEnum.xlVariant
             Case "PROPVARIANT"
-                lngColDataType = 4
+                lngColDataType = XlsDataTypeEnum.xlVariant
             Case "UDT"
-                lngColDataType = 4
+                lngColDataType = XlsDataTypeEnum.xlVariant
             Case "VARIANT"
-                lngColDataType = 4
+                lngColDataType = XlsDataTypeEnum.xlVariant
             Case "VARNUMERIC"
-                lngColDataType = 4
+                lngColDataType = XlsDataTypeEnum.xlVariant
             Case "ADARRAY"
-                lngColDataType = 4
+                lngColDataType = XlsDataTypeEnum.xlVariant
             Case "ADEMPTY"
-                lngColDataType = 4
+                lngColDataType = XlsDataTypeEnum.xlVariant
             Case "ADIUNKNOWN"
-                lngColDataType = 4
+                lngColDataType = XlsDataTypeEnum.xlVariant
             Case "ADIDISPATCH"
-                lngColDataType = 4
+                lngColDataType = XlsDataTypeEnum.xlVariant
             Case "ADPROPVARIANT"
-                lngColDataType = 4
+                lngColDataType = XlsDataTypeEnum.xlVariant
             Case "ADUSERDEFINED"
-                lngColDataType = 4
+                lngColDataType = XlsDataTypeEnum.xlVariant
             Case "ADVARIANT"
-                lngColDataType = 4
+                lngColDataType = XlsDataTypeEnum.xlVariant
             Case "BOOLEAN"
-                lngColDataType = 5
+                lngColDataType = XlsDataTypeEnum.xlBoolean
             Case "BOOL"
-                lngColDataType = 5
+                lngColDataType = XlsDataTypeEnum.xlBoolean
             Case "ADBOOLEAN"
-                lngColDataType = 5
+                lngColDataType = XlsDataTypeEnum.xlBoolean
             Case "BYTE"
-                lngColDataType = 6
+                lngColDataType = XlsDataTypeEnum.xlBinary
             Case "BYTES"
-                lngColDataType = 6
+                lngColDataType = XlsDataTypeEnum.xlBinary
             Case "I1"
-                lngColDataType = 6
+                lngColDataType = XlsDataTypeEnum.xlBinary
             Case "UI1"
-                lngColDataType = 6
+                lngColDataType = XlsDataTypeEnum.xlBinary
             Case "ADBINARY"
-                lngColDataType = 6
+                lngColDataType = XlsDataTypeEnum.xlBinary
             Case "ADLONGVARBINARY"
-                lngColDataType = 6
+                lngColDataType = XlsDataTypeEnum.xlBinary
             Case "ADVARBINARY"
-                lngColDataType = 6
+                lngColDataType = XlsDataTypeEnum.xlBinary
             Case "GUID"
-                lngColDataType = 7
+                lngColDataType = XlsDataTypeEnum.xlGuid
             Case "ADERROR"
-                lngColDataType = 7
+                lngColDataType = XlsDataTypeEnum.xlGuid
             Case "ADGUID"
-                lngColDataType = 7
+                lngColDataType = XlsDataTypeEnum.xlGuid
             Case "DBTIME"
-                lngColDataType = 8
+                lngColDataType = XlsDataTypeEnum.xlTime
             Case "DBTIMESTAMP"
-                lngColDataType = 8
+                lngColDataType = XlsDataTypeEnum.xlTime
             Case "FILETIME"
-                lngColDataType = 8
+                lngColDataType = XlsDataTypeEnum.xlTime
             Case "ADDBTIME"
-                lngColDataType = 8
+                lngColDataType = XlsDataTypeEnum.xlTime
             Case "ADDBTIMESTAMP"
-                lngColDataType = 8
+                lngColDataType = XlsDataTypeEnum.xlTime
             Case "ADFILETIME"
-                lngColDataType = 8
+                lngColDataType = XlsDataTypeEnum.xlTime
             Case Else
-                lngColDataType = 4
+                lngColDataType = XlsDataTypeEnum.xlVariant
         End Select
         Return lngColDataType
     End Function
