@@ -287,8 +287,6 @@ Public Class Grid
 	''' Reads TableStyles(0), so the grid needs at least one table style first. FormatGrid adds one.
 	''' </summary>
 	Private Sub GridColor(ByVal grid As System.Windows.Forms.DataGrid)
-		Dim tempColor As Color
-
 		If BlackWhite Then
 			HeaderBackColor = System.Drawing.Color.FloralWhite
 			HeaderForeColor = System.Drawing.Color.Black
@@ -297,10 +295,9 @@ Public Class Grid
 			BackColor = System.Drawing.Color.White
 			CaptionBackColor = System.Drawing.Color.GhostWhite
 			CaptionForeColor = System.Drawing.Color.Black
-			tempColor = grid.TableStyles(0).AlternatingBackColor
 			' Keeps the no-stripe look in monochrome. Rows are striped light gray only if the
 			' grid's own rows alternate colour.
-			If tempColor.Equals(grid.TableStyles(0).BackColor) Then
+			If grid.TableStyles(0).AlternatingBackColor.Equals(grid.TableStyles(0).BackColor) Then
 				AlternatingBackColor = System.Drawing.Color.White
 			Else
 				AlternatingBackColor = System.Drawing.Color.LightGray
