@@ -236,7 +236,6 @@ Partial Public Class frmMain
         Dim N As Integer
         Dim CharReplace As Integer
         Dim ChrName As String
-        Dim NewName As String
         RightFieldNameOracle = ""
         ' The name is trimmed and cut to 63 characters before it is cleaned. The "A" prefix below
         ' is added after that cut.
@@ -256,8 +255,7 @@ Partial Public Class frmMain
         Next
         ' A name must not start with a digit or "_", so "A" is put in front. For example "2
         ' Total%" becomes "2_Total_", then "A2_Total_". A leading "$" or "#" gets no prefix.
-        NewName = IIf(InStr("0123456789_", Mid(RightFieldNameOracle, 1, 1)) = 0, "", "A") + Mid(RightFieldNameOracle, 1, 63)
-        RightFieldNameOracle = NewName
+        RightFieldNameOracle = IIf(InStr("0123456789_", Mid(RightFieldNameOracle, 1, 1)) = 0, "", "A") + Mid(RightFieldNameOracle, 1, 63)
     End Function
 
     Private Sub HandleNodeCheck(ByVal sender As Object, ByVal e As System.Windows.Forms.TreeViewEventArgs) Handles tvwData.AfterCheck

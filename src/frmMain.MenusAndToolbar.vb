@@ -34,8 +34,6 @@ Partial Public Class frmMain
         Dim menu As System.Windows.Forms.ContextMenu
         Dim item As System.Windows.Forms.MenuItem
         Dim nodeType As String
-        Dim tree As New System.Windows.Forms.TreeView
-        tree = tvwData
         menu = CType(sender, System.Windows.Forms.ContextMenu)
 
         ' Every popup starts with all items visible, so hiding from the previous popup does not
@@ -75,7 +73,7 @@ Partial Public Class frmMain
         ' With no selected node the Tag access throws, and the empty type then matches none of the
         ' branches below.
         Try
-            nodeType = CStr(tree.SelectedNode.Tag)
+            nodeType = CStr(tvwData.SelectedNode.Tag)
         Catch ex As Exception
             nodeType = ""
         End Try
@@ -186,12 +184,10 @@ Partial Public Class frmMain
         ''parse out what is displayed in a label to get the node in the tree
         ''and make it selected
 
-        Dim strTxt As String
         ' If evaluates only the branch it takes, so the "New " branch's length (negative for a
         ' label without " - ") is not computed for other labels, and such a label gives "". For
         ' "New Table - X", " - " is at 10, so Mid(text, 4, 6) gives " Table", trimmed to "Table".
-        strTxt = Trim(If(Mid(Me.lblScript.Text, 1, 4) = "New ", Mid(Me.lblScript.Text, 4, InStr(Me.lblScript.Text, " - ") - 4), Mid(Me.lblScript.Text, 1, InStr(Me.lblScript.Text, " - "))))
-        RunScript(False, strTxt)
+        RunScript(False, Trim(If(Mid(Me.lblScript.Text, 1, 4) = "New ", Mid(Me.lblScript.Text, 4, InStr(Me.lblScript.Text, " - ") - 4), Mid(Me.lblScript.Text, 1, InStr(Me.lblScript.Text, " - ")))))
     End Sub
 
     ''' <summary>
