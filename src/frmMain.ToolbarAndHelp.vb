@@ -180,10 +180,8 @@ Partial Public Class frmMain
 #End Region
 
     Public Function ColorToString(ByVal color As Color) As String
-        Dim strColor As String
         ' Gives the signed ARGB value in decimal. For example, opaque red gives -65536.
-        strColor = Replace(Replace(color.ToArgb().ToString(), "Color [", ""), "]", "")
-        Return strColor
+        Return Replace(Replace(color.ToArgb().ToString(), "Color [", ""), "]", "")
     End Function
 
     Public Function StringToColor(ByVal str As String) As Color
