@@ -192,7 +192,7 @@ Partial Public Class frmMain
     Private Sub OpenHelp(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem5.Click
         Dim objHelpSystem As New HelpSystem()
 
-        objHelpSystem.Activate(0)
+        objHelpSystem.Activate(HelpSystem.HelpLocations.Contents)
     End Sub
 
 End Class
