@@ -175,10 +175,10 @@ Public Class Grid
 		Next c
 	End Sub
 
-	Public Default ReadOnly Property DefltPrprt(ByVal Column As Integer) As Header
+	Public Default ReadOnly Property Item(ByVal Column As Integer) As Header
 		Get
 			' There is no range check, so an invalid column raises the array's index error.
-			DefltPrprt = Headers(Column)
+			Item = Headers(Column)
 		End Get
 	End Property
 
@@ -212,7 +212,7 @@ Public Class Grid
 		End Get
 	End Property
 
-	Public Default Property DefltPrprt(ByVal RowNumber As Integer, _
+	Public Default Property Item(ByVal RowNumber As Integer, _
 		ByVal ColumnNumber As Integer) As Cell
 		Get
 			' Out-of-range indices give Nothing instead of an error. Cells must already be
@@ -220,9 +220,9 @@ Public Class Grid
 			If RowNumber >= 0 AndAlso ColumnNumber >= 0 _
 			AndAlso RowNumber <= UBound(Cells, 1) _
 			AndAlso ColumnNumber <= UBound(Cells, 2) Then
-				DefltPrprt = Cells(RowNumber, ColumnNumber)
+				Item = Cells(RowNumber, ColumnNumber)
 			Else
-				DefltPrprt = Nothing
+				Item = Nothing
 			End If
 		End Get
 		Set(ByVal Value As Cell)
@@ -235,7 +235,7 @@ Public Class Grid
 		End Set
 	End Property
 
-	Public Default WriteOnly Property DefltPrprt(ByVal cell As Cell) As Cell
+	Public Default WriteOnly Property Item(ByVal cell As Cell) As Cell
 		Set(ByVal Value As Cell)
 			' There is no bounds check here. The cell passed as the key picks the slot by its own
 			' row and column indices.
