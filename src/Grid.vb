@@ -255,17 +255,17 @@ Public Class Grid
 		Try
 			Dim columnstyle As DataGridTextBoxColumn
 			Dim i As Integer
-			Dim columnName As System.Data.DataColumn
+			Dim dataCol As System.Data.DataColumn
 			grid.TableStyles.Clear()
 			' The style applies only while this matches the bound table's name.
 			tStyle.MappingName = tbl.TableName
 
 			For i = 0 To tbl.Columns.Count - 1
-				columnName = tbl.Columns.Item(i)
+				dataCol = tbl.Columns.Item(i)
 				columnstyle = New DataGridTextBoxColumn
-				columnstyle.HeaderText = columnName.ColumnName
+				columnstyle.HeaderText = dataCol.ColumnName
 				' Must equal the data column name, or the column style is not bound to any data.
-				columnstyle.MappingName = columnName.ColumnName
+				columnstyle.MappingName = dataCol.ColumnName
 				' Width is copied from row 0 of the same column.
 				columnstyle.TextBox.Width = grid.GetCellBounds(0, i).Width
 				' Header text height plus 10 pixels of padding. CInt rounds to even, so a measured
