@@ -61,9 +61,9 @@ Partial Public Class frmMain
                 Dim EnvPath As String
                 Dim OraPath As String
                 Dim fullpath As String
-                Dim checkalternatives As Boolean
+                Dim bLaunched As Boolean
 
-                checkalternatives = False
+                bLaunched = False
 
                 OraInst = AppSettings.gstrOraInst
                 OraUser = AppSettings.gstrOraUser
@@ -88,7 +88,7 @@ Partial Public Class frmMain
                         ' Shell raises an error when the executable is not in this folder, so
                         ' control moves on to the next entry.
                         Shell(fullpath, AppWinStyle.NormalFocus)
-                        checkalternatives = True
+                        bLaunched = True
                         Exit Do
 
                     Catch myexception As Exception
@@ -98,7 +98,7 @@ Partial Public Class frmMain
                 Loop
 
                 ' This is reached when no entry launched, including when PATH is empty.
-                If checkalternatives = False Then
+                If bLaunched = False Then
                     MessageBox.Show("Cannot find Oracle SQL *Plus on your PC", "Error", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                 End If
 
