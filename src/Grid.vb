@@ -175,10 +175,10 @@ Public Class Grid
 		Next c
 	End Sub
 
-	Public Default ReadOnly Property DefltPrprt(ByVal Column As Integer) As Header
+	Public Default ReadOnly Property Item(ByVal Column As Integer) As Header
 		Get
 			' There is no range check, so an invalid column raises the array's index error.
-			DefltPrprt = Headers(Column)
+			Item = Headers(Column)
 		End Get
 	End Property
 
@@ -212,7 +212,7 @@ Public Class Grid
 		End Get
 	End Property
 
-	Public Default Property DefltPrprt(ByVal RowNumber As Integer, _
+	Public Default Property Item(ByVal RowNumber As Integer, _
 		ByVal ColumnNumber As Integer) As Cell
 		Get
 			' Out-of-range indices give Nothing instead of an error. Cells must already be
@@ -220,9 +220,9 @@ Public Class Grid
 			If RowNumber >= 0 AndAlso ColumnNumber >= 0 _
 			AndAlso RowNumber <= UBound(Cells, 1) _
 			AndAlso ColumnNumber <= UBound(Cells, 2) Then
-				DefltPrprt = Cells(RowNumber, ColumnNumber)
+				Item = Cells(RowNumber, ColumnNumber)
 			Else
-				DefltPrprt = Nothing
+				Item = Nothing
 			End If
 		End Get
 		Set(ByVal Value As Cell)
@@ -235,7 +235,7 @@ Public Class Grid
 		End Set
 	End Property
 
-	Public Default WriteOnly Property DefltPrprt(ByVal cell As Cell) As Cell
+	Public Default WriteOnly Property Item(ByVal cell As Cell) As Cell
 		Set(ByVal Value As Cell)
 			' There is no bounds check here. The cell passed as the key picks the slot by its own
 			' row and column indices.
@@ -255,17 +255,17 @@ Public Class Grid
 		Try
 			Dim columnstyle As DataGridTextBoxColumn
 			Dim i As Integer
-			Dim columnName As System.Data.DataColumn
+			Dim dataCol As System.Data.DataColumn
 			grid.TableStyles.Clear()
 			' The style applies only while this matches the bound table's name.
 			tStyle.MappingName = tbl.TableName
 
 			For i = 0 To tbl.Columns.Count - 1
-				columnName = tbl.Columns.Item(i)
+				dataCol = tbl.Columns.Item(i)
 				columnstyle = New DataGridTextBoxColumn
-				columnstyle.HeaderText = columnName.ColumnName
+				columnstyle.HeaderText = dataCol.ColumnName
 				' Must equal the data column name, or the column style is not bound to any data.
-				columnstyle.MappingName = columnName.ColumnName
+				columnstyle.MappingName = dataCol.ColumnName
 				' Width is copied from row 0 of the same column.
 				columnstyle.TextBox.Width = grid.GetCellBounds(0, i).Width
 				' Header text height plus 10 pixels of padding. CInt rounds to even, so a measured
@@ -287,8 +287,6 @@ Public Class Grid
 	''' Reads TableStyles(0), so the grid needs at least one table style first. FormatGrid adds one.
 	''' </summary>
 	Private Sub GridColor(ByVal grid As System.Windows.Forms.DataGrid)
-		Dim tempColor As Color
-
 		If BlackWhite Then
 			HeaderBackColor = System.Drawing.Color.FloralWhite
 			HeaderForeColor = System.Drawing.Color.Black
@@ -297,10 +295,9 @@ Public Class Grid
 			BackColor = System.Drawing.Color.White
 			CaptionBackColor = System.Drawing.Color.GhostWhite
 			CaptionForeColor = System.Drawing.Color.Black
-			tempColor = grid.TableStyles(0).AlternatingBackColor
 			' Keeps the no-stripe look in monochrome. Rows are striped light gray only if the
 			' grid's own rows alternate colour.
-			If tempColor.Equals(grid.TableStyles(0).BackColor) Then
+			If grid.TableStyles(0).AlternatingBackColor.Equals(grid.TableStyles(0).BackColor) Then
 				AlternatingBackColor = System.Drawing.Color.White
 			Else
 				AlternatingBackColor = System.Drawing.Color.LightGray

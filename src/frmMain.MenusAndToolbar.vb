@@ -34,8 +34,6 @@ Partial Public Class frmMain
         Dim menu As System.Windows.Forms.ContextMenu
         Dim item As System.Windows.Forms.MenuItem
         Dim nodeType As String
-        Dim tree As New System.Windows.Forms.TreeView
-        tree = tvwData
         menu = CType(sender, System.Windows.Forms.ContextMenu)
 
         ' Every popup starts with all items visible, so hiding from the previous popup does not
@@ -75,7 +73,7 @@ Partial Public Class frmMain
         ' With no selected node the Tag access throws, and the empty type then matches none of the
         ' branches below.
         Try
-            nodeType = CStr(tree.SelectedNode.Tag)
+            nodeType = CStr(tvwData.SelectedNode.Tag)
         Catch ex As Exception
             nodeType = ""
         End Try
@@ -158,40 +156,38 @@ Partial Public Class frmMain
 
     End Function
 
-    Private Sub CollapseTree(ByVal sender As Object, ByVal e As System.EventArgs) Handles DataGrid1.Click
-        SetTreeExpansion(False, e)
+    Private Sub OnGridClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles DataGrid1.Click
+        HandleGridMove(False, e)
     End Sub
 
-    Private Sub ExpandTree(ByVal sender As Object, ByVal e As System.EventArgs)
-        SetTreeExpansion(True, e)
+    Private Sub OnGridCurrentCellChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+        HandleGridMove(True, e)
     End Sub
 
-    Private Sub OnTreeMouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles DataGrid1.MouseDown
-        HandleTreeMouse(sender, False, e)
+    Private Sub OnGridMouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles DataGrid1.MouseDown
+        HandleGridMouse(sender, False, e)
     End Sub
 
-    Private Sub OnTreeMouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
-        HandleTreeMouse(sender, True, e)
+    Private Sub OnSplitterMouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+        HandleGridMouse(sender, True, e)
     End Sub
 
-    Private Sub OnTreeKeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles DataGrid1.KeyDown
-        HandleTreeKey(False, e)
+    Private Sub OnGridKeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles DataGrid1.KeyDown
+        HandleGridKey(False, e)
     End Sub
 
-    Private Sub OnTreeKeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
-        HandleTreeKey(True, e)
+    Private Sub OnGridKeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+        HandleGridKey(True, e)
     End Sub
 
-    Private Sub SelectNodeFromLabel(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnScript.Click
+    Private Sub SaveScript(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnScript.Click
         ''parse out what is displayed in a label to get the node in the tree
         ''and make it selected
 
-        Dim strTxt As String
         ' If evaluates only the branch it takes, so the "New " branch's length (negative for a
         ' label without " - ") is not computed for other labels, and such a label gives "". For
         ' "New Table - X", " - " is at 10, so Mid(text, 4, 6) gives " Table", trimmed to "Table".
-        strTxt = Trim(If(Mid(Me.lblScript.Text, 1, 4) = "New ", Mid(Me.lblScript.Text, 4, InStr(Me.lblScript.Text, " - ") - 4), Mid(Me.lblScript.Text, 1, InStr(Me.lblScript.Text, " - "))))
-        NavigateBrowse(False, strTxt)
+        RunScript(False, Trim(If(Mid(Me.lblScript.Text, 1, 4) = "New ", Mid(Me.lblScript.Text, 4, InStr(Me.lblScript.Text, " - ") - 4), Mid(Me.lblScript.Text, 1, InStr(Me.lblScript.Text, " - ")))))
     End Sub
 
     ''' <summary>
@@ -244,7 +240,7 @@ Partial Public Class frmMain
 
     End Sub
 
-    Private Sub OnRefreshClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnConnect.Click, MenuItem30.Click
+    Private Sub OnConnectClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnConnect.Click, MenuItem30.Click
         ConnectToDatabase(False, False)
     End Sub
 

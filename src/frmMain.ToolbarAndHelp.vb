@@ -11,7 +11,7 @@ Partial Public Class frmMain
     ''' The hover image appears only when the tree holds at least one node. Reading Nodes(0) of an
     ''' empty tree throws, and the empty Catch treats that as no data loaded.
     ''' </summary>
-    Private Sub SetRshipImageOnSelect(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnRship.MouseEnter
+    Private Sub SetRshipHoverImage(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnRship.MouseEnter
         Dim NodeFound As Boolean = False
         Dim TestString As String
 
@@ -61,9 +61,9 @@ Partial Public Class frmMain
                 Dim EnvPath As String
                 Dim OraPath As String
                 Dim fullpath As String
-                Dim checkalternatives As Boolean
+                Dim bLaunched As Boolean
 
-                checkalternatives = False
+                bLaunched = False
 
                 OraInst = AppSettings.gstrOraInst
                 OraUser = AppSettings.gstrOraUser
@@ -88,7 +88,7 @@ Partial Public Class frmMain
                         ' Shell raises an error when the executable is not in this folder, so
                         ' control moves on to the next entry.
                         Shell(fullpath, AppWinStyle.NormalFocus)
-                        checkalternatives = True
+                        bLaunched = True
                         Exit Do
 
                     Catch myexception As Exception
@@ -98,7 +98,7 @@ Partial Public Class frmMain
                 Loop
 
                 ' This is reached when no entry launched, including when PATH is empty.
-                If checkalternatives = False Then
+                If bLaunched = False Then
                     MessageBox.Show("Cannot find Oracle SQL *Plus on your PC", "Error", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                 End If
 
@@ -112,7 +112,7 @@ Partial Public Class frmMain
     ''' <summary>
     ''' Same rule as the relationship button: highlight only once the tree has a node.
     ''' </summary>
-    Private Sub SetCmdImageOnSelect(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnCmd.MouseEnter
+    Private Sub SetCmdHoverImage(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnCmd.MouseEnter
 
         Dim NodeFound As Boolean = False
         Dim TestString As String
@@ -136,7 +136,7 @@ Partial Public Class frmMain
 
     End Sub
 
-    Private Sub UpdateConvertImageAlt(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnConvert.MouseEnter
+    Private Sub SetConvertHoverImage(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnConvert.MouseEnter
 
         ' IIf evaluates both images and returns Object, hence the cast. While the grid is hidden,
         ' gifConvert0 is kept on hover and leave.
@@ -144,13 +144,13 @@ Partial Public Class frmMain
 
     End Sub
 
-    Private Sub UpdateConvertImage(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnConvert.MouseLeave
+    Private Sub SetConvertImage(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnConvert.MouseLeave
 
         Me.btnConvert.Image = imagingVariables.StringImage(CType(IIf(DataGrid1.Visible, imagingVariables.gifConvert, imagingVariables.gifConvert0), Byte()))
 
     End Sub
 
-    Private Sub ShowSelectedNodePath(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem4.Click
+    Private Sub RefreshTree(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem4.Click
         Dim NodeFound As Boolean = False
         Dim TestString As String
         Dim NodePath As String
@@ -171,7 +171,7 @@ Partial Public Class frmMain
             Catch myexception As Exception
                 NodePath = ""
             End Try
-            SetMode(True, False)
+            LoadTree(True, False)
             Call SelectNodeByPath(DataTree, NodePath)
         End If
 
@@ -180,10 +180,8 @@ Partial Public Class frmMain
 #End Region
 
     Public Function ColorToString(ByVal color As Color) As String
-        Dim strColor As String
         ' Gives the signed ARGB value in decimal. For example, opaque red gives -65536.
-        strColor = Replace(Replace(color.ToArgb().ToString(), "Color [", ""), "]", "")
-        Return strColor
+        Return Replace(Replace(color.ToArgb().ToString(), "Color [", ""), "]", "")
     End Function
 
     Public Function StringToColor(ByVal str As String) As Color
@@ -194,7 +192,7 @@ Partial Public Class frmMain
     Private Sub OpenHelp(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem5.Click
         Dim objHelpSystem As New HelpSystem()
 
-        objHelpSystem.Activate(0)
+        objHelpSystem.Activate(HelpSystem.HelpLocations.Contents)
     End Sub
 
 End Class
