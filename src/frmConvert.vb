@@ -42,7 +42,7 @@ Partial Public Class frmConvert
 
     Private Sub btnHelp_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnHelp.Click
         Dim h As New HelpSystem
-        h.Activate(11)
+        h.Activate(HelpSystem.HelpLocations.ConvertTo)
     End Sub
 
     Private Sub ListView1_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles ListView1.KeyDown

@@ -126,7 +126,7 @@ Partial Public Class frmFilter
             btn = s
             If btn.Name = "btnHelp" Then
                 Dim hSys As HelpSystem = New HelpSystem
-                hSys.Activate(7)
+                hSys.Activate(HelpSystem.HelpLocations.FilterRecords)
                 Exit Sub
             ElseIf btn.Name = "btnFilter" Then
                 'Find out if there is some constraint set for this column

@@ -21,7 +21,7 @@ Partial Public Class frmNewTable
 
     Private Sub btnHelp_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnHelp.Click
         Dim hms As New HelpSystem
-        hms.Activate(0)
+        hms.Activate(HelpSystem.HelpLocations.Contents)
     End Sub
 
     Private Sub rtxBox_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles rtxBox.KeyDown

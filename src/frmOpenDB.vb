@@ -74,7 +74,7 @@ Public Class frmOpenDB
 
     Private Sub btnHelp_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnHelp.Click
         Dim H As New HelpSystem
-        H.Activate(3)
+        H.Activate(HelpSystem.HelpLocations.ConnectDB)
     End Sub
 
     Private Sub rbOracle_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles rbOracle.KeyDown

@@ -17,7 +17,7 @@ Public Class frmOptions
     Private Sub btnHelp_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnHelp.Click
         Dim NewHelp As New HelpSystem
 
-        NewHelp.Activate(8)
+        NewHelp.Activate(HelpSystem.HelpLocations.Options)
     End Sub
 
     ''' <summary>

@@ -779,7 +779,7 @@ Partial Public Class frmTableDesign
 
     Private Sub btnHelp_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles btnHelp.Click
         Dim oHelp As New HelpSystem
-        oHelp.Activate(5)
+        oHelp.Activate(HelpSystem.HelpLocations.TableDesign)
     End Sub
 
 End Class
