@@ -237,7 +237,7 @@ Partial Public Class frmConvert
     Private Sub FillMdbFromXML2Dataset(ByVal mdbCon As OleDb.OleDbConnection)
         Dim fld As DataColumn
         Dim fldName, dtt, sqlCmd, strIns, strSuffix As String
-        Dim strtyp As Integer
+        Dim intTyp As Integer
         Dim r As DataRow
         Dim mdbCmd As OleDb.OleDbCommand
 
@@ -262,15 +262,15 @@ Partial Public Class frmConvert
                         ' XlsColDataType, e.g. "System.Decimal" gives "Decimal".
                         fldName = Asci2StrStripped(fld.ColumnName, False)
                         ' get the Microsoft Datatype (Eg Text)
-                        strtyp = MainForm.XlsColDataType(Mid(fld.DataType.ToString, 8))
+                        intTyp = MainForm.XlsColDataType(Mid(fld.DataType.ToString, 8))
 
-                        ' The code from XlsColDataType picks the Access type: below 2 Memo, 2
-                        ' DateTime, 5 Logical, any other value Double.
-                        If strtyp < 2 Then
+                        ' The code from XlsColDataType picks the Access type: below xlDate Memo,
+                        ' xlDate DateTime, xlBoolean Logical, any other value Double.
+                        If intTyp < frmMain.XlsDataTypeEnum.xlDate Then
                             dtt = "Memo"
-                        ElseIf strtyp = 2 Then
+                        ElseIf intTyp = frmMain.XlsDataTypeEnum.xlDate Then
                             dtt = "DateTime"
-                        ElseIf strtyp = 5 Then
+                        ElseIf intTyp = frmMain.XlsDataTypeEnum.xlBoolean Then
                             dtt = "Logical"
                         Else
                             dtt = "Double"
@@ -307,13 +307,13 @@ Partial Public Class frmConvert
 
                                 fldName = Asci2StrStripped(fld.ColumnName, False) & "_"
                                 ' get the Microsoft Datatype (Eg Text)
-                                strtyp = MainForm.XlsColDataType(Mid(fld.DataType.ToString, 8))
+                                intTyp = MainForm.XlsColDataType(Mid(fld.DataType.ToString, 8))
 
-                                If strtyp < 2 Then
+                                If intTyp < frmMain.XlsDataTypeEnum.xlDate Then
                                     dtt = "Memo"
-                                ElseIf strtyp = 2 Then
+                                ElseIf intTyp = frmMain.XlsDataTypeEnum.xlDate Then
                                     dtt = "DateTime"
-                                ElseIf strtyp = 5 Then
+                                ElseIf intTyp = frmMain.XlsDataTypeEnum.xlBoolean Then
                                     dtt = "Logical"
                                 Else
                                     dtt = "Double"
@@ -349,13 +349,13 @@ Partial Public Class frmConvert
                         Dim strQry As String = strIns
                         mdbCmd = New OleDb.OleDbCommand()
                         For Each fld In oDT.Columns
-                            strtyp = MainForm.XlsColDataType(Mid(fld.DataType.ToString, 8))
+                            intTyp = MainForm.XlsColDataType(Mid(fld.DataType.ToString, 8))
                             ' A value whose text is empty goes in as NULL, so an empty string is
-                            ' stored as NULL too. Codes up to 2 (Memo and DateTime columns) are
+                            ' stored as NULL too. Codes up to xlDate (Memo and DateTime columns) are
                             ' passed as text; all others keep the column's own value.
                             If r(fld).ToString = String.Empty Then
                                 mdbCmd.Parameters.AddWithValue("?", DBNull.Value)
-                            ElseIf strtyp <= 2 Then
+                            ElseIf intTyp <= frmMain.XlsDataTypeEnum.xlDate Then
                                 mdbCmd.Parameters.AddWithValue("?", r(fld).ToString)
                             Else
                                 mdbCmd.Parameters.AddWithValue("?", r(fld))
@@ -387,7 +387,7 @@ Partial Public Class frmConvert
     Private Sub CreateChildrenMDB(ByVal pTable As DataTable, ByVal mdbCon As OleDb.OleDbConnection, ByVal strParentSuffix As String)
         Dim fld As DataColumn
         Dim fldName, dtt, sqlCmd, strIns, strSuffix As String
-        Dim strtyp As Integer
+        Dim intTyp As Integer
         Dim r As DataRow
         Dim rel As DataRelation
         Dim mdbCmd As OleDb.OleDbCommand
@@ -404,13 +404,13 @@ Partial Public Class frmConvert
 
                     fldName = Asci2StrStripped(fld.ColumnName, False)
                     ' get the Microsoft Datatype (Eg Text)
-                    strtyp = MainForm.XlsColDataType(Mid(fld.DataType.ToString, 8))
+                    intTyp = MainForm.XlsColDataType(Mid(fld.DataType.ToString, 8))
 
-                    If strtyp < 2 Then
+                    If intTyp < frmMain.XlsDataTypeEnum.xlDate Then
                         dtt = "Memo"
-                    ElseIf strtyp = 2 Then
+                    ElseIf intTyp = frmMain.XlsDataTypeEnum.xlDate Then
                         dtt = "DateTime"
-                    ElseIf strtyp = 5 Then
+                    ElseIf intTyp = frmMain.XlsDataTypeEnum.xlBoolean Then
                         dtt = "Logical"
                     Else
                         dtt = "Double"
@@ -442,13 +442,13 @@ Partial Public Class frmConvert
 
                             fldName = Asci2StrStripped(fld.ColumnName, False) & "_"
                             ' get the Microsoft Datatype (Eg Text)
-                            strtyp = MainForm.XlsColDataType(Mid(fld.DataType.ToString, 8))
+                            intTyp = MainForm.XlsColDataType(Mid(fld.DataType.ToString, 8))
 
-                            If strtyp < 2 Then
+                            If intTyp < frmMain.XlsDataTypeEnum.xlDate Then
                                 dtt = "Memo"
-                            ElseIf strtyp = 2 Then
+                            ElseIf intTyp = frmMain.XlsDataTypeEnum.xlDate Then
                                 dtt = "DateTime"
-                            ElseIf strtyp = 5 Then
+                            ElseIf intTyp = frmMain.XlsDataTypeEnum.xlBoolean Then
                                 dtt = "Logical"
                             Else
                                 dtt = "Double"
@@ -501,10 +501,10 @@ Partial Public Class frmConvert
                     Dim strQry As String = strIns
                     mdbCmd = New OleDb.OleDbCommand()
                     For Each fld In oDT.Columns
-                        strtyp = MainForm.XlsColDataType(Mid(fld.DataType.ToString, 8))
+                        intTyp = MainForm.XlsColDataType(Mid(fld.DataType.ToString, 8))
                         If r(fld).ToString = String.Empty Then
                             mdbCmd.Parameters.AddWithValue("?", DBNull.Value)
-                        ElseIf strtyp <= 2 Then
+                        ElseIf intTyp <= frmMain.XlsDataTypeEnum.xlDate Then
                             mdbCmd.Parameters.AddWithValue("?", r(fld).ToString)
                         Else
                             mdbCmd.Parameters.AddWithValue("?", r(fld))
