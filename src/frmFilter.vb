@@ -37,12 +37,12 @@ Partial Public Class frmFilter
         For Each col As DataColumn In _filterTable.Columns
             Dim colType As Integer = frm.XlsColDataType(col.DataType.Name)
             Select Case colType
-                Case 0, 1, 3, 9
+                Case frmMain.XlsDataTypeEnum.xlMemo, frmMain.XlsDataTypeEnum.xlText, frmMain.XlsDataTypeEnum.xlNumber, frmMain.XlsDataTypeEnum.xlCurrency
                     ' a drop-down of the values the grid shows; the extra button opens frmFilterString or frmFilterNumeric
                     Dim comboCol As New DataGridComboBoxColumn(dv.ToTable(True, col.ColumnName), 0, 0, True, False, False, DataGridComboBoxColumn.DisplayModes.ShowDisplayMember, 0, True)
                     colStyle = comboCol
-                    If colType < 2 Then AddHandler comboCol.ClickExtraButton, AddressOf combo_sub Else AddHandler comboCol.ClickExtraButton, AddressOf numbercombo
-                Case 2
+                    If colType < frmMain.XlsDataTypeEnum.xlDate Then AddHandler comboCol.ClickExtraButton, AddressOf combo_sub Else AddHandler comboCol.ClickExtraButton, AddressOf numbercombo
+                Case frmMain.XlsDataTypeEnum.xlDate
                     Dim btnCol As New DataGridXPButtonColumn
                     colStyle = btnCol
                     AddHandler btnCol.ButtonClick, AddressOf dtcombo
@@ -188,16 +188,16 @@ Partial Public Class frmFilter
                     ' "String".
                     colDatType = frm.XlsColDataType(Mid(dtDat.Rows(0)(col).GetType.ToString, 8))
 
-                    ' Below 2 is quoted as text (a quote in it doubled), 2 as a month/day/year
-                    ' date, 3 and above 5 as an unquoted number.
-                    If colDatType < 2 Then
+                    ' Below xlDate is quoted as text (a quote in it doubled), xlDate as a
+                    ' month/day/year date, xlNumber and above xlBoolean as an unquoted number.
+                    If colDatType < frmMain.XlsDataTypeEnum.xlDate Then
                         fltrstr = fltrstr & "'" & Replace(dtDat.Rows(0)(col), "'", "''") & "'"
-                    ElseIf colDatType = 2 Then
+                    ElseIf colDatType = frmMain.XlsDataTypeEnum.xlDate Then
                         Dim dft As Date = dtDat.Rows(0)(col)
                         fltrstr = fltrstr & "'" & dft.Month.ToString & "/" & dft.Day.ToString & "/" & dft.Year.ToString & "'"
-                    ElseIf colDatType = 3 Then
+                    ElseIf colDatType = frmMain.XlsDataTypeEnum.xlNumber Then
                         fltrstr = fltrstr & dtDat.Rows(0)(col).ToString
-                    ElseIf colDatType > 5 Then
+                    ElseIf colDatType > frmMain.XlsDataTypeEnum.xlBoolean Then
                         fltrstr = fltrstr & dtDat.Rows(0)(col).ToString
                     End If
 
