@@ -1,7 +1,7 @@
 Public Class frmRelations
     Inherits System.Windows.Forms.Form
 
-    Private winMainForm As BackgroundForm
+    Private winBackground As BackgroundForm
 
 
     Public tvwData As TreeView
@@ -40,11 +40,11 @@ Public Class frmRelations
         arrRelXRight = New Integer() {}
         arrRelYRight = New Integer() {}
 
-        winMainForm = New BackgroundForm
-        winMainForm.MdiParent = Me
-        winMainForm.Location = New Point(0, 0)
-        winMainForm.Size = New Size(SystemInformation.WorkingArea.Width * 2, SystemInformation.WorkingArea.Height * 2)
-        winMainForm.Show()
+        winBackground = New BackgroundForm
+        winBackground.MdiParent = Me
+        winBackground.Location = New Point(0, 0)
+        winBackground.Size = New Size(SystemInformation.WorkingArea.Width * 2, SystemInformation.WorkingArea.Height * 2)
+        winBackground.Show()
 
         Dim objTable As New DataTable
         Try
@@ -113,8 +113,8 @@ Public Class frmRelations
         Next
         ' The background form is set to twice the working-area width on every move, then repainted
         ' after the coordinates change.
-        winMainForm.Width = SystemInformation.WorkingArea.Width * 2
-        winMainForm.Refresh()
+        winBackground.Width = SystemInformation.WorkingArea.Width * 2
+        winBackground.Refresh()
     End Sub
 
     Private Sub resetPos(ByVal senderControl As Object, ByVal e As System.EventArgs)
@@ -138,8 +138,8 @@ Public Class frmRelations
                 arrRelYRight(i) = -10
             End If
         Next
-        winMainForm.Width = SystemInformation.WorkingArea.Width * 2
-        winMainForm.Refresh()
+        winBackground.Width = SystemInformation.WorkingArea.Width * 2
+        winBackground.Refresh()
     End Sub
 
     Private Sub DragStartControl(ByVal senderControl As Object, ByVal e As System.EventArgs)
