@@ -153,7 +153,7 @@ Public Class frmRelations
 
     Private Sub ExpandDetails(ByVal sender As Object, ByVal e As System.Windows.Forms.TreeViewEventArgs)
         Dim OleDbConnection1 As System.Data.OleDb.OleDbConnection
-        Dim c As String
+        Dim strSQL As String
         Dim objTv As TreeView = sender
         ' Only nodes whose text starts with Fields, Indexes or Properties are handled. Each maps
         ' to a fixed child of the root's first node: 0 Fields, 2 Indexes, 3 Properties.
@@ -193,17 +193,17 @@ Public Class frmRelations
                     If objTv.Nodes(0).Nodes(0).Nodes.Count = 0 Then
                         ' Mid from position 8 drops the first 7 characters of the tag, leaving the
                         ' table name.
-                        Dim p As String = Mid(CStr(objTv.Nodes(0).Nodes(0).Tag), 8)
+                        Dim strTableName As String = Mid(CStr(objTv.Nodes(0).Nodes(0).Tag), 8)
                         OleDbConnection1 = New OleDb.OleDbConnection(strConn)
                         OleDbConnection1.Open()
 
                         myDataAdapter = New OleDb.OleDbDataAdapter
                         With myDataAdapter
                             ' Ordering by column_id lists the columns in table definition order.
-                            c = "select * from user_tab_columns where table_name=? order by column_id"
-                            .SelectCommand = New OleDb.OleDbCommand(c, OleDbConnection1)
+                            strSQL = "select * from user_tab_columns where table_name=? order by column_id"
+                            .SelectCommand = New OleDb.OleDbCommand(strSQL, OleDbConnection1)
                             .SelectCommand.CommandType = CommandType.Text
-                            .SelectCommand.Parameters.AddWithValue("@table_name", p)
+                            .SelectCommand.Parameters.AddWithValue("@table_name", strTableName)
                             .Fill(objTable)
                             .Dispose()
                         End With
@@ -219,17 +219,17 @@ Public Class frmRelations
                                   objColumn.ColumnName <> "TABLE_NAME" And _
                                   objColumn.ColumnName <> "name" And _
                                   objColumn.ColumnName <> "colid" Then
-                                    Dim c1 As String = objRow(objColumn).ToString
-                                    Dim c2 As String = Replace(objColumn.ColumnName, "_", " ")
+                                    Dim strValue As String = objRow(objColumn).ToString
+                                    Dim strLabel As String = Replace(objColumn.ColumnName, "_", " ")
                                     Select Case objColumn.ColumnName
                                         Case Is = "iscomputed"
-                                            c1 = IIf(c1 = "0", "Noncomputed", "Computed")
+                                            strValue = IIf(strValue = "0", "Noncomputed", "Computed")
                                         Case Is = "isnullable"
-                                            c1 = IIf(c1 = "0", "False", "True")
+                                            strValue = IIf(strValue = "0", "False", "True")
                                         Case Is = "prec"
-                                            c2 = "precision"
+                                            strLabel = "precision"
                                     End Select
-                                    tn = New TreeNode(c2 & " = " & c1)
+                                    tn = New TreeNode(strLabel & " = " & strValue)
                                     tn.ImageIndex = 7
                                     tn.SelectedImageIndex = 7
                                     objTv.Nodes(0).Nodes(0).Nodes(intCounter1).Nodes.Add(tn)
@@ -265,17 +265,17 @@ Public Class frmRelations
                     Dim strTemp As String
                     If objTv.Nodes(0).Nodes(2).Nodes.Count = 0 Then
                         ' Mid from position 9 drops the first 8 characters of the tag.
-                        Dim p As String = Mid(CStr(objTv.Nodes(0).Nodes(2).Tag), 9)
+                        Dim strTableName As String = Mid(CStr(objTv.Nodes(0).Nodes(2).Tag), 9)
                         OleDbConnection1 = New OleDb.OleDbConnection(strConn)
                         OleDbConnection1.Open()
 
                         ' This adapter is the one created at declaration. Only one of the three
                         ' sections can run per call, because the text prefixes exclude each other.
                         With myDataAdapter
-                            c = "select a.index_name, b.COLUMN_POSITION, b.column_name, b.DESCEND, a.index_type, a.uniqueness, a.compression, a.status from user_indexes a, USER_IND_COLUMNS b where a.table_name=b.table_name and a.index_name=b.index_name and a.table_name=? and a.table_owner=? order by a.index_name, b.COLUMN_POSITION"
-                            .SelectCommand = New OleDb.OleDbCommand(c, OleDbConnection1)
+                            strSQL = "select a.index_name, b.COLUMN_POSITION, b.column_name, b.DESCEND, a.index_type, a.uniqueness, a.compression, a.status from user_indexes a, USER_IND_COLUMNS b where a.table_name=b.table_name and a.index_name=b.index_name and a.table_name=? and a.table_owner=? order by a.index_name, b.COLUMN_POSITION"
+                            .SelectCommand = New OleDb.OleDbCommand(strSQL, OleDbConnection1)
                             .SelectCommand.CommandType = CommandType.Text
-                            .SelectCommand.Parameters.AddWithValue("@table_name", p)
+                            .SelectCommand.Parameters.AddWithValue("@table_name", strTableName)
                             .SelectCommand.Parameters.AddWithValue("@table_owner", AppSettings.gstrUserName)
                             .Fill(objTable)
                             .Dispose()
@@ -359,14 +359,14 @@ Public Class frmRelations
                 Try
                     If objTv.Nodes(0).Nodes(3).Nodes.Count = 0 Then
                         ' Mid from position 12 drops the first 11 characters of the tag.
-                        Dim p As String = Mid(CStr(objTv.Nodes(0).Nodes(3).Tag), 12)
+                        Dim strTableName As String = Mid(CStr(objTv.Nodes(0).Nodes(3).Tag), 12)
                         OleDbConnection1 = New OleDb.OleDbConnection(strConn)
                         OleDbConnection1.Open()
 
                         myDataAdapter = New OleDb.OleDbDataAdapter
                         With myDataAdapter
-                            c = "select * from " & p
-                            .SelectCommand = New OleDb.OleDbCommand(c, OleDbConnection1)
+                            strSQL = "select * from " & strTableName
+                            .SelectCommand = New OleDb.OleDbCommand(strSQL, OleDbConnection1)
                             .SelectCommand.CommandType = CommandType.Text
                             .Fill(objTable)
                             .Dispose()
@@ -403,7 +403,7 @@ Public Class frmRelations
     End Sub
     Public Sub AddConstraints(ByVal tv As TreeView, ByVal n As Integer, ByVal m As Integer)
         Dim OleDbConnection1 As System.Data.OleDb.OleDbConnection
-        Dim strTemp, c As String
+        Dim strTemp, strSQL As String
         Dim newFrm As New frmMain
         Dim myDataAdapter As New OleDb.OleDbDataAdapter
         Dim objRow As DataRow
@@ -422,26 +422,26 @@ Public Class frmRelations
                 tv.Nodes(0).Nodes(1).Nodes.Clear()
             End If
             ' Mid from position 13 drops the first 12 characters of the tag.
-            Dim sp As String = Mid(CStr(tv.Nodes(0).Nodes(1).Tag), 13)
+            Dim strTableName As String = Mid(CStr(tv.Nodes(0).Nodes(1).Tag), 13)
             OleDbConnection1 = New OleDb.OleDbConnection(strConn)
             OleDbConnection1.Open()
             Dim objDataSet As New DataSet
             myDataAdapter = New OleDb.OleDbDataAdapter
             With myDataAdapter
-                ' The main result goes to the table sp & "Constraint". The referenced-table
-                ' lookups use the separate table sp & "_Constraint", so they do not overwrite the
+                ' The main result goes to the table strTableName & "Constraint". The referenced-table
+                ' lookups use the separate table strTableName & "_Constraint", so they do not overwrite the
                 ' rows being iterated.
-                .TableMappings.Add("Table", sp & "Constraint")
-                c = "select a.CONSTRAINT_NAME, a.CONSTRAINT_TYPE, b.COLUMN_NAME, a.SEARCH_CONDITION, a.R_CONSTRAINT_NAME, a.DELETE_RULE , a.Status, a.DEFERRABLE, a.LAST_CHANGE from USER_CONSTRAINTS a, USER_CONS_COLUMNS b where a.TABLE_NAME = ? and a.OWNER=? and a.TABLE_NAME = b.TABLE_NAME and a.CONSTRAINT_NAME = b.CONSTRAINT_NAME order by a.CONSTRAINT_TYPE, a.CONSTRAINT_NAME, b.POSITION"
-                .SelectCommand = New OleDb.OleDbCommand(c, OleDbConnection1)
+                .TableMappings.Add("Table", strTableName & "Constraint")
+                strSQL = "select a.CONSTRAINT_NAME, a.CONSTRAINT_TYPE, b.COLUMN_NAME, a.SEARCH_CONDITION, a.R_CONSTRAINT_NAME, a.DELETE_RULE , a.Status, a.DEFERRABLE, a.LAST_CHANGE from USER_CONSTRAINTS a, USER_CONS_COLUMNS b where a.TABLE_NAME = ? and a.OWNER=? and a.TABLE_NAME = b.TABLE_NAME and a.CONSTRAINT_NAME = b.CONSTRAINT_NAME order by a.CONSTRAINT_TYPE, a.CONSTRAINT_NAME, b.POSITION"
+                .SelectCommand = New OleDb.OleDbCommand(strSQL, OleDbConnection1)
                 .SelectCommand.CommandType = CommandType.Text
-                .SelectCommand.Parameters.AddWithValue("@table_name", sp)
+                .SelectCommand.Parameters.AddWithValue("@table_name", strTableName)
                 .SelectCommand.Parameters.AddWithValue("@owner", AppSettings.gstrUserName)
                 .Fill(objDataSet)
                 .Dispose()
             End With
             objDataSet.AcceptChanges()
-            objTable = objDataSet.Tables(sp & "Constraint")
+            objTable = objDataSet.Tables(strTableName & "Constraint")
             Dim j As DataTable = objTable
             Dim intRowCount As Integer = j.Rows.Count
             intCounter2 = 0
@@ -481,21 +481,21 @@ Public Class frmRelations
                                     ' The lookup table is cleared before each fill, so Rows(0) is
                                     ' the table owning the constraint just referenced, not one
                                     ' from an earlier row.
-                                    If objDataSet.Tables.Contains(sp & "_Constraint") Then
-                                        objDataSet.Tables(sp & "_Constraint").Clear()
+                                    If objDataSet.Tables.Contains(strTableName & "_Constraint") Then
+                                        objDataSet.Tables(strTableName & "_Constraint").Clear()
                                     End If
                                     With myDataAdapter
                                         .TableMappings.Clear()
-                                        .TableMappings.Add("Table", sp & "_Constraint")
-                                        c = "select table_name from USER_CONSTRAINTS where CONSTRAINT_NAME=?"
-                                        .SelectCommand = New OleDb.OleDbCommand(c, OleDbConnection1)
+                                        .TableMappings.Add("Table", strTableName & "_Constraint")
+                                        strSQL = "select table_name from USER_CONSTRAINTS where CONSTRAINT_NAME=?"
+                                        .SelectCommand = New OleDb.OleDbCommand(strSQL, OleDbConnection1)
                                         .SelectCommand.CommandType = CommandType.Text
                                         .SelectCommand.Parameters.AddWithValue("@constraint_name", s(intCounter1, 2))
                                         .Fill(objDataSet)
                                         .Dispose()
                                     End With
                                     objDataSet.AcceptChanges()
-                                    objTable1 = objDataSet.Tables(sp & "_Constraint")
+                                    objTable1 = objDataSet.Tables(strTableName & "_Constraint")
                                     Dim newRow As DataRow = objTable1.Rows(0)
                                     tt = " in " & newRow(objTable1.Columns(0)).ToString
 
@@ -508,7 +508,7 @@ Public Class frmRelations
                                         ' Catch skips the rest of the constraints.
                                         Dim intTemp As Integer = arrRelChild.Length
                                         ReDim Preserve arrRelChild(intTemp)
-                                        arrRelChild(intTemp) = sp
+                                        arrRelChild(intTemp) = strTableName
                                         ReDim Preserve arrRelParent(intTemp)
                                         ' tt has the form " in TABLE", so dropping the first 4
                                         ' characters leaves the referenced table name. For
