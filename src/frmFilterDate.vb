@@ -22,7 +22,7 @@ Public Class frmFilterDate
     Public Xpresn As String
 
 
-    Private Sub frmFilter_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmFilterDate_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim strRem As String
 
         ComboBox1.Items.Add("=")
