@@ -167,14 +167,14 @@ Public Class frmOpenDB
     End Sub
 
     Private Sub btnConnections_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnConnections.Click
-        Dim x As New frmConnections
-        x.UserName = txbxUserName.Text
-        x.Password = txbxPassword.Text
-        x.ConnStr = txbxConnStr.Text
-        x.ShowDialog()
-        txbxUserName.Text = x.UserName
-        txbxPassword.Text = x.Password
-        txbxConnStr.Text = x.ConnStr
+        Dim frmConn As New frmConnections
+        frmConn.UserName = txbxUserName.Text
+        frmConn.Password = txbxPassword.Text
+        frmConn.ConnStr = txbxConnStr.Text
+        frmConn.ShowDialog()
+        txbxUserName.Text = frmConn.UserName
+        txbxPassword.Text = frmConn.Password
+        txbxConnStr.Text = frmConn.ConnStr
     End Sub
 
 
