@@ -533,7 +533,6 @@ Partial Public Class frmTableDesign
         Dim p_oConnection As New OleDb.OleDbConnection(strConnect)
         Dim p_oCommand As OleDb.OleDbCommand
         Dim p_oAdapter As OleDb.OleDbDataAdapter
-        Dim p_columnName As String
         Dim p_value As Integer
 
         Try
@@ -571,8 +570,7 @@ Partial Public Class frmTableDesign
                     ' column default or stays null.
                     If Not (p_oStructRow(p_oDataColumn).ToString = String.Empty _
                         Or p_oStructRow(p_oDataColumn) Is System.Convert.DBNull) Then
-                        p_columnName = p_oDataColumn.ColumnName
-                        Select Case p_columnName
+                        Select Case p_oDataColumn.ColumnName
                             Case "COLUMN_NAME"
                                 ' FieldInitName keeps the name as loaded and is the key used to
                                 ' match edited rows back to database columns. FieldName is the
