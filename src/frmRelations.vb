@@ -496,8 +496,7 @@ Public Class frmRelations
                                     End With
                                     objDataSet.AcceptChanges()
                                     objTable1 = objDataSet.Tables(strTableName & "_Constraint")
-                                    Dim newRow As DataRow = objTable1.Rows(0)
-                                    tt = " in " & newRow(objTable1.Columns(0)).ToString
+                                    tt = " in " & objTable1.Rows(0)(objTable1.Columns(0)).ToString
 
                                     If UCase(objRow(j.Columns("Constraint_TYPE")).ToString) = "R" Then
 
