@@ -74,7 +74,7 @@ Public Class frmOpenDB
 
     Private Sub btnHelp_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnHelp.Click
         Dim H As New HelpSystem
-        H.Activate(3)
+        H.Activate(HelpSystem.HelpLocations.ConnectDB)
     End Sub
 
     Private Sub rbOracle_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles rbOracle.KeyDown
@@ -167,14 +167,14 @@ Public Class frmOpenDB
     End Sub
 
     Private Sub btnConnections_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnConnections.Click
-        Dim x As New frmConnections
-        x.UserName = txbxUserName.Text
-        x.Password = txbxPassword.Text
-        x.ConnStr = txbxConnStr.Text
-        x.ShowDialog()
-        txbxUserName.Text = x.UserName
-        txbxPassword.Text = x.Password
-        txbxConnStr.Text = x.ConnStr
+        Dim frmConn As New frmConnections
+        frmConn.UserName = txbxUserName.Text
+        frmConn.Password = txbxPassword.Text
+        frmConn.ConnStr = txbxConnStr.Text
+        frmConn.ShowDialog()
+        txbxUserName.Text = frmConn.UserName
+        txbxPassword.Text = frmConn.Password
+        txbxConnStr.Text = frmConn.ConnStr
     End Sub
 
 
