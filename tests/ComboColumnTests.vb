@@ -1,6 +1,6 @@
 ''' <summary>
 ''' The combo column of the DataGrid (DataGridComboBoxColumn), its box (DataGridComboBox) and the
-''' lookup window frmDG that the box opens (issue 23).
+''' lookup window frmDG that the box opens.
 ''' </summary>
 Public Class ComboColumnTests
 

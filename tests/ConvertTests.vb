@@ -1,6 +1,6 @@
 Imports System.Reflection
 
-' Convert to and Command window (issue 10): Convert in the main window opens frmConvert for the rows
+' Convert to and Command window: Convert in the main window opens frmConvert for the rows
 ' the grid shows, which writes them as text, CSV, HTML, an Access database and an Excel workbook; the
 ' Command window starts the SQL*Plus stand-in with the connected login.
 Public Class ConvertTests

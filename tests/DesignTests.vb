@@ -2,7 +2,7 @@ Imports System.Reflection
 Imports System.Data.Common
 
 ''' <summary>
-''' Design Table (issue 6) on the Oracle stand-in as user SCOTT_DESIGN, and the NumericBox editor.
+''' Design Table on the Oracle stand-in as user SCOTT_DESIGN, and the NumericBox editor.
 ''' </summary>
 Public Class DesignTests
 

@@ -1,7 +1,7 @@
 Imports System.Reflection
 
 ''' <summary>
-''' Filter records (issue 7): btnFilter on a main window whose grid shows a table, frmFilter and
+''' Filter records: btnFilter on a main window whose grid shows a table, frmFilter and
 ''' its string, date and number dialogs driven by a timer as a user would fill them.
 ''' </summary>
 Public Class FilterTests
