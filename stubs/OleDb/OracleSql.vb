@@ -369,26 +369,26 @@ Namespace Global.System.Data.OleDb
             Dim my As MySqlException = TryCast(ex, MySqlException)
             If my Is Nothing Then Return ex.Message
             Dim quoted As Match = Regex.Match(my.Message, "'([^']*)'")
-            Select Case CInt(my.ErrorCode)
-                Case 1146
+            Select Case my.ErrorCode
+                Case MySqlErrorCode.NoSuchTable
                     Return "ORA-00942: table or view does not exist"
-                Case 1050
+                Case MySqlErrorCode.TableExists
                     Return "ORA-00955: name is already used by an existing object"
-                Case 1054, 1091
+                Case MySqlErrorCode.BadFieldError, MySqlErrorCode.CannotDropFieldOrKey
                     Return "ORA-00904: """ & quoted.Groups(1).Value & """: invalid identifier"
-                Case 1062
+                Case MySqlErrorCode.DuplicateKeyEntry
                     Return "ORA-00001: unique constraint violated"
-                Case 1048
+                Case MySqlErrorCode.ColumnCannotBeNull
                     Return "ORA-01400: cannot insert NULL into (""" & quoted.Groups(1).Value & """)"
-                Case 1452
+                Case MySqlErrorCode.NoReferencedRow2
                     Return "ORA-02291: integrity constraint violated - parent key not found"
-                Case 1451
+                Case MySqlErrorCode.RowIsReferenced2
                     Return "ORA-02292: integrity constraint violated - child record found"
-                Case 1305
+                Case MySqlErrorCode.StoredProcedureDoesNotExist
                     Return "ORA-04043: object " & Regex.Replace(Regex.Match(my.Message, "(\S+) does not exist").Groups(1).Value, "^.*\.", "") & " does not exist"
-                Case 1360
+                Case MySqlErrorCode.TriggerDoesNotExist
                     Return "ORA-04080: trigger '" & quoted.Groups(1).Value & "' does not exist"
-                Case 1064
+                Case MySqlErrorCode.ParseError
                     Return "ORA-00900: invalid SQL statement (" & my.Message & ")"
                 Case Else
                     Return my.Message
