@@ -168,11 +168,11 @@ Public Class DesignTests
         ' A number's default stays whole, a text default loses its quotes.
         Assert.Equal("ID=5,PRICE=0.00,NAME=ABC", String.Join(",", grid.Rows.Cast(Of DataRow).Select(Function(r) r("FieldName").ToString & "=" & r("FieldDefault").ToString)))
         ' Rename NAME to TITLE and change its length, default and nullability in one Update.
-        Dim r0 = grid.Select("FieldName='NAME'")(0)
-        r0("FieldName") = "TITLE"
-        r0("FieldLength") = 30
-        r0("FieldDefault") = "it's"
-        r0("FieldNullable") = 0
+        Dim renamed = grid.Select("FieldName='NAME'")(0)
+        renamed("FieldName") = "TITLE"
+        renamed("FieldLength") = 30
+        renamed("FieldDefault") = "it's"
+        renamed("FieldNullable") = 0
         grid.Select("FieldName='PRICE'")(0)("FieldDefault") = DBNull.Value
         Assert.Equal("", ClickOk(f))
         Assert.Equal("ID NUMBER 22 6 0 5,PRICE NUMBER 22 8 2,TITLE VARCHAR2 30 'it''s'", Columns("DT_REN"))
