@@ -86,12 +86,12 @@ Public Class BrowseTests
             Assert.Equal("SCOTT_BROWSE", Dranelix.AppSettings.gstrOraUser)
             ' The saved password is not kept as typed, and the saved connections give it back.
             Assert.NotEqual("TIGER", GetSetting("Dranelix", "Connections", "ORCL : SCOTT_BROWSE"))
-            Using x As New Dranelix.frmConnections
-                x.Show()
-                Dim l As ListBox = C(x, "ListBox1")
-                l.SelectedItem = "ORCL : SCOTT_BROWSE"
-                RunPrivate(x, "ListBox1_DoubleClick", l, EventArgs.Empty)
-                Assert.Equal("TIGER", x.Password)
+            Using connections As New Dranelix.frmConnections
+                connections.Show()
+                Dim list As ListBox = C(connections, "ListBox1")
+                list.SelectedItem = "ORCL : SCOTT_BROWSE"
+                RunPrivate(connections, "ListBox1_DoubleClick", list, EventArgs.Empty)
+                Assert.Equal("TIGER", connections.Password)
             End Using
             Dim groups = CType(C(f, "tvwData"), TreeView).Nodes(0).Nodes.Cast(Of TreeNode).Select(Function(n) n.Text).ToArray()
             Assert.Equal({"Users", "Tables", "Indexes", "Views", "Procedures", "Functions", "Packages", "Triggers", "Sequences", "Types"}, groups)
